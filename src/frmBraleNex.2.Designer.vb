@@ -1,0 +1,56 @@
+Partial Class frmBraleNex
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripContainer1 As System.Windows.Forms.ToolStripContainer
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents picScreen As System.Windows.Forms.PictureBox
+    Friend WithEvents grdData As System.Windows.Forms.PropertyGrid
+    Friend WithEvents tlsInsert As System.Windows.Forms.ToolStrip
+    Friend WithEvents tlsAddCylinder As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MainMenu As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCAD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsert As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents tlsStandardViews As System.Windows.Forms.ToolStrip
+    Friend WithEvents tlsFront As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsBack As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsRight As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsLeft As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsTop As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsBottom As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsIsometric As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsNormalToCutter As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsIndex As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tlsIndexUp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsIndexDown As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsIndexLeft As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsIndexRight As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsStandard As System.Windows.Forms.ToolStrip
+    Friend WithEvents tlsStandardNew As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsStandardOpen As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsStandardSave As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsStandardSaveAll As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsStandardPrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsStandardBuild As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsStandardEdit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsView As System.Windows.Forms.ToolStrip
+    Friend WithEvents tlsLastView As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tlsZoomToFit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsZoomArea As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsZoomInOut As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsRotateTheView As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsPan As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsDrive As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents mnuFileNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileOpenComponents As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileOpenAssembly As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+End Class

@@ -1,0 +1,49 @@
+Partial Class frmBraleNex
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuFileSaveComponent As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSaveComponentAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSaveAllAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSaveAssemblyAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFilePrintForm As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileCaptureToFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileCaptureToClipBoard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileCaptureToPaint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileEmptyClipBoard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCADToolsCreateModels As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCADEditModels As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCadComponentTemplateFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCadAssemblyTemplateFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tlsSimulation As System.Windows.Forms.ToolStrip
+    Friend WithEvents tlsVCRStop As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsVCRBack As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsVCRPlay As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsVCRForward As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuViewRedrawFitAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewShowXYReadout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewCollapseGrid As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExpandGrid As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewToolbars As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewToolbarsStandard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewToolbarsView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewToolbarsStandardViews As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewToolbarsSimulation As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewToolbarsInsert As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlsAddCube As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SegmentGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents cboActivePart As System.Windows.Forms.ComboBox
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tlsInsertPath As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsInsertSegment As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditRemoveSegment As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditRemovePath As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditRemoveCamBlank As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,53 @@
+Partial Class frmBraleNex
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuSampleCamsNoDwell As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsNoDwellDisk As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsNoDwellCylindrical As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsNoDwellLinear As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsSingleDwell As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsSingleDwellDisk As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsSingleDwellCylindrical As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsSingleDwellLinear As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsDRRD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsDRDRDisk As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsDRDRCylindrical As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsDRDRLinear As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsOccilatingArm As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsOscillatingArmDisk As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsOscillatingArmCylindrical As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsOscillatingArmLinear As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsConstantVelocity As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsConstantVelocityTranslating As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsConstantVelocityOccilating As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsDoubleFollower As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsDoubleFollowerC As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSegementGridDeleteSegment As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator24 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuViewSetDriveAngleto0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Start_Angle As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents End_Angle As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents StartOffset As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents EndOffset As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents StartArmAngle As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents EndArmAngle As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents MotionType As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents Configure As System.Windows.Forms.DataGridViewButtonColumn
+    Friend WithEvents Precision As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents segColor As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents tlsVCRZero As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuFileSaveAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents ToolStripSeparator25 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuToolsCreateDataSheet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpEvroRixHelpforCAD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator26 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHelpEvroRixManual As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpQuickStart As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator27 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHelpRegistration As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpSendEmail As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpLicense As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator29 As System.Windows.Forms.ToolStripSeparator
+End Class

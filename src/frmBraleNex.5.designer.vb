@@ -1,0 +1,49 @@
+Partial Class frmBraleNex
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuHelpAboutEvroRix As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlsStandardOpenChartWindow As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator30 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuToolsCreateNewSheetUsingExcel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsCreateNewDataTextFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewOpenMachineLayoutWindow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator31 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFabricationOpenDefaultFabrication As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFabricationSaveAsDefaultFabrication As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFabricationSaveFabricationAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlsStandardOpenMachineLayoutWindow As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuFabricationOpenSavedFabrication As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuToolsCreateXYFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsCreateExcelXYFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsCreateTextXYFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCADInsertSegmentList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator32 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFabricationSimulate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator33 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuToolsOpenInstallFolder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertBlankCylinder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertBlankCube As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuInsertNewPath As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator34 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuInsertSegment As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertPathCylinderSurface As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertPathTopSurface As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertPathBottomSurface As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertPathUpperSurface As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertPathLowerSurface As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSamplesTerminal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSamplesTerminalDisk As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSamplesTerminalCylinder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSamplesTerminalLinear As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsDoubleFollowerDiskTranslating As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CylindricalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsDoubleFollowerCylindricalTranslating As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSampleCamsDoubleFollowerCylindricalOscillating As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator36 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator35 As System.Windows.Forms.ToolStripSeparator
+End Class
