@@ -236,9 +236,7 @@ Partial Module FormulasFabrication
          End If
 
          If .d_Mirror_Y_Direction = True Then
-            ' CDbl needs Path_Surface to hold numeric text whenever Y mirroring is on. Non-numeric
-            ' text raises InvalidCastException here.
-            If CDbl(myPath.Path_Surface) = 2 Then
+            If myPath.Path_Surface = PathSurface.Bottom.ToString Then
                'do nothing, Y and Z axis already mirrored.
             Else
                stmWriter.WriteLine(.strNCCommentStart + _
@@ -374,7 +372,7 @@ Partial Module FormulasFabrication
             ' pass uses code 2 and the inner pass uses code 3.
             If .a_Surfaces_to_Cut = enmCutSurface.Center_only Or blnLargerThanCutter = False Then
 
-               stmWriter.WriteLine(.strNCSubHead + .get_strRoughCutCenter("") + _
+               stmWriter.WriteLine(.strNCSubHead + .strRoughCutCenter("") + _
                                    .strNCSubTail + .strNCEOB)
 
                Process_G_Code_Disk_DualFollower_Translating(stmWriter, myFab, myPath, CutSurface.Center,
@@ -392,7 +390,7 @@ Partial Module FormulasFabrication
 
             If .a_Surfaces_to_Cut = enmCutSurface.Upper_or_Outer_Surface_Only Or .a_Surfaces_to_Cut = enmCutSurface.Center_Upper_and_Lower_Surfaces Then
 
-               stmWriter.WriteLine(.strNCSubHead + .get_strRoughCutOuterSurface("") + .strNCSubTail + .strNCEOB)
+               stmWriter.WriteLine(.strNCSubHead + .strRoughCutOuterSurface("") + .strNCSubTail + .strNCEOB)
 
                Process_G_Code_Disk_DualFollower_Translating(stmWriter, myFab, myPath, CutSurface.Outside,
                                                             sngSingleOffset, .d_Mill_Direction, 2, db)
@@ -403,7 +401,7 @@ Partial Module FormulasFabrication
 
             If .a_Surfaces_to_Cut = enmCutSurface.Lower_or_Inner_Surface_Only Or .a_Surfaces_to_Cut = enmCutSurface.Center_Upper_and_Lower_Surfaces Then
 
-               stmWriter.WriteLine(.strNCSubHead + .get_strRoughCutInnerSurface("") + .strNCSubTail + .strNCEOB)
+               stmWriter.WriteLine(.strNCSubHead + .strRoughCutInnerSurface("") + .strNCSubTail + .strNCEOB)
 
                Process_G_Code_Disk_DualFollower_Translating(stmWriter, myFab, myPath, CutSurface.Inside,
                                                             sngSingleOffset, .d_Mill_Direction, 3, db)
@@ -423,7 +421,7 @@ Partial Module FormulasFabrication
 
                ' Finishing gets a center pass only for Center_only.
                ' Center_Upper_and_Lower_Surfaces finishes just the two walls.
-               stmWriter.WriteLine(.strNCSubHead + .get_strFinishCutCenter("") + .strNCSubTail + .strNCEOB)
+               stmWriter.WriteLine(.strNCSubHead + .strFinishCutCenter("") + .strNCSubTail + .strNCEOB)
 
                Process_G_Code_Disk_DualFollower_Translating(stmWriter, myFab, myPath, CutSurface.Center,
                                                             0, .d_Mill_Direction, 0, db)
@@ -449,7 +447,7 @@ Partial Module FormulasFabrication
                   sngSingleOffset = CSng((myPath.dblPathWidth / 2) - (.dblToolDiameterFinishing / 2) - sngRemainderToCut)
 
                   ' i.ToString gives each pass its own subprogram name suffix, such as "1" or "2".
-                  stmWriter.WriteLine(.strNCSubHead + .get_strFinishCutOuterSurface(i.ToString) + .strNCSubTail + .strNCEOB)
+                  stmWriter.WriteLine(.strNCSubHead + .strFinishCutOuterSurface(i.ToString) + .strNCSubTail + .strNCEOB)
 
                   Process_G_Code_Disk_DualFollower_Translating(stmWriter, myFab, myPath, CutSurface.Outside,
                                                                sngSingleOffset, .d_Mill_Direction, 2, db)
@@ -467,7 +465,7 @@ Partial Module FormulasFabrication
 
                   sngSingleOffset = CSng((myPath.dblPathWidth / 2) - (.dblToolDiameterFinishing / 2) - sngRemainderToCut)
 
-                  stmWriter.WriteLine(.strNCSubHead + .get_strFinishCutInnerSurface(i.ToString) + _
+                  stmWriter.WriteLine(.strNCSubHead + .strFinishCutInnerSurface(i.ToString) + _
                                       .strNCSubTail + .strNCEOB)
 
                   Process_G_Code_Disk_DualFollower_Translating(stmWriter, myFab, myPath, CutSurface.Inside,

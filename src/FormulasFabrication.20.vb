@@ -180,10 +180,15 @@ Partial Module FormulasFabrication
         Dim dblSegmentData(,) As Double = Nothing
         Dim myBlank As CamBlankCube = CType(myPath.objBlank, CamBlankCube)
         Dim dblBlankLength As Double = myBlank.dblBlankLength
+        ' For a dual follower (ProcessLinearDualPath) the upper wall follows the follower half a
+        ' separation below the path (position 3) and the lower wall the one above it (position 2).
+        Dim intDualPos As Short = 0
+        If blnLinearDualPath And mySurface = CutSurface.Upper Then intDualPos = 3
+        If blnLinearDualPath And mySurface = CutSurface.Lower Then intDualPos = 2
         For Each mySegment In myPath.colSegments
             Default1.blnRecalculate = True
-            CamFormulas.GetSegmentData(myPath, mySegment, dblSegmentData, mySegment.enmPrecision, 0, True, True)
-            CamFormulas.CalcOffsets(myBlank, myPath, mySegment, dblSegmentData, db, 0, CutterOffset, True)
+            CamFormulas.GetSegmentData(myPath, mySegment, dblSegmentData, mySegment.enmPrecision, intDualPos, True, True)
+            CamFormulas.CalcOffsets(myBlank, myPath, mySegment, dblSegmentData, db, intDualPos, CutterOffset, True)
             ' Each db row holds 16 values, so the row count is the total element count divided by
             ' 16. For example, 160 elements gives rows 0 to 9.
             For sngRow = 0 To CSng(db.Length / 16 - 1)

@@ -557,6 +557,27 @@ Partial Module FormulasFabrication
 
     End Sub
 
+    ''' <summary>
+    ''' Set only while ProcessLinearDualPath runs; Process_G_Code_Linear then cuts each wall along
+    ''' its own follower of the pair.
+    ''' </summary>
+    Private blnLinearDualPath As Boolean
+
+    ''' <summary>
+    ''' Writes the NC program for an upper or lower linear path with a dual follower. The program
+    ''' is the one ProcessLinearPath writes, with the walls cut along the two followers, which sit
+    ''' half the dual follower separation above and below the path, as in the cylinder dual writer.
+    ''' </summary>
+    Public Sub ProcessLinearDualPath(stmWriter As StreamWriter, strFileName As String, myBlank As CamBlankCube, myFab As BraleNex.Fabrication, myPath As BraleNex.CamPath, db As Double(,))
+        stmWriter.WriteLine(myFab.strNCCommentStart & "DUAL FOLLOWER SEPARATION= " & Math.Round(myPath.dblDualFollowerSeparation, 4).ToString() & myFab.strNCCommentEnd & myFab.strNCEOB)
+        blnLinearDualPath = True
+        Try
+            ProcessLinearPath(stmWriter, strFileName, myBlank, myFab, myPath, db)
+        Finally
+            blnLinearDualPath = False
+        End Try
+    End Sub
+
     Public Sub ExtractFromGCode(strInput As String, ByRef X As Single, ByRef Y As Single, ByRef Z As Single, A As Single, ByRef I As Single, ByRef J As Single, mirrorX As Integer, mirrorY As Integer, mirrorA As Integer, ByRef blnMoveX As Boolean, ByRef blnMoveY As Boolean, ByRef blnMoveZ As Boolean, ByRef blnMoveA As Boolean)
 
         Dim intPos As Integer

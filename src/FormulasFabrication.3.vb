@@ -70,17 +70,15 @@ Partial Module FormulasFabrication
         If myFab.dblToolDiameterRoughing > (sngRadiusOfPath / 2) Then
             blnDoFinishPass = True
         End If
-        ' The cutter-width check runs only for a single cut mode with some surface selected, so
+        ' The cutter-width check runs only for a single cut mode, so
         ' Finish_and_Rough_Cuts is never checked. The Exit Sub happens before this method writes
         ' anything, so the stream holds nothing from it.
-        If myFab.a_Surfaces_to_Cut <> enmCutSurface.None Then
             If myFab.b_Cuts = enmCuts.Finish_Cut_Only Or myFab.b_Cuts = enmCuts.Rough_Cut_Only Then
                 If myFab.dblToolDiameterRoughing > sngRadiusOfPath Then
                     MsgBox("The cutter specified for roughing is larger than the rough cut path width. RCPW=:" & sngRadiusOfPath, MsgBoxStyle.Information)
                     Exit Sub
                 End If
             End If
-        End If
         intLineNum = 0
         stmWriter.WriteLine(myFab.strNCCommentStart & "Date: " & Now.ToShortDateString & "  Time: " & Now.Hour.ToString & ":" & _
                     Now.Minute.ToString & myFab.strNCCommentEnd & myFab.strNCEOB)
@@ -748,7 +746,7 @@ Partial Module FormulasFabrication
         End Select
 
         'Begin subs that are called along the way.
-        If myFab.b_Cuts <> enmCuts.None Then
+        If myFab.b_Cuts <> enmCuts.Finish_Cut_Only Then
 
             ' The center roughing subroutine always uses Process_G_Code_Barrel, even for an
             ' oscillating follower.
@@ -821,8 +819,7 @@ Partial Module FormulasFabrication
             End If
         End If
 
-        ' The finishing subroutines are written for every cut mode except Rough_Cut_Only,
-        ' including None.
+        ' The finishing subroutines are written for every cut mode except Rough_Cut_Only.
         If myFab.b_Cuts <> enmCuts.Rough_Cut_Only Then
 
             sngRadiusOfRoughCutter = 1.0!
