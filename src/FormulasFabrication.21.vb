@@ -244,7 +244,7 @@ Partial Module FormulasFabrication
                         'Rough first:
 
                         If (.a_Surfaces_to_Cut = enmCutSurface.Center_only) Or (Not blnNeedCenterCutLin) Then
-                            stmWriter.WriteLine("RoughCutCenter:")
+                            stmWriter.WriteLine(.strNCSubHead & .strRoughCutCenter("") & .strNCSubTail & .strNCEOB)
 
                             ' All four branches make the same call. Every cut call in this routine
                             ' passes the follower direction reversed.
