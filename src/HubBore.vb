@@ -1040,7 +1040,7 @@
                             ' The arc direction follows the projection sign so the fillet stays
                             ' concave toward the hub.
                             ARC.Direction = -nTempValue1
-                            ARC.DimensionOrient(0) = EntitiesCI.DimensionOrient.Diameter
+                            ARC.DimensionType(0) = EntitiesCI.DimensionOrient.Diameter
                             ARC.DimensionName(0) = "HubFillet" & Index.ToString
                         End If
 
@@ -1056,13 +1056,13 @@
                         ' (−1.0, 1.4).
                         LINE.Xe = -Me(Index) - -Me.dblHubFilletSide(Index) * nTempValue1
                         LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Vertical
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Vertical
                         LINE.DimensionPartner(0) = -1
                         LINE.DimensionName(0) = "HubRadius" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
                         LINE.DimY(0) = LINE.Ye * 2
 
-                        LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Tangent
+                        LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Tangent
                         LINE.DimensionPartner(1) = 1
 
                         'Chamfer
@@ -1075,9 +1075,9 @@
                             ' gives an equal-leg chamfer.
                             LINE.Ye = Me.dblHubDiameterSide(Index) / 2 - Me.dblHubFilletSide(Index)
                             LINE.Xe = -Me(Index)
-                            LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                            LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                             LINE.DimensionName(0) = "HubChamferX" & Index.ToString
-                            LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
+                            LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
                             LINE.DimensionName(1) = "HubChamferY" & Index.ToString
                         End If
 
@@ -1091,7 +1091,7 @@
                         LINE.Ye = 0
                         LINE.Xe = -Me(Index)
                         LINE.Restraint(0) = EntitiesCI.Restraints.Vertical
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Horizontal
                         LINE.DimensionPartner(0) = 0
                         LINE.DimensionName(0) = "HubFace" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
@@ -1118,7 +1118,7 @@
                         LINE.Xe = 0
                         LINE.Restraint(0) = EntitiesCI.Restraints.Vertical
                         LINE.Restraint(1) = EntitiesCI.Restraints.Fixed
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Horizontal
                         LINE.DimensionPartner(0) = 0
                         LINE.DimensionName(0) = "HubComponentFace" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
@@ -1126,7 +1126,7 @@
 
                         ' The tangent relation is set only when the fillet arc exists.
                         If Me.dblHubFilletSide(Index) > 0 Then
-                            LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Tangent
+                            LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Tangent
                             LINE.DimensionPartner(1) = 5
                         End If
 
@@ -1145,7 +1145,7 @@
                             ARC.Yc = Me.dblHubFilletSide(Index) + Me.dblHubDiameterSide(Index) / 2
                             ARC.Xc = dblBlankHeight + Me.dblHubFilletSide(Index) * nTempValue1
                             ARC.Direction = nTempValue1
-                            ARC.DimensionOrient(0) = EntitiesCI.DimensionOrient.Diameter
+                            ARC.DimensionType(0) = EntitiesCI.DimensionOrient.Diameter
                             ARC.DimensionName(0) = "HubFillet" & Index.ToString
                         End If
 
@@ -1157,13 +1157,13 @@
                         LINE.Ye = Me.dblHubDiameterSide(Index) / 2
                         LINE.Xe = dblBlankHeight + Me(Index) - Me.dblHubFilletSide(Index) * nTempValue1
                         LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Vertical
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Vertical
                         LINE.DimensionPartner(0) = -1
                         LINE.DimensionName(0) = "HubRadius" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
                         LINE.DimY(0) = LINE.Ye * 2
 
-                        LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Tangent
+                        LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Tangent
                         LINE.DimensionPartner(1) = 1
 
                         'Chamfer
@@ -1174,9 +1174,9 @@
                             LINE.Xs = dblBlankHeight + Me(Index) - Me.dblHubFilletSide(Index) * nTempValue1
                             LINE.Ye = Me.dblHubDiameterSide(Index) / 2 - Me.dblHubFilletSide(Index)
                             LINE.Xe = dblBlankHeight + Me(Index)
-                            LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                            LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                             LINE.DimensionName(0) = "HubChamferX" & Index.ToString
-                            LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
+                            LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
                             LINE.DimensionName(1) = "HubChamferY" & Index.ToString
                         End If
 
@@ -1188,7 +1188,7 @@
                         LINE.Ye = 0
                         LINE.Xe = dblBlankHeight + Me(Index)
                         LINE.Restraint(0) = EntitiesCI.Restraints.Vertical
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Horizontal
                         LINE.DimensionPartner(0) = 0
                         LINE.DimensionName(0) = "HubFace" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
@@ -1212,14 +1212,14 @@
                         LINE.Ye = Me.dblHubFilletSide(Index) + Me.dblHubDiameterSide(Index) / 2
                         LINE.Xe = dblBlankHeight
                         LINE.Restraint(0) = EntitiesCI.Restraints.Vertical
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Horizontal
                         LINE.DimensionPartner(0) = 0
                         LINE.DimensionName(0) = "HubComponentFace" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
                         LINE.DimY(0) = LINE.Ye * 2
 
                         If Me.dblHubFilletSide(Index) > 0 Then
-                            LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Tangent
+                            LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Tangent
                             LINE.DimensionPartner(1) = 5
                         End If
                     End If
@@ -1240,7 +1240,7 @@
                             ARC.Xc = Me.dblHubFilletSide(Index) + Me.dblHubDiameterSide(Index) / 2
                             ARC.Yc = -Me.dblHubFilletSide(Index) * nTempValue1
                             ARC.Direction = nTempValue1
-                            ARC.DimensionOrient(0) = EntitiesCI.DimensionOrient.Diameter
+                            ARC.DimensionType(0) = EntitiesCI.DimensionOrient.Diameter
                             ARC.DimensionName(0) = "HubFillet" & Index.ToString
                         End If
 
@@ -1252,13 +1252,13 @@
                         LINE.Xe = Me.dblHubDiameterSide(Index) / 2
                         LINE.Ye = -Me(Index) - -Me.dblHubFilletSide(Index) * nTempValue1
                         LINE.Restraint(0) = EntitiesCI.Restraints.Vertical
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Horizontal
                         LINE.DimensionPartner(0) = -1
                         LINE.DimensionName(0) = "HubRadius" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
                         LINE.DimY(0) = LINE.Ye * 2
 
-                        LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Tangent
+                        LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Tangent
                         LINE.DimensionPartner(1) = 1
 
                         'Chamfer
@@ -1269,9 +1269,9 @@
                             LINE.Ys = -Me(Index) - -Me.dblHubFilletSide(Index) * nTempValue1
                             LINE.Xe = Me.dblHubDiameterSide(Index) / 2 - Me.dblHubFilletSide(Index)
                             LINE.Ye = -Me(Index)
-                            LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                            LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                             LINE.DimensionName(0) = "HubChamferX" & Index.ToString
-                            LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
+                            LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
                             LINE.DimensionName(1) = "HubChamferY" & Index.ToString
                         End If
 
@@ -1283,7 +1283,7 @@
                         LINE.Xe = 0
                         LINE.Ye = -Me(Index)
                         LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Vertical
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Vertical
                         LINE.DimensionPartner(0) = 0
                         LINE.DimensionName(0) = "HubFace" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
@@ -1308,14 +1308,14 @@
                         LINE.Ye = 0
                         LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
                         LINE.Restraint(1) = EntitiesCI.Restraints.Fixed
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Vertical
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Vertical
                         LINE.DimensionPartner(0) = 0
                         LINE.DimensionName(0) = "HubComponentFace" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
                         LINE.DimY(0) = LINE.Ye * 2
 
                         If Me.dblHubFilletSide(Index) > 0 Then
-                            LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Tangent
+                            LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Tangent
                             LINE.DimensionPartner(1) = 5
                         End If
 
@@ -1332,7 +1332,7 @@
                             ARC.Xc = Me.dblHubFilletSide(Index) + Me.dblHubDiameterSide(Index) / 2
                             ARC.Yc = dblBlankHeight + Me.dblHubFilletSide(Index) * nTempValue1
                             ARC.Direction = -nTempValue1
-                            ARC.DimensionOrient(0) = EntitiesCI.DimensionOrient.Diameter
+                            ARC.DimensionType(0) = EntitiesCI.DimensionOrient.Diameter
                             ARC.DimensionName(0) = "HubFillet" & Index.ToString
                         End If
 
@@ -1344,13 +1344,13 @@
                         LINE.Xe = Me.dblHubDiameterSide(Index) / 2
                         LINE.Ye = dblBlankHeight + Me(Index) - Me.dblHubFilletSide(Index) * nTempValue1
                         LINE.Restraint(0) = EntitiesCI.Restraints.Vertical
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Horizontal
                         LINE.DimensionPartner(0) = -1
                         LINE.DimensionName(0) = "HubRadius" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
                         LINE.DimY(0) = LINE.Ye * 2
 
-                        LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Tangent
+                        LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Tangent
                         LINE.DimensionPartner(1) = 1
 
                         'Chamfer
@@ -1361,9 +1361,9 @@
                             LINE.Ys = dblBlankHeight + Me(Index) - Me.dblHubFilletSide(Index) * nTempValue1
                             LINE.Xe = Me.dblHubDiameterSide(Index) / 2 - Me.dblHubFilletSide(Index)
                             LINE.Ye = dblBlankHeight + Me(Index)
-                            LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                            LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                             LINE.DimensionName(0) = "HubChamferX" & Index.ToString
-                            LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
+                            LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
                             LINE.DimensionName(1) = "HubChamferY" & Index.ToString
                         End If
 
@@ -1375,7 +1375,7 @@
                         LINE.Xe = 0
                         LINE.Ye = dblBlankHeight + Me(Index)
                         LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Vertical
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Vertical
                         LINE.DimensionPartner(0) = 0
                         LINE.DimensionName(0) = "HubFace" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
@@ -1399,14 +1399,14 @@
                         LINE.Xe = Me.dblHubFilletSide(Index) + Me.dblHubDiameterSide(Index) / 2
                         LINE.Ye = dblBlankHeight
                         LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Vertical
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Vertical
                         LINE.DimensionPartner(0) = 0
                         LINE.DimensionName(0) = "HubComponentFace" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
                         LINE.DimY(0) = LINE.Ye * 2
 
                         If Me.dblHubFilletSide(Index) > 0 Then
-                            LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Tangent
+                            LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Tangent
                             LINE.DimensionPartner(1) = 5
                         End If
                     End If
@@ -1427,7 +1427,7 @@
                             ARC.Xc = Me.dblHubFilletSide(Index) + Me.dblHubDiameterSide(Index) / 2
                             ARC.Yc = Me.dblHubFilletSide(Index) * nTempValue1
                             ARC.Direction = -nTempValue1
-                            ARC.DimensionOrient(0) = EntitiesCI.DimensionOrient.Diameter
+                            ARC.DimensionType(0) = EntitiesCI.DimensionOrient.Diameter
                             ARC.DimensionName(0) = "HubFillet" & Index.ToString
                         End If
 
@@ -1439,13 +1439,13 @@
                         LINE.Xe = Me.dblHubDiameterSide(Index) / 2
                         LINE.Ye = Me(Index) - Me.dblHubFilletSide(Index) * nTempValue1
                         LINE.Restraint(0) = EntitiesCI.Restraints.Vertical
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Horizontal
                         LINE.DimensionPartner(0) = -1
                         LINE.DimensionName(0) = "HubRadius" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
                         LINE.DimY(0) = LINE.Ye * 2
 
-                        LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Tangent
+                        LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Tangent
                         LINE.DimensionPartner(1) = 1
 
                         'Chamfer
@@ -1456,9 +1456,9 @@
                             LINE.Ys = Me(Index) - Me.dblHubFilletSide(Index) * nTempValue1
                             LINE.Xe = Me.dblHubDiameterSide(Index) / 2 - Me.dblHubFilletSide(Index)
                             LINE.Ye = Me(Index)
-                            LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                            LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                             LINE.DimensionName(0) = "HubChamferX" & Index.ToString
-                            LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
+                            LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
                             LINE.DimensionName(1) = "HubChamferY" & Index.ToString
                         End If
 
@@ -1470,7 +1470,7 @@
                         LINE.Xe = 0
                         LINE.Ye = Me(Index)
                         LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Vertical
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Vertical
                         LINE.DimensionPartner(0) = 0
                         LINE.DimensionName(0) = "HubFace" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
@@ -1495,14 +1495,14 @@
                         LINE.Ye = 0
                         LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
                         LINE.Restraint(1) = EntitiesCI.Restraints.Fixed
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Vertical
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Vertical
                         LINE.DimensionPartner(0) = 0
                         LINE.DimensionName(0) = "HubComponentFace" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
                         LINE.DimY(0) = LINE.Ye * 2
 
                         If Me.dblHubFilletSide(Index) > 0 Then
-                            LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Tangent
+                            LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Tangent
                             LINE.DimensionPartner(1) = 5
                         End If
 
@@ -1519,7 +1519,7 @@
                             ARC.Xc = Me.dblHubFilletSide(Index) + Me.dblHubDiameterSide(Index) / 2
                             ARC.Yc = -(dblBlankHeight + Me.dblHubFilletSide(Index) * nTempValue1)
                             ARC.Direction = nTempValue1
-                            ARC.DimensionOrient(0) = EntitiesCI.DimensionOrient.Diameter
+                            ARC.DimensionType(0) = EntitiesCI.DimensionOrient.Diameter
                             ARC.DimensionName(0) = "HubFillet" & Index.ToString
                         End If
 
@@ -1531,13 +1531,13 @@
                         LINE.Xe = Me.dblHubDiameterSide(Index) / 2
                         LINE.Ye = -(dblBlankHeight + Me(Index) - Me.dblHubFilletSide(Index) * nTempValue1)
                         LINE.Restraint(0) = EntitiesCI.Restraints.Vertical
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Horizontal
                         LINE.DimensionPartner(0) = -1
                         LINE.DimensionName(0) = "HubRadius" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
                         LINE.DimY(0) = LINE.Ye * 2
 
-                        LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Tangent
+                        LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Tangent
                         LINE.DimensionPartner(1) = 1
 
                         'Chamfer
@@ -1548,9 +1548,9 @@
                             LINE.Ys = -(dblBlankHeight + Me(Index) - Me.dblHubFilletSide(Index) * nTempValue1)
                             LINE.Xe = Me.dblHubDiameterSide(Index) / 2 - Me.dblHubFilletSide(Index)
                             LINE.Ye = -(dblBlankHeight + Me(Index))
-                            LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                            LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                             LINE.DimensionName(0) = "HubChamferX" & Index.ToString
-                            LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
+                            LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
                             LINE.DimensionName(1) = "HubChamferY" & Index.ToString
                         End If
 
@@ -1562,7 +1562,7 @@
                         LINE.Xe = 0
                         LINE.Ye = -(dblBlankHeight + Me(Index))
                         LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Vertical
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Vertical
                         LINE.DimensionPartner(0) = 0
                         LINE.DimensionName(0) = "HubFace" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
@@ -1586,14 +1586,14 @@
                         LINE.Xe = Me.dblHubFilletSide(Index) + Me.dblHubDiameterSide(Index) / 2
                         LINE.Ye = -(dblBlankHeight)
                         LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Vertical
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Vertical
                         LINE.DimensionPartner(0) = 0
                         LINE.DimensionName(0) = "HubComponentFace" & Index.ToString
                         LINE.DimX(0) = LINE.Xe * 2
                         LINE.DimY(0) = LINE.Ye * 2
 
                         If Me.dblHubFilletSide(Index) > 0 Then
-                            LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Tangent
+                            LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Tangent
                             LINE.DimensionPartner(1) = 5
                         End If
                     End If
@@ -1738,12 +1738,12 @@
                     ' axis.
                     LINE.Ye = dblBushingBore + Math.Abs(dblOffFaceValue) 'X1
                     LINE.Restraint(0) = EntitiesCI.Restraints.Vertical  'Do restrict Line to be Vertical.
-                    LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+                    LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Horizontal
                     LINE.DimensionPartner(0) = 0
                     LINE.DimensionName(0) = "BoreSide1"
                     LINE.DimX(0) = LINE.Xe * 0.5
                     LINE.DimY(0) = LINE.Ye * 0.5
-                    LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
+                    LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
                     LINE.DimensionName(1) = "TaperSide1"
 
                     LINE.DimX(1) = LINE.Xe * 2
@@ -1756,9 +1756,9 @@
                         LINE.Ys = dblBushingBore + Math.Abs(dblOffFaceValue)
                         LINE.Xe = nTempValue2 + dblOffFaceValue * nTempValue1 'Use BoreChamfer For this Direction 
                         LINE.Ye = dblBushingBore
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                         LINE.DimensionName(0) = "Chamfer1X"
-                        LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
+                        LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
                         LINE.DimensionName(1) = "Chamfer1Y"
                         LINE.DimX(0) = LINE.Xe * 1
                         LINE.DimY(0) = LINE.Ye * 2
@@ -1785,9 +1785,9 @@
                         ' The second chamfer climbs back out by the chamfer size to meet the end
                         ' face.
                         LINE.Ye = dblConicalX + Math.Abs(dblOffFaceValue)
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Perpendicular
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Perpendicular
                         LINE.DimensionPartner(0) = 2
-                        LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Equal
+                        LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Equal
                         LINE.DimensionPartner(1) = 2
                     End If
 
@@ -1801,12 +1801,12 @@
                     LINE.Xe = nTempValue3
                     LINE.Ye = 0 'X4 & Center Line.
                     LINE.Restraint(0) = EntitiesCI.Restraints.Vertical  'Do restrict Line to be Vertical.
-                    LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+                    LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Horizontal
                     LINE.DimensionPartner(0) = 0
                     LINE.DimensionName(0) = "BoreSide2"
                     LINE.DimX(0) = LINE.Xs * 0.5
                     LINE.DimY(0) = LINE.Ys * 0.5
-                    LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
+                    LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthVertical
                     LINE.DimensionName(1) = "TaperSide2"
                     LINE.DimX(1) = LINE.Xe * 2
                     LINE.DimY(1) = LINE.Ye * 0.5
@@ -1832,7 +1832,7 @@
                     LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
                     LINE.Restraint(1) = EntitiesCI.Restraints.Fixed
 
-                    LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                    LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                     LINE.DimensionName(1) = "TaperSide1"
 
                     LINE.DimX(1) = LINE.Xe * 2
@@ -1845,9 +1845,9 @@
                         LINE.Xs = dblBushingBore + Math.Abs(dblOffFaceValue)
                         LINE.Ye = nTempValue2 + dblOffFaceValue * nTempValue1 'Use BoreChamfer For this Direction 
                         LINE.Xe = dblBushingBore
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthVertical
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthVertical
                         LINE.DimensionName(0) = "Chamfer1X"
-                        LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                        LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                         LINE.DimensionName(1) = "Chamfer1Y"
                         LINE.DimX(0) = LINE.Ye * 1
                         LINE.DimY(0) = LINE.Xe * 2
@@ -1870,9 +1870,9 @@
                         LINE.Xs = dblConicalX
                         LINE.Ye = nTempValue3
                         LINE.Xe = dblConicalX + Math.Abs(dblOffFaceValue)
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Perpendicular
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Perpendicular
                         LINE.DimensionPartner(0) = 2
-                        LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Equal
+                        LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Equal
                         LINE.DimensionPartner(1) = 2
                     End If
 
@@ -1884,13 +1884,13 @@
                     LINE.Ye = nTempValue3
                     LINE.Xe = 0 'X4 & Center Line.
                     LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
-                    LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Vertical
+                    LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Vertical
                     LINE.DimensionPartner(0) = 0
                     LINE.DimensionName(0) = "BoreSide2"
                     LINE.DimX(0) = LINE.Xs * 0.5
                     LINE.DimY(0) = LINE.Ys * 0.5
 
-                    LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                    LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                     LINE.DimensionName(1) = "TaperSide2"
                     LINE.DimX(1) = LINE.Xe * 2
                     LINE.DimY(1) = LINE.Ye * 0.5
@@ -1916,7 +1916,7 @@
                     LINE.Xe = dblBushingBore + Math.Abs(dblOffFaceValue) 'X1
                     LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
                     LINE.Restraint(1) = EntitiesCI.Restraints.Fixed
-                    LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                    LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                     LINE.DimensionName(1) = "TaperSide1"
                     LINE.DimX(1) = LINE.Xe * 2
                     LINE.DimY(1) = LINE.Ye * 0.5
@@ -1928,9 +1928,9 @@
                         LINE.Xs = dblBushingBore + Math.Abs(dblOffFaceValue)
                         LINE.Ye = -(nTempValue2 + dblOffFaceValue) 'Use BoreChamfer For this Direction 
                         LINE.Xe = dblBushingBore
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthVertical
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthVertical
                         LINE.DimensionName(0) = "Chamfer1X"
-                        LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                        LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                         LINE.DimensionName(1) = "Chamfer1Y"
                         LINE.DimX(0) = LINE.Ye * 1
                         LINE.DimY(0) = LINE.Xe * 2
@@ -1954,9 +1954,9 @@
                         LINE.Xs = dblConicalX
                         LINE.Ye = -nTempValue3
                         LINE.Xe = dblConicalX + Math.Abs(dblOffFaceValue)
-                        LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Perpendicular
+                        LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Perpendicular
                         LINE.DimensionPartner(0) = 2
-                        LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Equal
+                        LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Equal
                         LINE.DimensionPartner(1) = 2
                     End If
 
@@ -1968,13 +1968,13 @@
                     LINE.Ye = -nTempValue3
                     LINE.Xe = 0 'X4 & Center Line.
                     LINE.Restraint(0) = EntitiesCI.Restraints.Horizontal
-                    LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Vertical
+                    LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Vertical
                     LINE.DimensionPartner(0) = 0
                     LINE.DimensionName(0) = "BoreSide2"
                     LINE.DimX(0) = LINE.Xs * 0.5
                     LINE.DimY(0) = LINE.Ys * 0.5
 
-                    LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
+                    LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthHorizontal
                     LINE.DimensionName(1) = "TaperSide2"
                     LINE.DimX(1) = LINE.Xe * 2
                     LINE.DimY(1) = LINE.Ye * 0.5
@@ -2042,7 +2042,7 @@
                 LINE.Xe = (-dblBaseOffset - dblUnderCutWidth - dblFlangeThickness) * nTempValue1
                 LINE.Ye = dblOutsideDiameter / 2 - dblFilletRadius
                 LINE.Restraint(0) = EntitiesCI.Restraints.Vertical
-                LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+                LINE.DimensionType(0) = EntitiesCI.DimensionOrient.Horizontal
                 LINE.DimensionPartner(0) = 0
 
 
@@ -2333,13 +2333,13 @@
                 LINE.Ys = dblY1
                 LINE.Xe = dblX1
                 LINE.Ye = dblY2
-                LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthAngle
+                LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthAngle
                 LINE.DimensionPartner(0) = 0
                 LINE.DimensionName(0) = "KeyWidth1"
                 LINE.DimX(0) = LINE.Xe * 2
                 LINE.DimY(0) = LINE.Ye * 2
 
-                LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.FreeLengthAngle
+                LINE.DimensionType(1) = EntitiesCI.DimensionOrient.FreeLengthAngle
                 LINE.DimensionPartner(1) = 1
                 LINE.DimensionName(1) = "KeyAngle"
                 LINE.DimX(1) = LINE.Xe * 2
@@ -2351,13 +2351,13 @@
                 LINE.Ys = dblY2
                 LINE.Xe = dblX2
                 LINE.Ye = dblY3
-                LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthAngle
+                LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthAngle
                 LINE.DimensionPartner(0) = 0
                 LINE.DimensionName(0) = "KeyInside"
                 LINE.DimX(0) = LINE.Xe * 2
                 LINE.DimY(0) = LINE.Ye * 2
 
-                LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Perpendicular
+                LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Perpendicular
                 LINE.DimensionPartner(1) = 1
 
                 colReturn.Add(New LineCI)
@@ -2366,13 +2366,13 @@
                 LINE.Ys = dblY3
                 LINE.Xe = dblX3
                 LINE.Ye = dblY4
-                LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthAngle
+                LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthAngle
                 LINE.DimensionPartner(0) = 0
                 LINE.DimensionName(0) = "KeyWidth2"
                 LINE.DimX(0) = LINE.Xe * 2
                 LINE.DimY(0) = LINE.Ye * 2
 
-                LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Perpendicular
+                LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Perpendicular
                 LINE.DimensionPartner(1) = 1
 
                 colReturn.Add(New LineCI)
@@ -2381,13 +2381,13 @@
                 LINE.Ys = dblY4
                 LINE.Xe = dblX0
                 LINE.Ye = dblY1
-                LINE.DimensionOrient(0) = EntitiesCI.DimensionOrient.FreeLengthAngle
+                LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthAngle
                 LINE.DimensionPartner(0) = 0
                 LINE.DimensionName(0) = "KeyOutside"
                 LINE.DimX(0) = LINE.Xe * 2
                 LINE.DimY(0) = LINE.Ye * 2
 
-                LINE.DimensionOrient(1) = EntitiesCI.DimensionOrient.Perpendicular
+                LINE.DimensionType(1) = EntitiesCI.DimensionOrient.Perpendicular
                 LINE.DimensionPartner(1) = 3
             End If
 

@@ -63,7 +63,7 @@ Partial Public Class frmBraleNex
             ' The body starts with "&" because the mailto string it is appended to already opens
             ' its query with "?SUBJECT=".
             sbody = "&BODY="
-            sbody = sbody + FileVersionInfo.GetVersionInfo(Assembly.GetExecutingAssembly().Location).ProductName + sCRLF + " v" + FileVersionInfo.GetVersionInfo(Assembly.GetExecutingAssembly().Location).ProductVersion + sCRLF
+            sbody = sbody + FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).ProductName + sCRLF + " v" + FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).ProductVersion + sCRLF
             sbody = sbody + "I would like " + .I_would_like.ToString + sCRLF
             ' An I_would_like value of 0 sends a plain registration; any other value adds the
             ' purchase and cost fields.

@@ -56,7 +56,7 @@ Partial Public Class frmBraleNex
             Else
                 ' The file name is appended directly to the startup folder, so it must begin with
                 ' a path separator.
-                ExcelApp.Workbooks.Open(Application.StartupPath & path.strExcelFileName)
+                ExcelApp.Workbooks.Open(System.Windows.Forms.Application.StartupPath & path.strExcelFileName)
                 ExcelApp.Visible = True
                 For Each segment In path.colSegments
 

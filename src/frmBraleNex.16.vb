@@ -20,7 +20,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsSingleDwellCylindrical_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsSingleDwellCylindrical.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleCylindricalSingleDwell01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleCylindricalSingleDwell01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -29,7 +29,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsSingleDwellLinear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsSingleDwellLinear.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleLinearSingleDwell01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleLinearSingleDwell01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -39,7 +39,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsDRDRDisk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsDRDRDisk.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleDiskDRDR01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleDiskDRDR01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -48,7 +48,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsDRDRCylindrical_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsDRDRCylindrical.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleCylindricalDRDR01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleCylindricalDRDR01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -57,7 +57,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsDRDRLinear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsDRDRLinear.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleLinearDRDR01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleLinearDRDR01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -67,7 +67,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsOscillatingArmDisk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsOscillatingArmDisk.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleDiskOscillatingArm01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleDiskOscillatingArm01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -76,7 +76,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsOscillatingArmCylindrical_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsOscillatingArmCylindrical.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleCylindricalOscillatingArm01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleCylindricalOscillatingArm01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -85,7 +85,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsOscillatingArmLinear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsOscillatingArmLinear.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleLinearOscillatingArm01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleLinearOscillatingArm01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -95,7 +95,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsConstantVelocityTranslating_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsConstantVelocityTranslating.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleDiskConstantVelocity01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleDiskConstantVelocity01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -103,7 +103,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsConstantVelocityOccilating_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsConstantVelocityOccilating.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleDiskOscillating01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleDiskOscillating01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -112,7 +112,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSamplesTerminalDisk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSamplesTerminalDisk.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleDiskTerminalVelocity01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleDiskTerminalVelocity01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -120,7 +120,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSamplesTerminalCylinder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSamplesTerminalCylinder.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleCylinderTerminalVelocity01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleCylinderTerminalVelocity01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -128,7 +128,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSamplesTerminalLinear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSamplesTerminalLinear.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleLinearTerminalVelocity01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleLinearTerminalVelocity01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -137,7 +137,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsDoubleFollowerDiskTranslating_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsDoubleFollowerDiskTranslating.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleDiskDoubleFollowerTranslating01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleDiskDoubleFollowerTranslating01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -145,7 +145,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsDoubleFollowerCylindricalTranslating_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsDoubleFollowerCylindricalTranslating.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleCylindricalDoubleFollower01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleCylindricalDoubleFollower01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()
@@ -153,7 +153,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuSampleCamsDoubleFollowerCylindricalOscillating_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSampleCamsDoubleFollowerCylindricalOscillating.Click
         Dim myFileName As String
 
-        myFileName = Application.StartupPath & "\Documents\SampleCams\SampleCylindricalDoubleFollowerOscillating01.ctxcom"
+        myFileName = System.Windows.Forms.Application.StartupPath & "\Documents\SampleCams\SampleCylindricalDoubleFollowerOscillating01.ctxcom"
         OpenComponent(myFileName, False)
         subIsometric()
         subZoomToFit()

@@ -216,7 +216,7 @@ Partial Public Class frmBraleNex
         CaptureForm1()
         System.Windows.Forms.Clipboard.SetDataObject(m_Image)
         ' Save the image to the user's application data folder under the name Save1.bmp
-        strFile2Save = Application.UserAppDataPath & "\" & "Save1.bmp"
+        strFile2Save = System.Windows.Forms.Application.UserAppDataPath & "\" & "Save1.bmp"
         m_Image.Save(strFile2Save, System.Drawing.Imaging.ImageFormat.Bmp)
 
         ' Open the image in its default program
@@ -245,7 +245,7 @@ Partial Public Class frmBraleNex
             CapturePicScreen()
 
             System.Windows.Forms.Clipboard.SetDataObject(m_Image)
-            strFile2Save = Application.UserAppDataPath & "\" & "Save" & Format(dblPosition, "000") & ".bmp"
+            strFile2Save = System.Windows.Forms.Application.UserAppDataPath & "\" & "Save" & Format(dblPosition, "000") & ".bmp"
             m_Image.Save(strFile2Save, System.Drawing.Imaging.ImageFormat.Bmp)
 
         Next dblPosition
