@@ -5,3 +5,4 @@
 <Assembly: Global.System.Reflection.AssemblyCopyright("Copyright © Oblavio, Inc 2021")>
 <Assembly: Global.System.Reflection.AssemblyVersion("2021.221.0.0")>
 <Assembly: Global.System.Reflection.AssemblyFileVersion("2021.221.0.0")>
+<Assembly: Global.System.Runtime.CompilerServices.InternalsVisibleTo("BraleNex.Tests")>

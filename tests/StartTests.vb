@@ -1,0 +1,7 @@
+Public Class StartTests
+    <Fact>
+    Public Sub MainWindowOpensLockedBehindRegistration()
+        TestStart.MainWindow()
+        Assert.True(TestStart.LockedAtStart)
+    End Sub
+End Class
