@@ -7,8 +7,8 @@ Namespace SolidEdgeAssembly
 
     Public Class AssemblyDocument
         Inherits SolidEdgeDocument
-        Public ReadOnly Property Relations3d As New Relations3d
-        Public ReadOnly Property Occurrences As New Occurrences(Relations3d)
+        Public ReadOnly Property Relations3d As New Relations3d With {.Owner = Me}
+        Public ReadOnly Property Occurrences As New Occurrences(Relations3d) With {.Owner = Me}
     End Class
 
     Public Class Occurrences

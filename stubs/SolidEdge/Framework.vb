@@ -15,8 +15,8 @@ Namespace SolidEdgeFramework
             Write(ToString() & " started")
         End Sub
 
-        Public ReadOnly Property Documents As New Documents
-        Public ReadOnly Property TransientGeometry As New TransientGeometry
+        Public ReadOnly Property Documents As New Documents With {.Owner = Me}
+        Public ReadOnly Property TransientGeometry As New TransientGeometry With {.Owner = Me}
 
         ''' <summary>Solid Edge 2021 is major version 221, the release this program's build 2021.221 is made for.</summary>
         Public ReadOnly Property Version As String
@@ -71,8 +71,8 @@ Namespace SolidEdgeFramework
         Inherits StandInObject
         Private m_strFullName As String = ""
 
-        Public ReadOnly Property Properties As New PropertySets
-        Public ReadOnly Property UnitsOfMeasure As New UnitsOfMeasure
+        Public ReadOnly Property Properties As New PropertySets With {.Owner = Me}
+        Public ReadOnly Property UnitsOfMeasure As New UnitsOfMeasure With {.Owner = Me}
 
         Public ReadOnly Property FullName As String
             Get

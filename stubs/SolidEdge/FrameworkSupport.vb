@@ -8,7 +8,7 @@ Namespace SolidEdgeFrameworkSupport
     ''' <summary>Base of the 2-D elements: their Style.</summary>
     Public MustInherit Class Geometry2d
         Inherits StandInObject
-        Public ReadOnly Property Style As New GeometryStyle2d
+        Public ReadOnly Property Style As New GeometryStyle2d With {.Owner = Me}
     End Class
 
     Public Class Line2d

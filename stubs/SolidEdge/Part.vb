@@ -40,12 +40,12 @@ Namespace SolidEdgePart
         Private m_ModelingMode As ModelingModeConstants
         Private m_strComponentName As String = ""
 
-        Public ReadOnly Property Models As New Models
-        Public ReadOnly Property RefPlanes As New RefPlanes
-        Public ReadOnly Property CoordinateSystems As New CoordinateSystems
-        Public ReadOnly Property Constructions As New Constructions
-        Public ReadOnly Property ProfileSets As New ProfileSets
-        Public ReadOnly Property Sketches As New Sketches
+        Public ReadOnly Property Models As New Models With {.Owner = Me}
+        Public ReadOnly Property RefPlanes As New RefPlanes With {.Owner = Me}
+        Public ReadOnly Property CoordinateSystems As New CoordinateSystems With {.Owner = Me}
+        Public ReadOnly Property Constructions As New Constructions With {.Owner = Me}
+        Public ReadOnly Property ProfileSets As New ProfileSets With {.Owner = Me}
+        Public ReadOnly Property Sketches As New Sketches With {.Owner = Me}
 
         Public Property ModelingMode As ModelingModeConstants
             Get
@@ -146,7 +146,7 @@ Namespace SolidEdgePart
 
     Public Class ProfileSet
         Inherits StandInObject
-        Public ReadOnly Property Profiles As New Profiles
+        Public ReadOnly Property Profiles As New Profiles With {.Owner = Me}
     End Class
 
     Public Class Sketches
@@ -159,7 +159,7 @@ Namespace SolidEdgePart
 
     Public Class Sketch
         Inherits StandInObject
-        Public ReadOnly Property Profiles As New Profiles
+        Public ReadOnly Property Profiles As New Profiles With {.Owner = Me}
     End Class
 
     Public Class Profiles
@@ -176,15 +176,15 @@ Namespace SolidEdgePart
         Friend Plane As Object
         Private m_blnVisible As Boolean = True
 
-        Public ReadOnly Property Lines2d As New Lines2d
-        Public ReadOnly Property SketchLines As New SketchLines(Lines2d)
-        Public ReadOnly Property Circles2d As New Circles2d
-        Public ReadOnly Property Arcs2d As New Arcs2d
-        Public ReadOnly Property BSplineCurves2d As New BSplineCurves2d
-        Public ReadOnly Property Relations2d As New Relations2d
-        Public ReadOnly Property Dimensions As New Dimensions
-        Public ReadOnly Property CircularPatterns2d As New CircularPatterns2d
-        Public ReadOnly Property RectangularPatterns2d As New RectangularPatterns2d
+        Public ReadOnly Property Lines2d As New Lines2d With {.Owner = Me}
+        Public ReadOnly Property SketchLines As New SketchLines(Lines2d) With {.Owner = Me}
+        Public ReadOnly Property Circles2d As New Circles2d With {.Owner = Me}
+        Public ReadOnly Property Arcs2d As New Arcs2d With {.Owner = Me}
+        Public ReadOnly Property BSplineCurves2d As New BSplineCurves2d With {.Owner = Me}
+        Public ReadOnly Property Relations2d As New Relations2d With {.Owner = Me}
+        Public ReadOnly Property Dimensions As New Dimensions With {.Owner = Me}
+        Public ReadOnly Property CircularPatterns2d As New CircularPatterns2d With {.Owner = Me}
+        Public ReadOnly Property RectangularPatterns2d As New RectangularPatterns2d With {.Owner = Me}
 
         Public Property Visible As Boolean
             Get
@@ -218,7 +218,7 @@ Namespace SolidEdgePart
 
     Public Class Constructions
         Inherits StandInObject
-        Public ReadOnly Property KeyPointCurves As New KeyPointCurves
+        Public ReadOnly Property KeyPointCurves As New KeyPointCurves With {.Owner = Me}
     End Class
 
     Public Class KeyPointCurves
@@ -264,12 +264,12 @@ Namespace SolidEdgePart
     ''' <summary>A body: the feature that started it and the features added to it.</summary>
     Public Class Model
         Inherits Feature
-        Public ReadOnly Property ExtrudedProtrusions As New ExtrudedProtrusions
-        Public ReadOnly Property RevolvedProtrusions As New RevolvedProtrusions
-        Public ReadOnly Property SweptProtrusions As New SweptProtrusions
-        Public ReadOnly Property ExtrudedCutouts As New ExtrudedCutouts
-        Public ReadOnly Property RevolvedCutouts As New RevolvedCutouts
-        Public ReadOnly Property Patterns As New Patterns
+        Public ReadOnly Property ExtrudedProtrusions As New ExtrudedProtrusions With {.Owner = Me}
+        Public ReadOnly Property RevolvedProtrusions As New RevolvedProtrusions With {.Owner = Me}
+        Public ReadOnly Property SweptProtrusions As New SweptProtrusions With {.Owner = Me}
+        Public ReadOnly Property ExtrudedCutouts As New ExtrudedCutouts With {.Owner = Me}
+        Public ReadOnly Property RevolvedCutouts As New RevolvedCutouts With {.Owner = Me}
+        Public ReadOnly Property Patterns As New Patterns With {.Owner = Me}
     End Class
 
     ''' <summary>Base of the features: the profiles they were made from and Suppress.</summary>

@@ -53,11 +53,13 @@ End Module
 
 Namespace SolidEdgeFramework
 
-    ''' <summary>Base of every stand-in object: a number for the log and a settable Name.</summary>
+    ''' <summary>Base of every stand-in object: how the log names it, and a settable Name.</summary>
     Public MustInherit Class StandInObject
-        Private Shared s_intCount As Integer
-        Private ReadOnly m_intId As Integer = Threading.Interlocked.Increment(s_intCount)
+        Private Shared ReadOnly s_Counts As New Dictionary(Of Type, Integer)
+        Private m_intId As Integer
         Friend m_strName As String = ""
+        ''' <summary>The object this one is a part of, such as the profile of a Lines2d.</summary>
+        Friend Owner As StandInObject
 
         Public Property Name As String
             Get
@@ -69,7 +71,17 @@ Namespace SolidEdgeFramework
             End Set
         End Property
 
+        ''' <summary>A part by its owner ("Profile#2.Lines2d"); anything else by its type, a number counted per type
+        ''' in the order the log first names them, and its name: Line2d#7, RefPlane#1 "Top (XY)".</summary>
         Public Overrides Function ToString() As String
+            If Owner IsNot Nothing Then Return Owner.ToString & "." & Me.GetType.Name
+            SyncLock s_Counts
+                If m_intId = 0 Then
+                    s_Counts.TryGetValue(Me.GetType, m_intId)
+                    m_intId += 1
+                    s_Counts(Me.GetType) = m_intId
+                End If
+            End SyncLock
             Return Me.GetType.Name & "#" & m_intId & If(m_strName = "", "", " """ & m_strName & """")
         End Function
     End Class
