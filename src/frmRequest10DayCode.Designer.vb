@@ -44,6 +44,7 @@ Partial Class frmRequest10DayCode
         Me.txtSerialNumber.Location = New System.Drawing.Point(118, 12)
         Me.txtSerialNumber.Name = "txtSerialNumber"
         Me.txtSerialNumber.ReadOnly = True
+        Me.txtSerialNumber.TabStop = False
         Me.txtSerialNumber.Size = New System.Drawing.Size(254, 20)
         Me.txtSerialNumber.TabIndex = 1
         '
