@@ -703,7 +703,27 @@ Public Class clsTV
     Private m_dblTVStartOffset As Double
     Private m_dblTVEndOffset As Double
     Private m_dblTVEndAngle As Double
+    ' Arm angles of the terminal-velocity stretch, set by frmTerminalVelocity.Apply and when a cam
+    ' is opened. Not saved, so the saved shape of the segment stays as it was.
+    <NonSerialized()> Private m_dblTVStartArmAngle As Double
+    <NonSerialized()> Private m_dblTVEndArmAngle As Double
 
+    <Browsable(False)> Public Property dblTVStartArmAngle() As Double
+        Get
+            Return Me.m_dblTVStartArmAngle
+        End Get
+        Set(ByVal Value As Double)
+            Me.m_dblTVStartArmAngle = Value
+        End Set
+    End Property
+    <Browsable(False)> Public Property dblTVEndArmAngle() As Double
+        Get
+            Return Me.m_dblTVEndArmAngle
+        End Get
+        Set(ByVal Value As Double)
+            Me.m_dblTVEndArmAngle = Value
+        End Set
+    End Property
     <Browsable(False)> Public Property dblTVStartAngle() As Double
         Get
             Return Me.m_dblTVStartAngle

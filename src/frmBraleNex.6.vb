@@ -108,6 +108,11 @@ Partial Public Class frmBraleNex
                             objActiveSegment.TV.dblTVStartAngle = tv.dblTVStartAngle 'this is not set up on module level array
                             objActiveSegment.TV.dblTVEndAngle = tv.dblTVEndAngle 'this is not set up on module level array
                             objActiveSegment.TV.dblTVEndOffset = tv.dblTVEndOffset
+                            ' The arm angles are not saved; a swinging arm gets them from the offsets.
+                            If pth.Follower_Type <> FollowerType.Translating Then
+                                objActiveSegment.TV.dblTVStartArmAngle = seg.dblArmAngleByOffset(pth, seg.dblStartOffset + tv.dblTVStartOffset)
+                                objActiveSegment.TV.dblTVEndArmAngle = seg.dblArmAngleByOffset(pth, seg.dblStartOffset + tv.dblTVEndOffset)
+                            End If
                         Else
 
                         End If

@@ -168,10 +168,10 @@ Public Class frmCadEditModels
                 ' Each value is the bore radius at the face plus the bore chamfer: for example,
                 ' 0.5 + 0.03 = 0.53.
                 Dim dblNewTopBoreDiameter As Double
-                dblNewTopBoreDiameter = .dblBoreRadiusAtFace(True)
+                dblNewTopBoreDiameter = .dblBoreRadiusAtFace(CType(objPartCI, CamBlankCylinder), True)
                 dblNewTopBoreDiameter += .dblBoreChamfer
                 Dim dblNewBottomBoreDiameter As Double
-                dblNewBottomBoreDiameter = .dblBoreRadiusAtFace(True)
+                dblNewBottomBoreDiameter = .dblBoreRadiusAtFace(CType(objPartCI, CamBlankCylinder), False)
                 dblNewBottomBoreDiameter += .dblBoreChamfer
             End With
         End If
@@ -370,7 +370,7 @@ Public Class frmCadEditModels
                                                            objCyl.LengthUnits, objCyl.dblHubDiameterSide(1), objCyl.Inch * 2, _
                                                            objCyl, "HubSketchSide1")
                         strInfo &= Get_N_Check(CADDoc, strConfig, "Hub Bottom Side Projection", "HubFace1", _
-                                                           objCyl.LengthUnits, objCyl.dblHubFace(1), objCyl.Inch, _
+                                                           objCyl.LengthUnits, objCyl.dblHubProjectionSide(1), objCyl.Inch, _
                                                            objCyl, "HubSketchSide1")
                         ' The top-side calls reuse the bottom-side dimension names. Only the
                         ' sketch name HubSketchSide2 and the target index 2 differ.
@@ -381,7 +381,7 @@ Public Class frmCadEditModels
                                                            objCyl.LengthUnits, objCyl.dblHubDiameterSide(2), objCyl.Inch * 2, _
                                                            objCyl, "HubSketchSide2")
                         strInfo &= Get_N_Check(CADDoc, strConfig, "Hub Top Side Projection", "HubFace1", _
-                                                           objCyl.LengthUnits, objCyl.dblHubFace(2), objCyl.Inch, _
+                                                           objCyl.LengthUnits, objCyl.dblHubProjectionSide(2), objCyl.Inch, _
                                                            objCyl, "HubSketchSide2")
 
                         strInfo = strCustomInfo(CADDoc, strConfig, False, "Mounting Bushing Side")
@@ -698,22 +698,20 @@ Public Class frmCadEditModels
                                 strInfo = strCustomInfo(CADDoc, strConfig, False, strHeader & ".Velocity CV")
                                 ExtractVelocityValue(strInfo, objCS.CV.dblVelocityCV, 5, objCyl.Units, blnValueOK)
                                 strMotionTypeTV = strCustomInfo(CADDoc, strConfig, False, strHeader & ".Motion Type CV")
-                                ' These cases compare the property text with the enum values
-                                ' themselves, not with their ToString() names, so the text is
-                                ' converted and matched as a number. If nothing matches,
-                                ' Motion_Type is left unchanged.
+                                ' The property text holds the motion type's name. If nothing
+                                ' matches, Motion_Type is left unchanged.
                                 Select Case strMotionTypeTV
-                                    Case ConfigureCV.MotionType.Constant_Acceleration
+                                    Case ConfigureCV.MotionType.Constant_Acceleration.ToString()
                                         objCS.CV.Motion_Type = ConfigureCV.MotionType.Constant_Acceleration
-                                    Case ConfigureCV.MotionType.Cycloidal
+                                    Case ConfigureCV.MotionType.Cycloidal.ToString()
                                         objCS.CV.Motion_Type = ConfigureCV.MotionType.Cycloidal
-                                    Case ConfigureCV.MotionType.Cycloidal_Harmonic
+                                    Case ConfigureCV.MotionType.Cycloidal_Harmonic.ToString()
                                         objCS.CV.Motion_Type = ConfigureCV.MotionType.Cycloidal_Harmonic
-                                    Case ConfigureCV.MotionType.Harmonic
+                                    Case ConfigureCV.MotionType.Harmonic.ToString()
                                         objCS.CV.Motion_Type = ConfigureCV.MotionType.Harmonic
-                                    Case ConfigureCV.MotionType.Harmonic_Cycloidal
+                                    Case ConfigureCV.MotionType.Harmonic_Cycloidal.ToString()
                                         objCS.CV.Motion_Type = ConfigureCV.MotionType.Harmonic_Cycloidal
-                                    Case ConfigureCV.MotionType.Modified_Sine
+                                    Case ConfigureCV.MotionType.Modified_Sine.ToString()
                                         objCS.CV.Motion_Type = ConfigureCV.MotionType.Modified_Sine
                                 End Select
                                 strInfo = strCustomInfo(CADDoc, strConfig, False, strHeader & ".Acceleration Angle CV")

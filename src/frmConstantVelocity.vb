@@ -487,7 +487,7 @@ Public Class frmConstantVelocity
         m_objConfigureCV.dblAccelerationDisplacement = m_CVhold.dblAccelerationDisplacement
         m_objConfigureCV.dblDecelerationAngle = m_CVhold.dblDecelerationAngle
         m_objConfigureCV.dblDecelerationDisplacement = m_CVhold.dblDecelerationDisplacement
-        m_objConfigureCV.a_Accel_Decel_Type = m_CVhold.Motion_Type
+        m_objConfigureCV.myMotionType = m_CVhold.Motion_Type
         m_objConfigureCV.dblVelocityCV = m_CVhold.dblVelocityCV
         m_objConfigureCV.dblTimeatConstantVelocity = m_CVhold.dblTimeAtCV
         Call Apply()
