@@ -132,8 +132,8 @@ Partial Module CamFormulas
         ' arm angles as they are.
         If myPath.Path_Surface = PathSurface.Cylinder.ToString Then
 
-            dblStartArmAngle = mySegment.dblStartArmAngle(myPath:=myPath)
-            dblEndArmAngle = mySegment.dblEndArmAngle(myPath:=myPath)
+            dblStartArmAngle = mySegment.dblStartArmAngle(myCamPath:=myPath)
+            dblEndArmAngle = mySegment.dblEndArmAngle(myCamPath:=myPath)
             If intDualPos = Assembly_Positions.imgDualTop Then
                 dblStartArmAngle += dblInterferenceangle
                 dblEndArmAngle += dblInterferenceangle
@@ -142,8 +142,8 @@ Partial Module CamFormulas
                 dblEndArmAngle -= dblInterferenceangle
             End If
         Else
-            dblStartArmAngle = mySegment.dblStartArmAngle(myPath:=myPath)
-            dblEndArmAngle = mySegment.dblEndArmAngle(myPath:=myPath)
+            dblStartArmAngle = mySegment.dblStartArmAngle(myCamPath:=myPath)
+            dblEndArmAngle = mySegment.dblEndArmAngle(myCamPath:=myPath)
         End If
 
 
@@ -210,8 +210,6 @@ Partial Module CamFormulas
         dblSASegmentEndAngle = mySegment.dblEndAngle
         dblSASegmentStartOffset = mySegment.dblStartOffset
         dblSASegmentEndOffset = mySegment.dblEndOffset
-        dblDwellTotalRise = myPath.dblDwellMaxRise
-        dblDwellArmAngleInc = myPath.dblDwellArmAngle
         dblStartArmAngleInc = mySegment.dblStartArmAngle(myPath)
         If dblTotalArmAngleInc = 0 Then dblTotalArmAngleInc = 0.1
 
@@ -420,11 +418,11 @@ Partial Module CamFormulas
 
             ' Each pass hands one point to LoadSASegmentArray. This loop never advances intRow
             ' itself.
-            CamFormulas.LoadSASegmentArray(objBlank:=objBlank, myPath:=myPath, mySegment:=mySegment, SA:=s, dblFollowerAngle:=dblStartArmAngle, dblOffset:=dblOffset, dblArmLength:=dblArmTime, dblReactionArm:=dblfv, dblBlankDiameter:=dblCircumference, dblPivotX:=dblTaperAngle, dblPivotY:=dblTotalOffset, dblCurrentAngle:=dblDeltaAngle, dblSegmentStartAngle:=dblStartAngle, dblSegmentStartArmAngle:=dblStartArmAngle, dblAngleVelocity:=dblAngleVelocity, sngTV:=sngTV, dblOVelocity:=dblOVelocity, dblOAccelertion:=dblOAccelertion, intRow:=intRow, dblSegArray:=SegmentArray)
+            CamFormulas.LoadSASegmentArray(objBlank, myPath, mySegment, s, dblStartArmAngle, dblOffset, dblArmTime, dblfv, dblCircumference, dblTaperAngle, dblTotalOffset, dblDeltaAngle, dblStartAngle, dblStartArmAngle, dblAngleVelocity, sngTV, dblOVelocity, dblOAccelertion, intRow, SegmentArray)
 
         Next
-        CamFormulas.GetRadiusofCurvature(objBlank:=objBlank, myPath:=myPath, mySegment:=mySegment, dblSegArray:=SegmentArray)
-        CamFormulas.GetContactStress(objBlank:=objBlank, myPath:=myPath, mySegment:=mySegment, dblSegArray:=SegmentArray)
+        CamFormulas.GetRadiusofCurvature(myBlank:=objBlank, myPath:=myPath, mySeg:=mySegment, SegmentArray:=SegmentArray)
+        CamFormulas.GetContactStress(myBlank:=objBlank, myPath:=myPath, mySeg:=mySegment, SegmentArray:=SegmentArray)
         ' The segment keeps this same array after both passes have run over it. The next call
         ' without forced recalculation hands it back as is.
         mySegment.dblSegArray = SegmentArray

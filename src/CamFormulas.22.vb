@@ -655,8 +655,8 @@ SkipSetFollowerRPM:
         End If
 
         If myPath.Follower_Type = FollowerType.Oscillating Then
-            sngX2 = ((Math.Cos(mySegment.Item(myPath) * (0.0174532925199433)) * myPath.dblArmLength) - myPath.dblPivotX) ^ 2
-            sngY2 = ((Math.Sin(mySegment.Item(myPath) * (0.0174532925199433)) * myPath.dblArmLength) + myPath.dblPivotY) ^ 2
+            sngX2 = ((Math.Cos(mySegment(myPath) * (0.0174532925199433)) * myPath.dblArmLength) - myPath.dblPivotX) ^ 2
+            sngY2 = ((Math.Sin(mySegment(myPath) * (0.0174532925199433)) * myPath.dblArmLength) + myPath.dblPivotY) ^ 2
             radius = Math.Sqrt(sngX2 + sngY2)
 
         Else

@@ -26,7 +26,7 @@ Partial Module CamFormulas
 
         ' blnCreatingModel is module-level state, not a parameter. Besides setting blnRecalculate,
         ' it widens the cylinder radii, switches how the chamfer is applied, and is passed to
-        ' dblUpperPerimeterDiameter and dblBlankDiameterLower below.
+        ' dblBlankDiameterUpper and dblBlankDiameterLower below.
         If blnCreatingModel = True Then
             blnRecalculate = True
         End If
@@ -121,7 +121,7 @@ Partial Module CamFormulas
                         If myMasterPath IsNot Nothing Then
                             Dim myMasterSegment As CamPathSegment
                             myMasterSegment = myMasterPath.colSegments(1)
-                            If myMasterSegment.dblConjugateFollowerAngle > myPath.dblConjugateFollowerAngle Then
+                            If myMasterPath.dblConjugateFollowerAngle > myPath.dblConjugateFollowerAngle Then
                                 If myPath.Flip_Quadrant = False Then
                                     intSurfaceInOrOutPerimeter = 1
                                 Else
@@ -193,7 +193,7 @@ Partial Module CamFormulas
                 Dim myUpperPathRadius As Double
                 Dim myLowerPathRadius As Double
                 Dim myX As Double
-                myUpperPathRadius = (myPath.dblUpperPerimeterDiameter(blnCreatingModel) / 2)
+                myUpperPathRadius = (myPath.dblBlankDiameterUpper(blnCreatingModel) / 2)
                 myLowerPathRadius = (myPath.dblBlankDiameterLower(blnCreatingModel) / 2)
 
                 If blnCreatingModel = True Then

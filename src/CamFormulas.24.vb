@@ -312,16 +312,14 @@ Partial Module CamFormulas
 
 
         If blnCreatingModel = True Then
-            myPath.dblOffset = myPath.dblOffset
         Else
-            myPath.dblOffset = myPath.dblOffset
         End If
 
         '   <- According to my calculations, this will add or substract a certain value from the width of the pathtrax.
         '   <- Use the .dblOffset variable because it's not used anymore during rotational forms; only in linear forms.
         blankD = CylBlank.dblBlankDiameter / 2 - myPath.dblPathDepth
         xxx2 = CylBlank.dblBlankDiameter / 2
-        Dim dblThirdAxis As Double = myPath(blnCreatingModel) / 2
+        Dim dblThirdAxis As Double = myPath.dblBlankDiameterUpper(blnCreatingModel) / 2
         Dim xBt As Double = myPath.dblBlankDiameterLower(blnCreatingModel) / 2
         ' Unrolled circumference at the track bottom, widened by half the track width. Example:
         ' diameter 100, depth 10 and follower plus clearance 20 give Pi * Sqrt(80^2 + 10^2) =

@@ -161,7 +161,7 @@ Partial Module CamFormulas
         Dim dblPathMidWidth As Double = (myPath.dblFollowerDiameter + myPath.dblPathClearance) / 2
         Dim dblLowerR = myCylinderBlank.dblBlankDiameter / 2 - myPath.dblPathDepth
         Dim dblUpperR As Double = myCylinderBlank.dblBlankDiameter / 2
-        Dim dblUpperMidR As Double = myPath.Path_Upper(blnCreatingModel) / 2
+        Dim dblUpperMidR As Double = myPath.dblBlankDiameterUpper(blnCreatingModel) / 2
         Dim dblLowerMidR As Double = myPath.dblBlankDiameterLower(blnCreatingModel) / 2
         ' 上槽长度 is pi times the diagonal of the bottom diameter and the half width. For diameter
         ' 100, depth 10 and half width 5.25 that is pi * Sqrt(80^2 + 5.25^2), about 251.87.
@@ -376,14 +376,17 @@ Partial Module CamFormulas
 
 
     Function getMaxNegativeAccel(ByVal mySeg As CamPathSegment) As Double
-
+        If mySeg.dblSegArray Is Nothing Then Return 0
+        Return Enumerable.Range(0, mySeg.dblSegArray.GetLength(1)).Min(Function(i) Math.Min(mySeg.dblSegArray(CT.Acceleration, i), 0))
     End Function
     Function getMaxPositiveAccel(ByVal mySeg As CamPathSegment) As Double
-
+        If mySeg.dblSegArray Is Nothing Then Return 0
+        Return Enumerable.Range(0, mySeg.dblSegArray.GetLength(1)).Max(Function(i) Math.Max(mySeg.dblSegArray(CT.Acceleration, i), 0))
     End Function
     '''<summary>Gets the peak veloctriy of a SEGMENT.</summary>
     Function getMaxVelocity(ByVal mySeg As CamPathSegment) As Double
-
+        If mySeg.dblSegArray Is Nothing Then Return 0
+        Return Enumerable.Range(0, mySeg.dblSegArray.GetLength(1)).Max(Function(i) Math.Abs(mySeg.dblSegArray(CT.Velocity, i)))
     End Function
 
     ''' <summary>

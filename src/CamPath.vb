@@ -910,7 +910,7 @@ Description("Set to 0.0 to have BraleNex to automatically calculate.")>
                 ' With a tied pivot, the quadrant matches the master while the master arm angle
                 ' exceeds the conjugate angle, and is opposite otherwise. An untied pivot keeps
                 ' its own Flip_Quadrant.
-                If objMasterSegment.dblArmAngle(objMasterPath) > dblConjugateFollowerAngle Then
+                If objMasterSegment.dblStartArmAngle(objMasterPath) > dblConjugateFollowerAngle Then
                   If blnUntieConjugatePivotPoint Then
                   Else
                     Flip_Quadrant = objMasterPath.Flip_Quadrant
@@ -931,9 +931,9 @@ Description("Set to 0.0 to have BraleNex to automatically calculate.")>
                 Dim dblTheta2 = Math.Abs(Math.Atan(dblPivotY / dblPivotX))
                 Dim dblAngle As Double
                 If blnUntieConjugatePivotPoint = False Then
-                  dblAngle = (dblConjugateFollowerAngle - objMasterSegment.dblArmAngle(objMasterPath)) * (Math.PI / 180.0#)
+                  dblAngle = (dblConjugateFollowerAngle - objMasterSegment.dblStartArmAngle(objMasterPath)) * (Math.PI / 180.0#)
                 Else
-                  dblAngle = (-objMasterSegment.dblArmAngle(objMasterPath) + dblConjugateFollowerAngle) * (Math.PI / 180.0#) + dblTheta1 + dblTheta2
+                  dblAngle = (-objMasterSegment.dblStartArmAngle(objMasterPath) + dblConjugateFollowerAngle) * (Math.PI / 180.0#) + dblTheta1 + dblTheta2
                 End If
 
                 Dim dblOffset As Double = ObliqueTriangleSolvecGivenCab(dblAngle, dblLength, dblArmLength)
@@ -961,7 +961,7 @@ Description("Set to 0.0 to have BraleNex to automatically calculate.")>
                 ' The same test as the quadrant choice above. When the master arm angle is not
                 ' above the conjugate angle, the CV displacements are negated to follow the
                 ' opposite quadrant.
-                If objMasterSegment.dblArmAngle(objMasterPath) > dblConjugateFollowerAngle Then
+                If objMasterSegment.dblStartArmAngle(objMasterPath) > dblConjugateFollowerAngle Then
                   objCurrentSegment.CV.dblAccelerationDisplacement = objMasterSegment.CV.dblAccelerationDisplacement
                   objCurrentSegment.CV.dblDecelerationDisplacement = objMasterSegment.CV.dblDecelerationDisplacement
                   objCurrentSegment.CV.dblDisplacementAtCV = objMasterSegment.CV.dblDisplacementAtCV
@@ -982,7 +982,7 @@ Description("Set to 0.0 to have BraleNex to automatically calculate.")>
                 objCurrentSegment.TV.dblSegmentAngle = objMasterSegment.TV.dblSegmentAngle
 
                 ' TV displacements and offsets take the same sign rule as the CV data.
-                If objMasterSegment.dblArmAngle(objMasterPath) > dblConjugateFollowerAngle Then
+                If objMasterSegment.dblStartArmAngle(objMasterPath) > dblConjugateFollowerAngle Then
                   objCurrentSegment.TV.dblSegmentDisplacement = objMasterSegment.TV.dblSegmentDisplacement
                   objCurrentSegment.TV.dblTVStartOffset = objMasterSegment.TV.dblTVStartOffset
                   objCurrentSegment.TV.dblTVEndOffset = objMasterSegment.TV.dblTVEndOffset

@@ -888,6 +888,8 @@ Public Enum enmPrecision
     Degree_OneHalf = 5
     Degree_One = 10
     Degree_Two = 20
+    Degree_Five = 50
+    Degree_Ten = 100
 End Enum
 Public Enum enmCoolant
     None
@@ -941,6 +943,28 @@ Public Enum SegmentType
     Double_Harmonic_Rise
     Double_Harmonic_Fall
     User_Points
+End Enum
+''' <summary>
+''' The dual-follower code the formulas also write as literals: 2 outer/top/upper (+half the separation), 3 inner/bottom/lower (-half).
+''' </summary>
+Public Enum enmDualPosition
+    DualPositionOuter = 2
+    DualPositionInner = 3
+End Enum
+Public Enum Assembly_Positions
+    imgDualTop = 2
+    imgDualBottom = 3
+End Enum
+Public Enum Surface
+    Upper = 2
+    Lower = 3
+End Enum
+''' <summary>
+''' Columns of the CalcOffsets table of a linear path: 0 the position along the blank (from the cam angle), 2 the sideways value.
+''' </summary>
+Public Enum enmPathArray
+    Angle = 0
+    angleY = 2
 End Enum
 Public Enum enmCutSurface
     Center_only

@@ -22,6 +22,7 @@ Module Default1
     ''' Radians per degree (pi / 180), e.g. 90 * Degree = 1.5708.
     ''' </summary>
     Public Const Degree As Double = 0.017453292519943295
+    Public Const DEG_TO_RAD As Double = Degree, DEG2RAD As Double = Degree, dToRadians As Double = Degree
     Public Const intAlpha As Integer = 120
     ''' <summary>
     ''' Factor used between lb and kg by the weight entry and by SwitchPartScale.
@@ -35,6 +36,7 @@ Module Default1
     ''' Two pi, one full turn in radians.
     ''' </summary>
     Public Const PI2 As Double = 6.283185307179586
+    Public Const TWO_PI As Double = PI2
     Public Const SegCnt As Short = 14
 
     Public objOptions As New Options
@@ -793,3 +795,6 @@ L31:
     End Sub
 End Module
 #Enable Warning IDE0059 ' Unnecessary assignment of a value
+Module Physics
+    Public Const dblConvtoRAD As Double = Degree
+End Module

@@ -30,7 +30,6 @@ Partial Module FormulasFabrication
         Dim dblToolOverlap As Single
         Dim dblPassStartAngle, dblPassEndAngle, dblCornerStartAngle, dblCornerEndAngle, dblSweepAngle As Single
         Dim dblComp As Single
-        Dim TVector As CamCoordinate
         Dim boolBiggerRougherBarrel As Boolean
         Dim dblAngleSave As Double
 

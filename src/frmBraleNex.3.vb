@@ -210,7 +210,7 @@ Partial Public Class frmBraleNex
 
                         End If
                         For Each objSegment In objPath.colSegments
-                            If Not objSegment.enmMotionType = enmMotion.None Then
+                            If Not objSegment.enmMotionType = SegmentType.By_Pass Then
                                 For intCalcCounter = intCustomCalcStep To intCalcStart
                                     If objPath.dblDualFollowerSeparation > 0.001 Then
                                         GetSegmentData(objPath, objSegment, dblXYArray, objSegment.enmPrecision, intCalcCounter, True, False)

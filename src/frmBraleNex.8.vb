@@ -147,7 +147,7 @@ Partial Public Class frmBraleNex
         Dim dc1 As IntPtr = picGraphics.GetHdc
         Dim dc2 As IntPtr = g.GetHdc
 
-        BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -2, -2, &HCC0020)
+        GDI32.BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -2, -2, &HCC0020)
 
         picGraphics.ReleaseHdc(dc1)
         g.ReleaseHdc(dc2)
@@ -169,7 +169,7 @@ Partial Public Class frmBraleNex
         Dim dc1 As IntPtr = formGraphics.GetHdc
         Dim dc2 As IntPtr = g.GetHdc
 
-        BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -4, -24, &HCC0020)
+        GDI32.BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -4, -24, &HCC0020)
 
         formGraphics.ReleaseHdc(dc1)
         g.ReleaseHdc(dc2)
@@ -192,7 +192,7 @@ Partial Public Class frmBraleNex
         Dim dc1 As IntPtr = picGraphics.GetHdc
         Dim dc2 As IntPtr = g.GetHdc
 
-        BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -2, -2, &HCC0020)
+        GDI32.BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -2, -2, &HCC0020)
 
         picGraphics.ReleaseHdc(dc1)
         g.ReleaseHdc(dc2)

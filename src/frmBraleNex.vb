@@ -49,6 +49,8 @@ Partial Public Class frmBraleNex
     ''' </summary>
     Private m_pntMouseDown As System.Drawing.Point
     Private blnZoomBox As Boolean
+    Private intFormX, intFormY, intFormW, intFormH As Integer
+    Private dblPreviousX, dblPreviousY, dblPreviousX1, dblPreviousY1 As Double
     Public sngZeroX As Single
     Public sngZeroY As Single
     ''' <summary>
