@@ -1,6 +1,7 @@
 Imports System.Xml.Serialization
 Imports System.IO
 Imports System.Drawing
+Imports System.Text.RegularExpressions
 ''' <summary>
 ''' Holds the lines of one NC program and the simulated tool position, and reads the cutter
 ''' diameters and the controller from marker lines in that program.
@@ -28,6 +29,8 @@ Public Class Simulation
     Private m_dblCurrentToolDiameter As Double
     Private m_strPathSurface As String
     Public m_strFileName As String = ""
+    ' Letters of the X, Y, Z and rotary words, from the "XYZIJK:" and "Rotary Axis:" comments.
+    Private m_strAxes() As String = {"X", "Y", "Z", "A"}
 
     Public Property strPathSurface() As String
         Get
@@ -216,14 +219,92 @@ Public Class Simulation
             m_enmController = value
         End Set
     End Property
-    Public Sub RUN()
+    ''' <summary>
+    ''' Runs the NC line at intNCFilePos and moves on: a jump goes to its subprogram label and a
+    ''' return goes back after the jump; header comments give the axis letters, the path surface
+    ''' and the cutter at each tool change; the axis words of a move set dblX, dblY, dblZ and dblA.
+    ''' The words are those of the controller the file names. While the simulation is active a
+    ''' move redraws the main view with the cutter and the position. False at the end of the
+    ''' program or file.
+    ''' </summary>
+    Public Function RUN() As Boolean
         Dim g As Graphics
-        g = frmBraleNex.picScreen.CreateGraphics
+        If m_intNCFilePos >= m_strNCFile.Length Then Return False
+        myFab.a_Machine_Controller = MachineController
+        Dim strLine As String = m_strNCFile(m_intNCFilePos)
+        Dim strComment As String = ""
+        Dim intAt As Integer = InStr(strLine, myFab.strNCCommentStart)
+        If myFab.strNCCommentStart <> "" And intAt > 0 Then
+            strComment = Mid(strLine, intAt + myFab.strNCCommentStart.Length)
+            If myFab.strNCCommentEnd <> "" Then strComment = Replace(strComment, myFab.strNCCommentEnd, "")
+            strLine = Left(strLine, intAt - 1)
+        End If
+        If myFab.strNCEOB <> "" Then strLine = Replace(strLine, myFab.strNCEOB, "")
+        strLine = Trim(strLine)
+        strComment = Trim(strComment)
 
-    End Sub
+        If strComment.StartsWith("XYZIJK:") Then
+            m_strAxes(0) = Mid(strComment, 8, 1) : m_strAxes(1) = Mid(strComment, 9, 1) : m_strAxes(2) = Mid(strComment, 10, 1)
+        ElseIf strComment.StartsWith("Rotary Axis:") Then
+            m_strAxes(3) = Mid(strComment, 13, 1)
+        ElseIf strComment.StartsWith("Path surface is on ") Then
+            m_strPathSurface = Mid(strComment, 20)
+        ElseIf strComment = "TOOL CHANGE, ROUGH CUTTER" Then
+            m_dblCurrentToolDiameter = dblCutterRoughDiameter
+        ElseIf strComment = "TOOL CHANGE, FINISH CUTTER" Then
+            m_dblCurrentToolDiameter = GetCutterFinishDiameter()
+        End If
+
+        Dim blnMoved As Boolean = False
+        If strLine = "" Then
+        ElseIf myFab.strNCEndOfProg <> "" And InStr(strLine, Trim(myFab.strNCEndOfProg)) <> 0 Then
+            Return False
+        ElseIf myFab.strNCJump <> "" And InStr(strLine, Trim(myFab.strNCJump)) <> 0 Then
+            ' The label follows the jump word; its subprogram starts at SubHead & label & SubTail.
+            ' MAZAK jumps to a block number, the subroutine letter standing for the N.
+            Dim strLabel As String = Trim(Mid(strLine, InStr(strLine, Trim(myFab.strNCJump)) + Trim(myFab.strNCJump).Length))
+            Dim strHead As String = Trim(myFab.strNCSubHead & strLabel & myFab.strNCSubTail)
+            If m_enmController = enmMachineController.MAZAK Then strHead = "N" & Mid(strLabel, myFab.j_Mazak_Subroutine_Letter.ToString.Length + 1) & " "
+            For intLine As Integer = 0 To m_strNCFile.Length - 1
+                If Trim(Replace(m_strNCFile(intLine), myFab.strNCEOB, "")) = strHead Or _
+                    (m_enmController = enmMachineController.MAZAK And m_strNCFile(intLine).StartsWith(strHead)) Then
+                    m_intReturnFrom = m_intNCFilePos + 1
+                    m_intNCFilePos = intLine
+                    Return True
+                End If
+            Next
+        ElseIf myFab.strNCRET <> "" And strLine.EndsWith(Trim(myFab.strNCRET)) And m_intReturnFrom > 0 Then
+            m_intNCFilePos = m_intReturnFrom
+            m_intReturnFrom = 0
+            Return True
+        Else
+            Dim dblAxis() As Double = {m_dblX, m_dblY, m_dblZ, m_dblA}
+            For intAxis As Integer = 0 To 3
+                Dim objWord As Match = Regex.Match(strLine, "(?<![A-Z])" & m_strAxes(intAxis) & "\s*([+-]?[0-9]*\.?[0-9]+)")
+                If objWord.Success Then
+                    dblAxis(intAxis) = Val(objWord.Groups(1).Value)
+                    blnMoved = True
+                End If
+            Next
+            m_dblX = dblAxis(0) : m_dblY = dblAxis(1) : m_dblZ = dblAxis(2) : m_dblA = dblAxis(3)
+        End If
+        m_intNCFilePos += 1
+
+        If blnMoved And m_blnSimulationActive Then
+            frmBraleNex.picScreen.Refresh()
+            g = frmBraleNex.picScreen.CreateGraphics
+            DisplayOnscreenText(g)
+            g.Dispose()
+        End If
+        Return True
+    End Function
+    ''' <summary>
+    ''' Writes the simulated position and cutter along the bottom of the main view.
+    ''' </summary>
     Public Sub DisplayOnscreenText(ByVal g As Graphics)
-
-
+        Dim strText As String = m_strAxes(0) & Format(m_dblX, " 0.0000   ") & m_strAxes(1) & Format(m_dblY, " 0.0000   ") & _
+            m_strAxes(2) & Format(m_dblZ, " 0.0000   ") & m_strAxes(3) & Format(m_dblA, " 0.000   ") & "Cutter" & Format(m_dblCurrentToolDiameter, " 0.0000")
+        g.DrawString(strText, SystemFonts.DefaultFont, Brushes.Blue, 4, g.VisibleClipBounds.Height - 20)
     End Sub
 
 End Class

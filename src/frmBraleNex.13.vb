@@ -27,8 +27,8 @@ Partial Public Class frmBraleNex
 
 
     Private Sub mnuViewOpenMachineLayoutWindow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuViewOpenMachineLayoutWindow.Click
-        'open layout window
-        objMachineLayout.Show()
+        'open layout window; a closed one is opened again and an open one raised, as the toolbar button does
+        tlsStandardOpenMachineLayoutWindow_Click(sender, e)
 
     End Sub
 
