@@ -264,7 +264,7 @@ Public Class Simulation
             ' MAZAK jumps to a block number, the subroutine letter standing for the N.
             Dim strLabel As String = Trim(Mid(strLine, InStr(strLine, Trim(myFab.strNCJump)) + Trim(myFab.strNCJump).Length))
             Dim strHead As String = Trim(myFab.strNCSubHead & strLabel & myFab.strNCSubTail)
-            If m_enmController = enmMachineController.MAZAK Then strHead = "N" & Mid(strLabel, myFab.j_Mazak_Subroutine_Letter.ToString.Length + 1) & " "
+            If m_enmController = enmMachineController.MAZAK Then strHead = "N" & Mid(Split(strLabel, " ")(0), myFab.j_Mazak_Subroutine_Letter.ToString.Length + 1) & " "
             For intLine As Integer = 0 To m_strNCFile.Length - 1
                 If Trim(Replace(m_strNCFile(intLine), myFab.strNCEOB, "")) = strHead Or _
                     (m_enmController = enmMachineController.MAZAK And m_strNCFile(intLine).StartsWith(strHead)) Then
