@@ -91,9 +91,10 @@ Public Class SimulationTests
 
     <Fact>
     Public Sub CutterDiametersComeFromMarkerLinesAtTheLineStart()
-        Dim sim As New Simulation With {.strNCFile = {"(ROUGH CUTTER DIA= 0.1)", "* FINISH CUTTER DIA= 0.25", "* ROUGH CUTTER DIA= 0.5"}}
+        Dim sim As New Simulation With {.strNCFile = {"(ROUGH CUTTER DIA= 0.1)", "* FINISH CUTTER DIA= 0.25", "* ROUGH CUTTER DIA= 0.5",
+                                                      "* TOOL CHANGE, FINISH CUTTER"}}
         Assert.Equal(0.5, sim.dblCutterRoughDiameter)
-        Assert.Equal(0.25, sim.GetCutterFinishDiameter())
+        Assert.Equal(0.25, RunToEnd(sim).dblCurrentToolDiameter)
         Assert.Equal(-1.0, New Simulation With {.strNCFile = {"(ROUGH CUTTER DIA= 0.1)"}}.GetCutterRoughDiameter())
         Assert.Throws(Of InvalidCastException)(Function() New Simulation With {.strNCFile = {"* ROUGH CUTTER DIA= abc"}}.GetCutterRoughDiameter())
     End Sub
