@@ -4,9 +4,33 @@ Imports SolidEdgePart
 Partial Module CadRoutines
 #Region "   Margin Summary Report"
     ''' <summary>
+    ''' The profile DrawSketch has just inserted; DrawSketchEntitiesOnly draws into it.
+    ''' </summary>
+    Private m_objOpenSketch As Object
+    ''' <summary>
+    ''' Inserts a new profile on objRefPlane, or on the base plane Plane when objRefPlane is Nothing,
+    ''' draws the entities of Col into it, names it strSketchName and returns it. When an axis line
+    ''' is given it is drawn into the same profile as a construction line and returned in objDirMap,
+    ''' ready for the revolve. Returns Nothing when Col is Nothing or no plane fits.
+    ''' </summary>
+    Public Function DrawSketch(ByVal objPart As Object, ByVal Col As Collection, ByVal Plane As PartFeaturesALL.PlanesCI, ByVal objRefPlane As Object, _
+                               ByRef objDirMap As Object, ByVal strSketchName As String, ByVal objAxis As LineCI, ByVal mUnits As Double, _
+                               Optional ByVal RotateRad As Single = 0) As Object
+        If Col Is Nothing Then Return Nothing
+        m_objOpenSketch = InsertNewSketch(objPart, Plane, objRefPlane)
+        If m_objOpenSketch Is Nothing Then Return Nothing
+        DrawSketchEntitiesOnly(objPart, Col, mUnits, RotateRad)
+        If objAxis IsNot Nothing Then
+            objDirMap = CreateLineCI(objPart, m_objOpenSketch, objAxis.Xs, objAxis.Ys, objAxis.Zs, Nothing, objAxis.Xe, objAxis.Ye, objAxis.Ze, Nothing, mUnits, True)
+        End If
+        SetName(m_objOpenSketch, strSketchName)
+        Return m_objOpenSketch
+    End Function
+
+    ''' <summary>
     ''' Draws every entity in Col into one profile and applies up to three relations and three
     ''' dimensions or constraints per entity. Returns the profile object, or Nothing when Col is
-    ''' Nothing. An empty Col still returns the new object created below.
+    ''' Nothing. An empty Col still returns the open profile.
     ''' </summary>
     Public Function DrawSketchEntitiesOnly(ByVal objPart As Object, ByVal Col As Collection, _
                                            ByVal mUnits As Double, _
@@ -17,9 +41,9 @@ Partial Module CadRoutines
         ' The array has Col.Count + 1 slots. i is raised before each store, so entities sit in
         ' slots 1 to Col.Count and slot 0 is never filled.
         Dim oSketch(Col.Count) As Object
-        ' This one object goes into every create, constraint and dimension call, so all entities
-        ' and relations land in the same profile.
-        Dim lProfile As Object = New Object
+        ' This one object, the profile DrawSketch opened, goes into every create, constraint and
+        ' dimension call, so all entities and relations land in the same profile.
+        Dim lProfile As Object = GetOpenSketch(objPart)
         Dim nRes As EntitiesCI.Restraints = EntitiesCI.Restraints.None
         Dim mType As EntitiesCI.DimensionOrient = EntitiesCI.DimensionOrient.None
         ' Entities are drawn in collection order. A partner must come earlier in Col, because it
@@ -271,7 +295,8 @@ Partial Module CadRoutines
                 ' The arc takes a slot, the same as lines and circles, so later partner offsets
                 ' count it.
                 i += 1
-                    '----------------------------------------------------------------------------
+                oSketch(i) = CreateArcCI(objPart, lProfile, oEntitie.Xc, oEntitie.Yc, oEntitie.Zc, oEntitie.Xs, oEntitie.Ys, oEntitie.Zs, Nothing, _
+                                         oEntitie.Xe, oEntitie.Ye, oEntitie.Ze, Nothing, mUnits, oEntitie.Construction, oEntitie.Direction)
 
                 Dim k As Short = 0
                 Do
@@ -348,13 +373,14 @@ Partial Module CadRoutines
                 Loop While k <= 2
 
             ElseIf TypeOf oEntitie Is SplineCI Then
-                ' The spline is cast but adds nothing to the sketch.
+                ' The spline is drawn in 2-d through its x, y pairs.
                 Dim f As SplineCI
                 f = CType(oEntitie, SplineCI)
                 Dim Col1 As Object = New Object
-                    ' The spline still takes a slot, so offsets from later entities count it. A
+                    ' The spline takes a slot, so offsets from later entities count it. A
                     ' RectangleCI does not take a slot and is skipped when offsets are counted.
                     i += 1
+                oSketch(i) = CreateSplineCI(objPart, lProfile, f.DB, mUnits, True)
             End If
         Next
         Return lProfile

@@ -376,7 +376,7 @@ Partial Module CadRoutines
     End Function
 
     Private Function GetOpenSketch(ByRef objCadPartRET As Object) As Object
-        Return Nothing
+        Return m_objOpenSketch
 
     End Function
 
@@ -388,7 +388,16 @@ Partial Module CadRoutines
     End Function
 
     Private Function GetPlaneObjectByName(objCadPart As Object, strName As String) As Object
-
+        ' The base planes sit in the same places InsertNewSketch uses: top 1, right 2, front 3.
+        ' Any other name gives Nothing.
+        Select Case strName
+            Case strTopPlanePart
+                Return objCadPart.RefPlanes(1)
+            Case strRightPlanePart
+                Return objCadPart.RefPlanes(2)
+            Case strFrontPlanePart
+                Return objCadPart.RefPlanes(3)
+        End Select
         Return Nothing
 
     End Function

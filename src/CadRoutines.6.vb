@@ -323,7 +323,7 @@ Partial Module CadRoutines
         strAsmFilename = objOptions.strTemplateFileAssembly
         Try
             Documents = objCAD.Documents
-            NewAssy = Documents.Add("SolidEdge.AssemblyDocument")
+            NewAssy = Documents.Add("SolidEdge.AssemblyDocument", strAsmFilename)
             ' Only the first UnitsOfMeasure entry is changed.
             With NewAssy.UnitsOfMeasure
                 ' The match is case-sensitive for "in" and "IN" only. "In" or "inch" falls through
@@ -452,10 +452,14 @@ Partial Module CadRoutines
 
 #End Region
 #Region "Initial Solid Edge Helix and Point routines"
+    ''' <summary>
+    ''' Name of a base plane by its PlanesCI number: Origin and Top give the top plane, Front and
+    ''' Right their own. GetPlaneObjectByName turns the name back into the reference plane.
+    ''' </summary>
     Private Function strPlane(ByVal objPart As Object, ByVal Index As Short) As String
         ' Local variables.
-        Dim strPlanes(7) As String
-        Return ""
+        Dim strPlanes() As String = {strTopPlanePart, strFrontPlanePart, strTopPlanePart, strRightPlanePart}
+        Return strPlanes(Index)
     End Function
 #End Region
 

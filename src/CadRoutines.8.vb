@@ -109,10 +109,41 @@ Partial Module CadRoutines
         objActiveDocument = CType(objCAD.ActiveDocument, SolidEdgeFramework.SolidEdgeDocument)
         ' Only a draft document goes on; any other active document shows a message and exits.
         If Not TypeOf objActiveDocument Is SolidEdgeDraft.DraftDocument Then
-            MsgBox("Active Solid Edge document must be a part.")
+            MsgBox("Active Solid Edge document must be a drawing.")
             Exit Sub
         Else
             objDraftDocument = CType(objActiveDocument, SolidEdgeDraft.DraftDocument)
+        End If
+        ' One row per segment of path iPathNum of the active cam, up to iSegments, under a row of
+        ' column names; the arm angle, CV and TV columns come when asked for. As text the rows go
+        ' into one text box, tab separated; as a table each cell gets its own text box.
+        Dim myPath As CamPath = objActiveComponent.colPaths(iPathNum)
+        Dim strUnits As String = objActiveComponent.strDecimals & objActiveComponent.LengthUnits
+        Dim colRows As New Collection
+        colRows.Add("Segment|Motion Type|Start Angle|End Angle|Start Offset|End Offset" & If(blnArmInfo, "|Start Arm Angle|End Arm Angle", "") _
+                    & If(blnCVinfo, "|Velocity CV|Time At CV", "") & If(blnTVinfo, "|Start Angle TV|Start Offset TV", ""))
+        For intSeg As Integer = 1 To Math.Min(iSegments, myPath.colSegments.Count)
+            Dim mySeg As CamPathSegment = myPath.colSegments(intSeg)
+            colRows.Add(intSeg.ToString & "|" & mySeg.enmMotionType.ToString & "|" & Format(mySeg.dblStartAngle, "0.0000") & "deg|" _
+                        & Format(mySeg.dblEndAngle, "0.0000") & "deg|" & Format(mySeg.dblStartOffset, strUnits) & "|" & Format(mySeg.dblEndOffset, strUnits) _
+                        & If(blnArmInfo, "|" & Format(mySeg.dblStartArmAngle(myPath), "0.0000") & "deg|" & Format(mySeg.dblEndArmAngle(myPath), "0.0000") & "deg", "") _
+                        & If(blnCVinfo, "|" & Format(mySeg.CV.dblVelocityCV, "0.0000") & "|" & Format(mySeg.CV.dblTimeAtCV, "0.0000") & "sec", "") _
+                        & If(blnTVinfo, "|" & Format(mySeg.TV.dblTVStartAngle, "0.0000") & "deg|" & Format(mySeg.TV.dblTVStartOffset, strUnits), ""))
+        Next intSeg
+        Dim objSheet As Object = objDraftDocument.ActiveSheet
+        If AsText Then
+            Dim strText As String = ""
+            For Each strRow As String In colRows
+                strText &= Replace(strRow, "|", vbTab) & vbCrLf
+            Next strRow
+            objSheet.TextBoxes.Add(0.02, 0.2, 0).Text = CadCase(strText)
+        Else
+            For intRow As Integer = 1 To colRows.Count
+                Dim strCells() As String = Split(colRows(intRow), "|")
+                For intCol As Integer = 0 To strCells.Length - 1
+                    objSheet.TextBoxes.Add(0.02 + intCol * 0.03, 0.2 - intRow * 0.006, 0).Text = CadCase(strCells(intCol))
+                Next intCol
+            Next intRow
         End If
 
     End Sub

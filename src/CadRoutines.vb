@@ -63,7 +63,7 @@ Partial Module CadRoutines
         p = myCom.PartCAD
         Dim myScale As Double
 
-        Dim Pd As PartDocument
+        Dim Pd As PartDocument = GetCAD(True, False).ActiveDocument
         Dim objSketch As Object
         Dim objectLoft As LoftCI = Nothing
         Dim r As PathCI

@@ -742,7 +742,7 @@ Public Class CamBlankCylinder
                                 ' loft inside
                                 Dim objTempLoftInside As New LoftCI
                                 objTempPathFeature.colLoftObjects.Add(objTempLoftInside)
-                                objTempLoftInside.colGuideCurves = colSingleSurfaceLoftEntitiesRev2(objTempPath2, Axis, 2)
+                                objTempLoftInside.colGuideCurves = colSingleSurfaceLoftEntities(objTempPath2, Axis, 2)
                                 objTempLoftInside.Name = "SingleSurface1"
                                 objTempLoftInside.IsCut = True
                                 objTempLoftInside.IsSingleSurface = True
@@ -751,7 +751,7 @@ Public Class CamBlankCylinder
                                 ' loft outside
                                 Dim objTempLoftOutside As New LoftCI
                                 objTempPathFeature.colLoftObjects.Add(objTempLoftOutside)
-                                objTempLoftOutside.colGuideCurves = colSingleSurfaceLoftEntitiesRev2(objTempPath2, Axis, 3)
+                                objTempLoftOutside.colGuideCurves = colSingleSurfaceLoftEntities(objTempPath2, Axis, 3)
                                 objTempLoftOutside.Name = "SingleSurface2"
                                 objTempLoftOutside.IsCut = True
                                 objTempLoftOutside.IsSingleSurface = True
@@ -760,7 +760,7 @@ Public Class CamBlankCylinder
                                 '  create loft
                                 Dim objTempLoft As New LoftCI
                                 objTempPathFeature.colLoftObjects.Add(objTempLoft)
-                                objTempLoft.colGuideCurves = colSingleSurfaceLoftEntitiesRev2(objTempPath2, Axis, 0)
+                                objTempLoft.colGuideCurves = colSingleSurfaceLoftEntities(objTempPath2, Axis, 0)
                                 objTempLoft.Name = "SingleSurface"
                                 objTempLoft.IsCut = True
                                 objTempLoft.IsSingleSurface = True
@@ -1758,6 +1758,46 @@ Public Class CamBlankCylinder
             objTempLine2.Ys = objTempSplineOutside.DB(objTempSplineOutside.DB.Length - 1)
             objTempLine2.Xe = objTempSplineInside.DB(0)
             objTempLine2.Ye = objTempSplineInside.DB(1)
+            Return objTempCol
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Builds the four guide curves of one whole path surface, the segments joined end to end, from
+    ''' the same offset columns as colSegmentLoftEntities (3 to 5, 6 to 8, 9 to 11, 12 to 14).
+    ''' Every segment but the last stops one row short, so a vertex shared by two segments is
+    ''' written once. Z keeps its sign for the X axis and is negated for the Y and Z axes.
+    ''' </summary>
+    <Browsable(False)>
+    Public ReadOnly Property colSingleSurfaceLoftEntities(myPath As CamPath, myAxis As BraleNex.enmAxis, intDualPos As Short) As Collection
+        Get
+            Dim objTempCol As New Collection
+            Dim dblSeg(,) As Double = Nothing
+            Dim dblSegNext(,) As Double = Nothing
+            Dim sngMultiply As Single = Inch / myPath.Inch
+            Dim intZSign As Short = If(myAxis = BraleNex.enmAxis.X, 1S, -1S)
+            Dim intPoint As Short = 0
+            If myPath.colSegments.Count = 0 Then Return objTempCol
+            For intCurve As Short = 0 To 3
+                objTempCol.Add(New GuideCurveCI)
+            Next intCurve
+            For intSeg As Short = 1 To myPath.colSegments.Count
+                Dim mySeg As CamPathSegment = myPath.colSegments(intSeg)
+                dblSegNext = Nothing
+                blnRecalculate = True
+                GetSegmentData(myPath, mySeg, dblSegNext, mySeg.enmPrecision, intDualPos, True, True)
+                If dblSegNext Is Nothing Then Continue For
+                CalcOffsets(Me, myPath, mySeg, dblSegNext, dblSeg, intDualPos, myPath.dblOffset, True)
+                For intRow As Short = 0 To dblSeg.Length / 16 - If(intSeg = myPath.colSegments.Count, 1, 2)
+                    For intCurve As Short = 0 To 3
+                        Dim objGC As GuideCurveCI = objTempCol(intCurve + 1)
+                        objGC(intPoint) = dblSeg(intRow, intCurve * 3 + 3) * sngMultiply
+                        objGC.Y(intPoint) = dblSeg(intRow, intCurve * 3 + 4) * sngMultiply
+                        objGC.Z(intPoint) = intZSign * dblSeg(intRow, intCurve * 3 + 5) * sngMultiply
+                    Next intCurve
+                    intPoint += 1S
+                Next intRow
+            Next intSeg
             Return objTempCol
         End Get
     End Property

@@ -1242,6 +1242,7 @@ Public Class PartFeaturesALL
         Right = 3
         ActiveSketch = 9
         Bottom = 10
+        Custom = -99
     End Enum
     <NonSerialized>
     Private m_enmCamAxis As enmAxis

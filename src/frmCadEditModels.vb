@@ -209,6 +209,9 @@ Public Class frmCadEditModels
         ' AliceBlue marks the main view while the dialog is open; FormClosing restores the colour
         ' from the options.
         frmBraleNex.picScreen.BackColor = Color.AliceBlue
+        ' Cancel copies the snapshot taken here back into the cam being edited.
+        objChance = objActiveComponent
+        MakeDuplicate(objActiveComponent)
         Me.Width = 540
         Me.Height = 135
     End Sub
@@ -1086,6 +1089,7 @@ Public Class frmCadEditModels
         Dim strPathName As String
         Dim m_prtDoc As SolidEdgePart.PartDocument = Nothing
         Dim objCad As SolidEdgeFramework.Application = CType(GetCAD(False, False), SolidEdgeFramework.Application)
+        If TypeOf objCad?.ActiveDocument Is SolidEdgePart.PartDocument Then m_prtDoc = objCad.ActiveDocument
         Dim intPaths As Integer
         If TypeOf m_prtDoc Is SolidEdgePart.PartDocument Then
             'This part is currently not a model part in CADPart, therefore 
@@ -1246,7 +1250,19 @@ Public Class frmCadEditModels
                                            ByVal objPartCI As Object, _
                                            ByRef intSegmentsInPath() As Integer, _
                                            ByRef intPaths As Integer)
-
+        ' The counts come back from the custom properties the part was created with: "n.Name
+        ' Path" for path n and "n.m.Motion Type" for its segment m.
+        Dim objCustom As Object = objCadPart.Properties("Custom")
+        intPaths = 0
+        Do While strCustomInfo(objCustom, "", False, (intPaths + 1).ToString & ".Name Path") <> "0"
+            intPaths += 1
+        Loop
+        ReDim intSegmentsInPath(intPaths - 1)
+        For intPath As Integer = 1 To intPaths
+            Do While strCustomInfo(objCustom, "", False, intPath.ToString & "." & (intSegmentsInPath(intPath - 1) + 1).ToString & ".Motion Type") <> "0"
+                intSegmentsInPath(intPath - 1) += 1
+            Loop
+        Next intPath
     End Sub
 
     Private Sub btnUpdateCAD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateCAD.Click
@@ -1395,6 +1411,43 @@ Public Class frmCadEditModels
             Next objCS
         Next objPT
         objCube = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Duplicate a cylinder object. The blank, hub, bore, keyway and material values are copied
+    ''' into sOut, and the saved paths replace its paths, so the cam reads as it did when the window
+    ''' opened.
+    ''' </summary>
+    Sub DuplicateCylinder(ByVal sIn As CamBlankCylinder, ByRef sOut As CamBlankCylinder)
+        sOut.dblBlankDiameter = sIn.dblBlankDiameter
+        sOut.dblBlankHeight = sIn.dblBlankHeight
+        sOut.dblBlankChamfer = sIn.dblBlankChamfer
+        sOut.dblBore = sIn.dblBore
+        sOut.dblBoreChamfer = sIn.dblBoreChamfer
+        sOut.dblRPM = sIn.dblRPM
+        sOut.Direction_Rotation = sIn.Direction_Rotation
+        sOut.Keyway = sIn.Keyway
+        sOut.dblKeywayAngle = sIn.dblKeywayAngle
+        sOut.dblKeyWidthD = sIn.dblKeyWidthD
+        sOut.dblKeyDepthE = sIn.dblKeyDepthE
+        sOut.Mounting_Split_Taper_Bushing = sIn.Mounting_Split_Taper_Bushing
+        sOut.Mounting_Bushing_Side = sIn.Mounting_Bushing_Side
+        sOut.sngBrinellHardness = sIn.sngBrinellHardness
+        sOut.sngCompressiveYieldStrengthPSI = sIn.sngCompressiveYieldStrengthPSI
+        sOut.sngModulusOfElasticityKSI = sIn.sngModulusOfElasticityKSI
+        sOut.sngPoissonsRatio = sIn.sngPoissonsRatio
+        sOut.sngSafeBendingStressPSI = sIn.sngSafeBendingStressPSI
+        sOut.sngSpecificWeightofMaterial = sIn.sngSpecificWeightofMaterial
+        sOut.sngTensileStrengthUltimatePSI = sIn.sngTensileStrengthUltimatePSI
+        sOut.sngX = sIn.sngX
+        sOut.sngY = sIn.sngY
+        sOut.sngZ = sIn.sngZ
+        For intSide As Short = 0 To 2
+            sOut.dblHubDiameterSide(intSide) = sIn.dblHubDiameterSide(intSide)
+            sOut.dblHubProjectionSide(intSide) = sIn.dblHubProjectionSide(intSide)
+            sOut.dblHubFilletSide(intSide) = sIn.dblHubFilletSide(intSide)
+        Next intSide
+        sOut.colPaths = sIn.colPaths
     End Sub
 
     Private Sub grdEditModels_PropertyValueChanged(ByVal s As Object, _

@@ -243,6 +243,9 @@ Public Class frmCreateModels
 
                 blnCreatingModel = True
 
+                ' Every component is saved where the list shows it and placed in one new
+                ' assembly, at its X, Y and Z deltas.
+                Dim objAssy As Object = StartNewAssembly(GetCAD(True, False), objActiveComponent.LengthUnits)
                 ' A failure is reported for that component and the loop moves on. The dialog
                 ' closes only after every component has been tried.
                 For Each objCompToCreate In colComponents
@@ -254,12 +257,17 @@ Public Class frmCreateModels
 
                     Dim blnOK As Boolean = False
 
-                    blnOK = CreatePartInCad(objCompToCreate, strExt)
+                    strPath = If(m_strCadFileLocation = "", objCompToCreate.strPath, m_strCadFileLocation) & "\" & objCompToCreate.strName & strPartExtension
+                    blnOK = CreatePartInCad(objCompToCreate, strPath)
 
                     blnCreatingModel = False
 
                     If blnOK = False Then
                         MessageBox.Show(objCompToCreate.strName & " was not created in CAD.", "EvroRixSE", MessageBoxButtons.OK)
+                    ElseIf objAssy IsNot Nothing Then
+                        Dim dblScale As Double = CadScale(objCompToCreate, CadUnits.ciM)
+                        AddComponentToAssembly(GetCAD(True, False), objAssy, strPath, objCompToCreate.strName, objCompToCreate.sngX * dblScale, _
+                                               objCompToCreate.sngY * dblScale, objCompToCreate.sngZ * dblScale, 0, objCompToCreate.Axis.ToString)
                     End If
 
                 Next

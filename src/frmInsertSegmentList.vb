@@ -28,7 +28,22 @@ Public Class frmInsertSegmentList
 
     End Sub
 
+    ''' <summary>
+    ''' Shows the type of the active CAD document and the part files a drawing refers to. A table
+    ''' can be created only into a drawing.
+    ''' </summary>
     Private Sub RefreshList()
+        Dim objCAD As Object = GetCAD(True, False)
+        Dim objDoc As Object = Nothing
+        If objCAD IsNot Nothing Then objDoc = objCAD.ActiveDocument
+        btnCreateTable.Enabled = TypeOf objDoc Is SolidEdgeDraft.DraftDocument
+        lblActiveCADDocType.Text = "The active CAD document is a " & If(btnCreateTable.Enabled, "drawing", If(TypeOf objDoc Is SolidEdgePart.PartDocument, "part", "????")) & " file"
+        cboPartList.Items.Clear()
+        If btnCreateTable.Enabled Then
+            For Each objLink As Object In objDoc.ModelLinks
+                cboPartList.Items.Add(objLink.FileName)
+            Next objLink
+        End If
     End Sub
 
 
@@ -80,6 +95,6 @@ Public Class frmInsertSegmentList
     Private Sub btnCreateTable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreateTable.Click
         ' Sends whatever the controls hold now, including edits made after reading the active
         ' path.
-        InsertAnnotations(False, CInt(numPathNumber.Value), CInt(numNumberOfSegments.Value), chkIncludeConstant.Checked, chkIncludeTerminal.Checked, chkArmAngles.Checked)
+        InsertAnnotations(cboListOptions.SelectedIndex = 1, CInt(numPathNumber.Value), CInt(numNumberOfSegments.Value), chkIncludeConstant.Checked, chkIncludeTerminal.Checked, chkArmAngles.Checked)
     End Sub
 End Class
