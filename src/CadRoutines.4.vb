@@ -314,8 +314,8 @@ Partial Module CadRoutines
         ' steps still run, so the function can return Nothing.
         On Error Resume Next
 
-        ' GetObject attaches to an already running instance and does not start one.
-        SE_App = CType(GetObject(, "SolidEdge.Application"), SolidEdgeFramework.Application)
+        ' GetCAD hands back the application the part was started in.
+        SE_App = CType(GetCAD(False, False), SolidEdgeFramework.Application)
         If Err.Number <> 0 Then
             Err.Clear()
         End If

@@ -211,7 +211,7 @@ Public Class frmCadEditModels
         frmBraleNex.picScreen.BackColor = Color.AliceBlue
         ' Cancel copies the snapshot taken here back into the cam being edited.
         objChance = objActiveComponent
-        MakeDuplicate(objActiveComponent)
+        If objChance IsNot Nothing Then MakeDuplicate(objChance)
         Me.Width = 540
         Me.Height = 135
     End Sub
