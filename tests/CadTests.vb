@@ -1,0 +1,199 @@
+''' <summary>
+''' The CAD menu jobs run from the program's own handlers against the Solid Edge stand-in, then the
+''' geometry the sketches are built from.
+''' </summary>
+Public Class CadTests
+
+    ''' <summary>A main window behind the check, one cylinder cam with a two-segment path on its cylinder surface, a part template set.</summary>
+    Private Shared Function NewCylinderCam(Optional surface As PathSurface = PathSurface.Cylinder) As CamBlankCylinder
+        Dim frm As frmBraleNex = TestStart.MainWindow()
+        colComponents.Clear()
+        frm.AddBlank(True)
+        frm.InsertPath(surface)
+        Dim seg As New CamPathSegment With {.dblStartAngle = 90, .dblEndAngle = 180, .enmMotionType = SegmentType.Dwell}
+        seg.dblStartOffset = objActivePath.colSegments(1).dblEndOffset
+        seg.dblEndOffset = seg.dblStartOffset
+        objActivePath.colSegments.Add(seg)
+        Dim template As String = Path.Combine(Path.GetTempPath(), "cam template.par")
+        File.WriteAllText(template, "")
+        objOptions.strTemplateFilePart = template
+        Return objActiveComponent
+    End Function
+
+    ''' <summary>Runs a job, closing each message box it raises, as a user pressing its default button would.</summary>
+    Private Shared Sub Answering(job As Action)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If f.GetType.FullName.Contains("MessageBox") Then f.Close()
+                               Next
+                           End Sub
+        t.Start()
+        job()
+        t.Stop()
+    End Sub
+
+    ''' <summary>The program's own default instance of the Create CAD Models dialog, the one Quick Create uses.</summary>
+    Private Shared Function Create() As frmCreateModels
+        Return BraleNex.My.MyProject.Forms.frmCreateModels
+    End Function
+
+    Private Shared Function CAD() As Object
+        Return GetCAD(True, False)
+    End Function
+
+    Private Shared Function CustomValue(doc As Object, name As String) As Object
+        Return doc.Properties("Custom")(name).Value
+    End Function
+
+    <Fact>
+    Public Sub CreateActiveCamBuildsRevolveHubsLoftsAndProperties()
+        Dim cam = NewCylinderCam()
+        cam.dblHubDiameterSide(1) = 3 * cam.Inch
+        cam.dblHubProjectionSide(1) = 1 * cam.Inch
+        Create.optCreateActiveCamAndPaths.Checked = True
+        Answering(Sub() Create.CreatCADPart(2))
+        Dim part = CAD().ActiveDocument
+        Dim revolve = part.Sketches(1).Profiles(1)
+        Assert.Equal("CamSketchRevolve", revolve.Name)
+        Assert.Equal(cam.colRevolveEntities.Count + 1, revolve.Lines2d.Count)
+        Assert.Equal("HubSketchSide1", part.Sketches(2).Profiles(1).Name)
+        Assert.Equal(8, part.Constructions.KeyPointCurves.Count)
+        Assert.Equal(cam.Blank_Diameter, CustomValue(part, "Blank Diameter"))
+        Assert.Equal("Dwell", CustomValue(part, "1.2.Motion Type"))
+    End Sub
+
+    <Theory>
+    <InlineData(1, 4)>
+    <InlineData(2, 8)>
+    <InlineData(3, 12)>
+    Public Sub QuickCreateLoftsOneCurveSetPerSurfaceOrSegment(mode As Short, curves As Integer)
+        NewCylinderCam()
+        Answering(Sub() Create.CreatCADPart(mode))
+        Assert.Equal(curves, CAD().ActiveDocument.Constructions.KeyPointCurves.Count)
+    End Sub
+
+    <Fact>
+    Public Sub CreateActivePathOnlyAddsToTheCurrentPart()
+        NewCylinderCam()
+        Answering(Sub() Create.CreatCADPart(2))
+        Dim part = CAD().ActiveDocument
+        Create.optCreateActivePathOnly.Checked = True
+        Answering(Sub() Create.CreatCADPart(2))
+        Assert.Same(part, CAD().ActiveDocument)
+        Assert.Equal(16, part.Constructions.KeyPointCurves.Count)
+    End Sub
+
+    <Fact>
+    Public Sub CreateAllSavesEachCamAndPlacesItInAnAssembly()
+        Dim cam = NewCylinderCam()
+        cam.strPath = Path.GetTempPath().TrimEnd("/"c, "\"c)
+        objOptions.strTemplateFileAssembly = objOptions.strTemplateFilePart
+        Create.optCreateAll.Checked = True
+        Answering(Sub() Create.CreatCADPart(1))
+        Dim assy As Object = Nothing
+        For i = 1 To CAD().Documents.Count
+            If TypeName(CAD().Documents(i)) = "AssemblyDocument" Then assy = CAD().Documents(i)
+        Next
+        Assert.Equal(1, assy.Occurrences.Count)
+        Assert.Equal(cam.strName & strPartExtension, assy.Occurrences(1).Name)
+    End Sub
+
+    <Fact>
+    Public Sub EditCancelRestoresTheCamAndUpdateRewritesTheProperties()
+        Dim cam = NewCylinderCam()
+        Answering(Sub() Create.CreatCADPart(1))
+        Dim diameter As Double = cam.dblBlankDiameter
+        Dim edit As New frmCadEditModels
+        edit.Show()
+        cam.dblBlankDiameter = diameter * 2
+        cam.colPaths.Clear()
+        Answering(Sub() edit.btnUpdateCAD.PerformClick())
+        Assert.Equal(cam.Blank_Diameter, CustomValue(CAD().ActiveDocument, "Blank Diameter"))
+        edit.btnCancel.PerformClick()
+        Assert.Equal(diameter, cam.dblBlankDiameter)
+        Assert.Equal(1, cam.colPaths.Count)
+    End Sub
+
+    <Fact>
+    Public Sub InsertSegmentListWritesOneRowPerSegmentIntoTheDrawing()
+        NewCylinderCam()
+        CAD().Documents.Add("SolidEdge.DraftDocument")
+        Dim dlg As New frmInsertSegmentList
+        dlg.Show()
+        dlg.btnGetCurrent.PerformClick()
+        Assert.True(dlg.btnCreateTable.Enabled)
+        dlg.btnCreateTable.PerformClick()
+        dlg.Close()
+        Assert.Equal(3 * 6, CAD().ActiveDocument.ActiveSheet.TextBoxes.Count)
+    End Sub
+
+    ' ---- the geometry the sketches rest on ----
+
+    ''' <summary>True when every end point of the lines and arcs (construction left out) is shared by exactly two of them.</summary>
+    Private Shared Function IsClosed(col As Collection) As Boolean
+        Dim ends As New Dictionary(Of String, Integer)
+        For Each e In col
+            If (TypeOf e Is LineCI Or TypeOf e Is ArcByCSECI) AndAlso Not e.Construction Then
+                For Each p In {Math.Round(e.Xs, 6) & ";" & Math.Round(e.Ys, 6), Math.Round(e.Xe, 6) & ";" & Math.Round(e.Ye, 6)}
+                    ends(p) = If(ends.ContainsKey(p), ends(p), 0) + 1
+                Next
+            End If
+        Next
+        Return ends.Count > 0 AndAlso ends.Values.All(Function(n) n = 2)
+    End Function
+
+    <Theory>
+    <InlineData(enmAxis.X)>
+    <InlineData(enmAxis.Z)>
+    Public Sub BlankHubAndBoreProfilesAreClosed(axis As enmAxis)
+        Dim cam = NewCylinderCam()
+        cam.Axis = axis
+        cam.dblHubDiameterSide(1) = 3 * cam.Inch
+        cam.dblHubProjectionSide(1) = 1 * cam.Inch
+        cam.dblHubFilletSide(1) = 0.1 * cam.Inch
+        Assert.True(IsClosed(cam.colRevolveEntities))
+        Assert.True(IsClosed(cam.colHubRevolveEntities(1, 0)))
+        Assert.True(IsClosed(cam.colBoreCutRevolveEntities(cam, 0)))
+    End Sub
+
+    <Fact>
+    Public Sub HubEntitiesOnlyWhereAHubIsSet()
+        Dim cam = NewCylinderCam()
+        cam.dblHubDiameterSide(2) = 0
+        Assert.Null(cam.colHubRevolveEntities(2, cam.dblBlankHeight))
+        cam.dblHubDiameterSide(2) = 3 * cam.Inch
+        cam.dblHubProjectionSide(2) = 1 * cam.Inch
+        Assert.Contains(cam.colHubRevolveEntities(2, cam.dblBlankHeight).Cast(Of Object), Function(e) TypeOf e Is LineCI)
+        Assert.True(cam.colBoreCutRevolveEntities(cam, 0).Count >= 2)
+    End Sub
+
+    <Fact>
+    Public Sub WholePathLoftCurvesJoinTheSegmentCurves()
+        Dim cam = NewCylinderCam()
+        Dim path As CamPath = cam.colPaths(1)
+        Dim whole As Collection = cam.colSingleSurfaceLoftEntities(path, cam.Axis, 0)
+        Dim first As Collection = cam.colSegmentLoftEntities(path.colSegments(1), path, cam.Axis, 0)
+        Dim last As Collection = cam.colSegmentLoftEntities(path.colSegments(2), path, cam.Axis, 0)
+        Assert.Equal(4, whole.Count)
+        For i = 1 To 4
+            Dim w As GuideCurveCI = whole(i), f As GuideCurveCI = first(i), l As GuideCurveCI = last(i)
+            Assert.Equal(f.Length + l.Length - 1, w.Length)
+            Assert.Equal(f.Z(0), w.Z(0), 9)
+            Assert.Equal(l.Y(l.Length - 1), w.Y(w.Length - 1), 9)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub LoftsForCylinderPathsExtrudesForFacePaths()
+        Dim cam = NewCylinderCam()
+        TestStart.MainWindow().InsertPath(PathSurface.Top)
+        Create.cboPathCreate.SelectedIndex = PathsToCreate.SegmentsAndSS
+        Dim part As PartFeaturesALL = cam.PartCAD
+        Dim onCylinder As PathCI = part.colPaths(1), onTop As PathCI = part.colPaths(2)
+        Assert.Equal(3, onCylinder.colLoftObjects.Count)
+        Assert.Equal(0, onCylinder.colExtrudes.Count)
+        Assert.Equal(0, onTop.colLoftObjects.Count)
+        Assert.True(onTop.colExtrudes.Count > 0)
+    End Sub
+End Class
