@@ -242,10 +242,12 @@ Public Class frmCadEditModels
     End Function
 
     ''' <summary>
+    ''' Links the active CAD document to the cam; Update CAD is offered once they are linked.
     ''' blnRecalculate is set before Refresh, because Refresh paints synchronously and the repaint
     ''' must see the flag. The view is then set to isometric and zoomed to fit.
     ''' </summary>
     Private Sub btnReload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReload.Click
+        btnUpdateCAD.Enabled = LinkToCADPart(GetCAD(True, False)?.ActiveDocument, "")
         blnRecalculate = True
         frmBraleNex.picScreen.Refresh()
         frmBraleNex.subIsometric()

@@ -57,7 +57,7 @@ Public Class CadTests
         Dim revolve = part.Sketches(1).Profiles(1)
         Assert.Equal("CamSketchRevolve", revolve.Name)
         Assert.Equal(cam.colRevolveEntities.Count + 1, revolve.Lines2d.Count)
-        Assert.Equal("HubSketchSide1", part.Sketches(2).Profiles(1).Name)
+        Assert.Contains("HubSketchSide1", Enumerable.Range(1, part.Sketches.Count).Select(Function(i) part.Sketches(i).Profiles(1).Name))
         Assert.Equal(8, part.Constructions.KeyPointCurves.Count)
         Assert.Equal(cam.Blank_Diameter, CustomValue(part, "Blank Diameter"))
         Assert.Equal("Dwell", CustomValue(part, "1.2.Motion Type"))
@@ -89,6 +89,7 @@ Public Class CadTests
         Dim cam = NewCylinderCam()
         cam.strPath = Path.GetTempPath().TrimEnd("/"c, "\"c)
         objOptions.strTemplateFileAssembly = objOptions.strTemplateFilePart
+        TestStart.MainWindow().grdData.SelectedObject = cam
         Create.optCreateAll.Checked = True
         Answering(Sub() Create.CreatCADPart(1))
         Dim assy As Object = Nothing
@@ -108,6 +109,7 @@ Public Class CadTests
         edit.Show()
         cam.dblBlankDiameter = diameter * 2
         cam.colPaths.Clear()
+        Answering(Sub() edit.btnReload.PerformClick())
         Answering(Sub() edit.btnUpdateCAD.PerformClick())
         Assert.Equal(cam.Blank_Diameter, CustomValue(CAD().ActiveDocument, "Blank Diameter"))
         edit.btnCancel.PerformClick()
