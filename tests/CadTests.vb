@@ -7,6 +7,7 @@ Public Class CadTests
     ''' <summary>A main window behind the check, one cylinder cam with a two-segment path on its cylinder surface, a part template set.</summary>
     Private Shared Function NewCylinderCam(Optional surface As PathSurface = PathSurface.Cylinder) As CamBlankCylinder
         Dim frm As frmBraleNex = TestStart.MainWindow()
+        BraleNex.My.MyProject.Forms.frmCreateModels = Nothing
         colComponents.Clear()
         frm.AddBlank(True)
         frm.InsertPath(surface)
@@ -57,7 +58,11 @@ Public Class CadTests
         Dim revolve = part.Sketches(1).Profiles(1)
         Assert.Equal("CamSketchRevolve", revolve.Name)
         Assert.Equal(cam.colRevolveEntities.Count + 1, revolve.Lines2d.Count)
-        Assert.Contains("HubSketchSide1", Enumerable.Range(1, part.Sketches.Count).Select(Function(i) part.Sketches(i).Profiles(1).Name))
+        Dim names As New List(Of String)
+        For i = 1 To part.Sketches.Count
+            names.Add(part.Sketches(i).Profiles(1).Name)
+        Next
+        Assert.Contains("HubSketchSide1", names)
         Assert.Equal(8, part.Constructions.KeyPointCurves.Count)
         Assert.Equal(cam.Blank_Diameter, CustomValue(part, "Blank Diameter"))
         Assert.Equal("Dwell", CustomValue(part, "1.2.Motion Type"))
