@@ -21,12 +21,13 @@ Public Class CadTests
         Return objActiveComponent
     End Function
 
-    ''' <summary>Runs a job, closing each message box it raises, as a user pressing its default button would.</summary>
+    ''' <summary>Runs a job, closing each message box it raises and pressing OK in the Create CAD Models dialog, as a user would.</summary>
     Private Shared Sub Answering(job As Action)
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
                                    If f.GetType.FullName.Contains("MessageBox") Then f.Close()
+                                   If TypeOf f Is frmCreateModels AndAlso f.Visible Then CType(f, frmCreateModels).btnOK.PerformClick()
                                Next
                            End Sub
         t.Start()
@@ -52,8 +53,8 @@ Public Class CadTests
         Dim cam = NewCylinderCam()
         cam.dblHubDiameterSide(1) = 3 * cam.Inch
         cam.dblHubProjectionSide(1) = 1 * cam.Inch
-        Create.optCreateActiveCamAndPaths.Checked = True
-        Answering(Sub() Create.CreatCADPart(2))
+        Create.cboPathCreate.SelectedIndex = PathsToCreate.SegmentsOnly
+        Answering(Sub() TestStart.MainWindow().mnuCADToolsCreateModels.PerformClick())
         Dim part = CAD().ActiveDocument
         Dim revolve = part.Sketches(1).Profiles(1)
         Assert.Equal("CamSketchRevolve", revolve.Name)
@@ -69,12 +70,14 @@ Public Class CadTests
     End Sub
 
     <Theory>
-    <InlineData(1, 4)>
-    <InlineData(2, 8)>
-    <InlineData(3, 12)>
-    Public Sub QuickCreateLoftsOneCurveSetPerSurfaceOrSegment(mode As Short, curves As Integer)
+    <InlineData(0, 4)>
+    <InlineData(1, 8)>
+    <InlineData(2, 12)>
+    Public Sub QuickCreateLoftsOneCurveSetPerSurfaceOrSegment(menu As Integer, curves As Integer)
         NewCylinderCam()
-        Answering(Sub() Create.CreatCADPart(mode))
+        Dim frm = TestStart.MainWindow()
+        Dim items = {frm.mnuCADQuickCreateSS, frm.mnuCADQuickCreateSegments, frm.mnuCADQuickCreateAll}
+        Answering(Sub() items(menu).PerformClick())
         Assert.Equal(curves, CAD().ActiveDocument.Constructions.KeyPointCurves.Count)
     End Sub
 
