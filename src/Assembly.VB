@@ -32,7 +32,7 @@ Imports System.Text.RegularExpressions
             If Len(m_strAssyName) > 5 Then
                 Dim i As Integer
                 For i = Len(m_strAssyName) To 1 Step -1
-                    If Mid(m_strAssyName, i, 1) = "\" Then
+                    If Mid(m_strAssyName, i, 1) Like "[\/]" Then
                         strAssyPath = Left(m_strAssyName, i)
                         Exit Property
                     End If
@@ -62,7 +62,7 @@ Imports System.Text.RegularExpressions
             If Len(m_strAssyName) > 5 Then
                 Dim i As Integer
                 For i = Len(m_strAssyName) To 1 Step -1
-                    If Mid(m_strAssyName, i, 1) = "\" Then
+                    If Mid(m_strAssyName, i, 1) Like "[\/]" Then
                         SimpleName = Mid(m_strAssyName, i + 1, Len(m_strAssyName) - i - 4)
                         Exit Property
                     End If

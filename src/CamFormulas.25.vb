@@ -505,7 +505,7 @@ Public MustInherit Class CamName
         Set(ByVal value As String)
             ' Values of four characters or fewer are ignored, so path and name stay as they were.
             If value.Length > 4 Then
-                Dim intLastSlash As Integer = InStrRev(value, "\")
+                Dim intLastSlash As Integer = Math.Max(InStrRev(value, "\"), InStrRev(value, "/"))
                 Dim intLastPeriod As Integer = InStrRev(value, ".")
                 If intLastSlash > intLastPeriod Then intLastPeriod = 0
                 ' "C:\cams\part.ctxcom" gives path "C:\cams" and name "part", with the extension

@@ -101,7 +101,7 @@ Module Default1
     ''' missing, so callers can write into the returned path straight away.
     ''' </summary>
     Public Function Path_Options() As String
-        Path_Options = "C:\ProgramData\Oblavio, Inc\BraleNex-" & My.Application.Info.Version.Major.ToString
+        Path_Options = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Oblavio, Inc", "BraleNex-" & My.Application.Info.Version.Major.ToString)
         If DetermineIfDirectoryExists(Path_Options) = True Then
         Else
             System.IO.Directory.CreateDirectory(Path_Options)

@@ -211,7 +211,7 @@ Partial Public Class frmBraleNex
         Dim lngPosition As Integer
         Dim strPartNumber As String
 
-        lngPosition = InStrRev(myFileName, "\")
+        lngPosition = Math.Max(InStrRev(myFileName, "\"), InStrRev(myFileName, "/"))
         ' Takes the file name without folder or its four-character extension. For example,
         ' "C:\Cams\Cam1.ctt" has its last "\" at 8 and a length of 16, so Mid starts at 9 and
         ' takes 16 - 8 - 4 = 4 characters, giving "Cam1".

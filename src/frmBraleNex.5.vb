@@ -462,13 +462,13 @@ Partial Public Class frmBraleNex
                 Try
                     Dim m_File As String = ""
                     Dim m_blnAction As Boolean = False
-                    Dim Y As Short = InStrRev(strPath, "\", -1)
+                    Dim Y As Short = Math.Max(InStrRev(strPath, "\", -1), InStrRev(strPath, "/", -1))
                     If Y > 0 Then
                         m_Task = Microsoft.VisualBasic.Left(strPath, Y)
                     Else
                         m_Task = strPath
                     End If
-                    Dim L As Short = InStrRev(strFile, "\", , Microsoft.VisualBasic.CompareMethod.Binary)
+                    Dim L As Short = Math.Max(InStrRev(strFile, "\", , Microsoft.VisualBasic.CompareMethod.Binary), InStrRev(strFile, "/"))
                     If L > 0 Then
                         m_File = Microsoft.VisualBasic.Right(strFile, strFile.Length - L)
                     Else
@@ -501,7 +501,7 @@ Partial Public Class frmBraleNex
                             Exit Sub
                         End Try
                         varstream1.Close()
-                        Z = InStrRev(strFile, "\", , Microsoft.VisualBasic.CompareMethod.Binary)
+                        Z = Math.Max(InStrRev(strFile, "\", , Microsoft.VisualBasic.CompareMethod.Binary), InStrRev(strFile, "/"))
                         m_Task = Microsoft.VisualBasic.Left(strFile, Z - 1)
                         objData.strpath = m_Task
                         colComponents.Add(objData)

@@ -121,7 +121,7 @@ Partial Public Class frmBraleNex
                 CapturePicWindow()       ' capture the image
 
                 System.Windows.Forms.Clipboard.SetDataObject(m_Image)
-                strFileName = strFolderPath & "\cam" & Format(i8, "000") & ".jpg"
+                strFileName = System.IO.Path.Combine(strFolderPath, "cam" & Format(i8, "000") & ".jpg")
                 m_Image.Save(strFileName, System.Drawing.Imaging.ImageFormat.Jpeg)
 
             Next
@@ -217,7 +217,7 @@ Partial Public Class frmBraleNex
         System.Windows.Forms.Clipboard.SetDataObject(m_Image)
         ' Save the image to the user's application data folder under the name Save1.bmp
         strFile2Save = Application.UserAppDataPath & "\" & "Save1.bmp"
-        m_Image.Save(strFile2Save, System.Drawing.Imaging.ImageFormat.Bmp)
+        m_Image.Save(strFile2Save.Replace("\", System.IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Bmp)
 
         ' Open the image in its default program
         Process.Start(strFile2Save)
@@ -246,7 +246,7 @@ Partial Public Class frmBraleNex
 
             System.Windows.Forms.Clipboard.SetDataObject(m_Image)
             strFile2Save = Application.UserAppDataPath & "\" & "Save" & Format(dblPosition, "000") & ".bmp"
-            m_Image.Save(strFile2Save, System.Drawing.Imaging.ImageFormat.Bmp)
+            m_Image.Save(strFile2Save.Replace("\", System.IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Bmp)
 
         Next dblPosition
 

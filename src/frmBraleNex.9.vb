@@ -26,9 +26,9 @@ Partial Public Class frmBraleNex
         SaveFileDialog1.FilterIndex = 2
 
         'If the assembly file path has not been set then set it.
-        If Mid(objAssyCI.strFullName, 3, 1) <> "\" And Strings.Left(objAssyCI.strFullName, 2) <> "\\" Then
-            ' The line above takes the path as set only when it starts with a drive such as "C:\"
-            ' or with "\\".
+        If Mid(objAssyCI.strFullName, 3, 1) <> "\" And Strings.Left(objAssyCI.strFullName, 2) <> "\\" And Strings.Left(objAssyCI.strFullName, 1) <> "/" Then
+            ' The line above takes the path as set only when it starts with a drive such as "C:\",
+            ' with "\\" or with "/".
             SaveFileDialog1.FileName = objAssyCI.SimpleName
             SaveFileDialog1.Title = "Save Assembly As"
             If SaveFileDialog1.ShowDialog = System.Windows.Forms.DialogResult.OK Then

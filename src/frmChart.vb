@@ -1005,7 +1005,7 @@ Public Class frmChart
         Dim strFile As String
 
         ' Uses a fixed name, so each capture overwrites the previous file.
-        strFile = Application.UserAppDataPath & "\Save.bmp"
+        strFile = System.IO.Path.Combine(Application.UserAppDataPath, "Save.bmp")
         'save the image to a file
         m_Image.Save(strFile, Imaging.ImageFormat.Bmp)
         MessageBox.Show("The image was saved to " & strFile, "EvroRixSE - Capture to clipboard")
@@ -1022,7 +1022,7 @@ Public Class frmChart
         CaptureForm1()
         Clipboard.SetDataObject(m_Image)
 
-        Dim strFile As String = Application.UserAppDataPath & "\Save1.bmp"
+        Dim strFile As String = System.IO.Path.Combine(Application.UserAppDataPath, "Save1.bmp")
         m_Image.Save(strFile, Imaging.ImageFormat.Bmp)
         ' Opens the file with whatever program the shell has associated with .bmp.
         Process.Start(strFile)

@@ -716,7 +716,7 @@ Public Class frmConstantVelocity
         ' The image also goes to the clipboard, and Save.bmp in the user's application data folder
         ' is overwritten each time.
         Clipboard.SetDataObject(m_Image)
-        myFile = Application.UserAppDataPath & "\Save.bmp"
+        myFile = System.IO.Path.Combine(Application.UserAppDataPath, "Save.bmp")
         m_Image.Save(myFile, Imaging.ImageFormat.Bmp)
         MessageBox.Show("The image was saved to " & myFile, "EvroRixSE - Capture to clipboard")
     End Sub
@@ -731,7 +731,7 @@ Public Class frmConstantVelocity
         CaptureForm1()
         Clipboard.SetDataObject(m_Image)
         Dim myFile As String
-        myFile = Application.UserAppDataPath & "\Save1.bmp"
+        myFile = System.IO.Path.Combine(Application.UserAppDataPath, "Save1.bmp")
         m_Image.Save(myFile, Imaging.ImageFormat.Bmp)
         ' Opens the file with whatever program the shell associates with .bmp.
         Process.Start(myFile)

@@ -368,15 +368,15 @@ Public Class frmRegistration
 
     Public Function RegImageFilePath() As String
         If Default1.objRegistration.strPictureLocation = "" Then
-            Dim strImageFilePath As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments) & "\" & RegImageName()
+            Dim strImageFilePath As String = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments), RegImageName())
             Return strImageFilePath
         Else
-            Return Default1.objRegistration.strPictureLocation & "\" & RegImageName()
+            Return System.IO.Path.Combine(Default1.objRegistration.strPictureLocation, RegImageName())
         End If
     End Function
 
     Public Function RegImageFilePathAlternative() As String
-        Dim strImageFilePath As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonDocuments) & "\" & RegImageName()
+        Dim strImageFilePath As String = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonDocuments), RegImageName())
         Return strImageFilePath
     End Function
 
