@@ -285,5 +285,41 @@ Partial Public Class frmBraleNex
         blnRecalculate = True
     End Sub
 
+    ''' <summary>
+    ''' Builds a cylinder blank with one path from the lines of a legacy EvroRix file. Each line is
+    ''' "name=value"; the second is optCamType. Lengths are in inches: txtCamDiameter, txtCamLength,
+    ''' txtBore, txtFollowerDiameter, and txtRPM. Each segment starts with txtStartAngle, followed by
+    ''' txtEndAngle, txtStartRise, txtEndRise and cboMotion (a SegmentType name or number).
+    ''' Other lines are skipped. A file with no segment gives Nothing.
+    ''' </summary>
+    Function OpenEvroRixCyl(ByVal myData() As String, ByVal strPartNumber As String, ByVal strCamType As String) As CamBlankCylinder
+        Dim cam As New CamBlankCylinder(strPartNumber)
+        Dim pth As New CamPath("Path1")
+        Dim seg As CamPathSegment = Nothing
+        pth.Cam_Blank_Name = cam.strName
+        pth.Path_Surface = strCamType
+        For Each strLine As String In myData
+            If InStr(strLine, "=") = 0 Then Continue For
+            Dim strValue As String = Trim(Mid(strLine, InStr(strLine, "=") + 1))
+            Select Case Trim(Strings.Left(strLine, InStr(strLine, "=") - 1))
+                Case "txtCamDiameter" : cam.dblBlankDiameter = Val(strValue) * cam.Inch
+                Case "txtCamLength" : cam.dblBlankHeight = Val(strValue) * cam.Inch
+                Case "txtBore" : cam.dblBore = Val(strValue) * cam.Inch
+                Case "txtRPM" : cam.dblRPM = Val(strValue)
+                Case "txtFollowerDiameter" : pth.dblFollowerDiameterDimensional = Val(strValue) * pth.Inch
+                Case "txtStartAngle"
+                    seg = New CamPathSegment
+                    seg.dblStartAngle = Val(strValue)
+                    pth.colSegments.Add(seg)
+                Case "txtEndAngle" : seg.dblEndAngle = Val(strValue)
+                Case "txtStartRise" : seg.dblStartOffset = Val(strValue) * pth.Inch
+                Case "txtEndRise" : seg.dblEndOffset = Val(strValue) * pth.Inch
+                Case "cboMotion" : [Enum].TryParse(strValue, seg.enmMotionType)
+            End Select
+        Next
+        If seg Is Nothing Then Return Nothing
+        cam.colPaths.Add(pth)
+        Return cam
+    End Function
 
 End Class
