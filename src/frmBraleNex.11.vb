@@ -15,7 +15,7 @@ Partial Public Class frmBraleNex
 
         ' The manual is looked up in the Documents folder beside the executable, not in the
         ' working directory.
-        sLicense = System.Windows.Forms.Application.StartupPath + "\Documents\BraleNex.pdf"
+        sLicense = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "Documents", "BraleNex.pdf")
 
         If File.Exists(sLicense) = True Then
             Try
@@ -34,7 +34,7 @@ Partial Public Class frmBraleNex
     Private Sub mnuHelpQuickStart_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHelpQuickStart.Click
 
         Dim sLicense As String
-        sLicense = System.Windows.Forms.Application.StartupPath + "\Documents\BraleNex Quick Start Guide.pdf"
+        sLicense = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "Documents", "BraleNex Quick Start Guide.pdf")
 
         If File.Exists(sLicense) = True Then
             Try
@@ -112,7 +112,7 @@ Partial Public Class frmBraleNex
     End Sub
     Private Sub mnuHelpLicense_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHelpLicense.Click
         Dim sLicense As String
-        sLicense = System.Windows.Forms.Application.StartupPath + "\Documents\LicenseCT64.txt"
+        sLicense = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "Documents", "LicenseCT64.txt")
 
         If System.IO.File.Exists(sLicense) = True Then
             Try

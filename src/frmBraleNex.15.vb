@@ -445,7 +445,7 @@ Partial Public Class frmBraleNex
 
     Private Sub mnuToolsOpenInstallFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
             Handles mnuToolsOpenInstallFolder.Click
-        Process.Start("explorer.exe", Application.StartupPath)
+        Process.Start(Application.StartupPath)
     End Sub
 
     Private Sub mnuInsertBlankCylinder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _

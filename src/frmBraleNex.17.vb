@@ -23,7 +23,7 @@ Partial Public Class frmBraleNex
 
     Private Sub mnuHelpTutorialsConjugateDiskCam_Click(sender As System.Object, e As System.EventArgs) Handles mnuHelpTutorialsConjugateDiskCam.Click
 
-        Dim strFullName As String = System.Windows.Forms.Application.StartupPath + "\Documents\ConjugateTutorial.pdf"
+        Dim strFullName As String = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "Documents", "ConjugateTutorial.pdf")
 
         If System.IO.File.Exists(strFullName) Then
             Try
@@ -47,7 +47,7 @@ Partial Public Class frmBraleNex
 
     Private Sub mnuHelpMediaPage_Click(sender As System.Object, e As System.EventArgs) Handles mnuHelpMediaPage.Click
 
-        System.Diagnostics.Process.Start("explorer.exe", "http://www.vendor.example/media.htm")
+        System.Diagnostics.Process.Start("http://www.vendor.example/media.htm")
     End Sub
 
     Private Sub mnuFile800x600_Click(sender As System.Object, e As System.EventArgs) Handles mnuFile800x600.Click

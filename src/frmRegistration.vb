@@ -666,7 +666,7 @@ Public Class frmRegistration
     End Sub
 
     Private Sub btnReadLicense_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadLicense.Click
-        Dim strLicenseFilePath As String = Application.StartupPath & "\LicenseCT64.txt"
+        Dim strLicenseFilePath As String = System.IO.Path.Combine(Application.StartupPath, "LicenseCT64.txt")
         If System.IO.File.Exists(strLicenseFilePath) Then
             Try
                 System.Diagnostics.Process.Start(strLicenseFilePath)
@@ -853,7 +853,7 @@ Public Class frmRegistration
     End Sub
 
     Private Sub picRegistrationImage_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles [picRegistrationImage].DoubleClick
-        Process.Start("explorer.exe", System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments))
+        Process.Start(System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments))
 
     End Sub
 
