@@ -675,7 +675,7 @@ Partial Public Class frmBraleNex
         UpdateBraleNexTitle()
 
         ' Update some States & MRU Menu
-        objOptions.AddRecentFile(objActiveComponent.strFullPathName)
+        objOptions.AddRecentFile(objActiveComponent.strFullPathName + ".ctxcom")
 
     End Sub
 
