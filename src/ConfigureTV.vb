@@ -541,11 +541,7 @@ Public Class ConfigureTV
                             dblTargetAngle = dblCycloidalAngle + 1
                         End If
                         m_blnPassFail = True
-                        frmTerminalVelocity.grdData.ViewBackColor = Color.White
                     Else
-                        ' Set on every miss. It is overwritten with white only when a match is
-                        ' found, so yellow remains when no angle qualifies.
-                        frmTerminalVelocity.grdData.ViewBackColor = Color.Yellow
                         dblTargetAngle = dblTargetAngle
                     End If
                 Else
@@ -570,15 +566,16 @@ Public Class ConfigureTV
                             dblTargetAngle = dblCycloidalAngle + 1
                         End If
                         m_blnPassFail = True
-                        frmTerminalVelocity.grdData.ViewBackColor = Color.White
                     Else
-                        frmTerminalVelocity.grdData.ViewBackColor = Color.Yellow
                         dblTargetAngle = dblTargetAngle
                     End If
 
                 End If
 
             Next
+            ' Set once after the search: a colour change repaints the grid, whose paint reads this
+            ' property again. Yellow remains when no angle qualifies.
+            frmTerminalVelocity.grdData.ViewBackColor = If(m_blnPassFail, Color.White, Color.Yellow)
 
             Return m_dblTVStartOffset
         End Get
