@@ -1,0 +1,214 @@
+Imports System.Reflection
+
+''' <summary>A segment made and edited as the program does it.</summary>
+Friend Module SegmentSetup
+    ''' <summary>A new cylinder blank with one path (one Cycloidal segment 0-90 deg, offset 2-5 in) made through the Insert menu; the segment's motion type set in the segment grid.</summary>
+    Friend Function NewSegment(ByVal t As SegmentType) As frmBraleNex
+        Dim frm As frmBraleNex = TestStart.MainWindow()
+        frm.mnuInsertBlankCylinder.PerformClick()
+        frm.mnuInsertPathCylinderSurface.PerformClick()
+        frm.SegmentGrid(6, 0).Value = t.ToString
+        Return frm
+    End Function
+
+    ''' <summary>Presses the row's Edit button; while the editor is open, act runs on it and then the editor is closed by OK or Cancel. Returns the editor.</summary>
+    Friend Function Edit(ByVal frm As frmBraleNex, ByVal act As Action(Of Form), Optional ByVal blnOK As Boolean = True) As Form
+        Dim dlg As Form = Nothing
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub()
+                                 dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal)
+                                 If dlg Is Nothing Then Exit Sub
+                                 tmr.Stop()
+                                 act(dlg)
+                                 For Each b As Button In dlg.Controls.Find(If(blnOK, "OK_Button", "Cancel_Button"), True)
+                                     b.PerformClick()
+                                 Next
+                                 If dlg.Visible Then dlg.Close()
+                             End Sub
+        tmr.Start()
+        frm.SegmentGrid.CurrentCell = frm.SegmentGrid(7, 0)
+        frm.GetType().GetMethod("SegmentGrid_CellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm.SegmentGrid, New DataGridViewCellEventArgs(7, 0)})
+        tmr.Dispose()
+        Return dlg
+    End Function
+
+    Friend Function Grid(Of T)(ByVal dlg As Form) As T
+        Return CType(CType(dlg.Controls.Find("grdData", True)(0), PropertyGrid).SelectedObject, T)
+    End Function
+
+    ''' <summary>The active path's first segment's table (row 0 displacement, row 1 cam angle), as the charts read it.</summary>
+    Friend Function Table() As Double(,)
+        Dim a(,) As Double = Nothing
+        CamFormulas.GetSegmentData(objActivePath, objActivePath.colSegments(1), a, objActivePath.colSegments(1).enmPrecision, 0, True, False)
+        Return a
+    End Function
+
+    ''' <summary>Displacement per second between columns i and i + 1 of the table.</summary>
+    Friend Function Speed(ByVal a As Double(,), ByVal i As Integer) As Double
+        Return (a(0, i + 1) - a(0, i)) / ((a(1, i + 1) - a(1, i)) / 360 * objActivePath.objBlank.dblCycleTime)
+    End Function
+End Module
+
+''' <summary>Segment editors (constant and terminal velocity) and the split-taper bushing of a cylinder blank's hub.</summary>
+Public Class SegmentTests
+
+    <Theory>
+    <InlineData(SegmentType.Cycloidal, GetType(frmConfigure))>
+    <InlineData(SegmentType.Constant_Velocity, GetType(frmConstantVelocity))>
+    <InlineData(SegmentType.Terminal_Velocity, GetType(frmTerminalVelocity))>
+    <InlineData(SegmentType.User_Points, GetType(frmUserPoints))>
+    Public Sub EditOpensTheEditorTheMotionTypeCallsFor(ByVal t As SegmentType, ByVal editor As Type)
+        Dim frm As frmBraleNex = NewSegment(t)
+        Assert.IsType(editor, Edit(frm, Sub(d) Assert.Equal(t, objActiveSegment.enmMotionType), False))
+    End Sub
+
+    <Fact>
+    Public Sub ConstantVelocitySegmentIsSetAppliedAndCancelled()
+        Dim frm As frmBraleNex = NewSegment(SegmentType.Constant_Velocity)
+        Dim seg As CamPathSegment = objActivePath.colSegments(1)
+        ' 3 in over 90 deg of a 1 s cycle (0.25 s): mean 12 in/s, cycloidal ramps peak at twice that.
+        Edit(frm, Sub(d) Grid(Of ConfigureCV)(d).b_Velocity_of_CV = "16")
+        Assert.Equal(16, seg.CV.dblVelocityCV)
+        Dim a(,) As Double = Table()
+        Dim mid As Integer = a.GetUpperBound(1) \ 2
+        Assert.Equal(16, Speed(a, mid), 3)
+        Assert.Equal(5, a(0, a.GetUpperBound(1)), 6)
+        Edit(frm, Sub(d) Grid(Of ConfigureCV)(d).b_Velocity_of_CV = "20", False)
+        Assert.Equal(16, seg.CV.dblVelocityCV)
+        Assert.Equal(16, Speed(Table(), mid), 3)
+    End Sub
+
+    <Fact>
+    Public Sub TerminalVelocitySegmentIsSetAppliedAndCancelled()
+        Dim frm As frmBraleNex = NewSegment(SegmentType.Terminal_Velocity)
+        Dim seg As CamPathSegment = objActivePath.colSegments(1)
+        Edit(frm, Sub(d) Grid(Of ConfigureTV)(d).d_Velocity_of_TV = "10")
+        Dim dblStart As Double = seg.TV.dblTVStartAngle, dblEnd As Double = seg.TV.dblTVEndAngle
+        Assert.True(dblStart > 0 And dblEnd > dblStart)
+        ' The stretch runs at the set velocity: its rise over its time.
+        Assert.Equal(10, (seg.TV.dblTVEndOffset - seg.TV.dblTVStartOffset) / ((dblEnd - dblStart) / 360 * objActivePath.objBlank.dblCycleTime), 6)
+        Edit(frm, Sub(d) Grid(Of ConfigureTV)(d).a_Motion_Type = ConfigureTV.MotionType.Harmonic, False)
+        Assert.Equal({dblStart, dblEnd}, {seg.TV.dblTVStartAngle, seg.TV.dblTVEndAngle})
+        Assert.Equal(ConfigureTV.MotionType.Cycloidal, seg.TV.Motion_Type)
+    End Sub
+
+    <Fact>
+    Public Sub HubBushingStyleShapesTheBoreAndTheBushing()
+        Dim frm As frmBraleNex = NewSegment(SegmentType.Cycloidal)
+        Dim cyl As CamBlankCylinder = objActivePath.objBlank
+        frm.grdData.SelectedObject = cyl
+        Dim style As ComponentModel.PropertyDescriptor = ComponentModel.TypeDescriptor.GetProperties(cyl)("Mounting_Split_Taper_Bushing")
+        style.SetValue(cyl, Bushing.MountingStyle.SK_Bushing_0_500_to_2_625_Bore)
+        Dim bore As Collection = cyl.PartCAD.TaperBoreRevolve.SketchCI.Entities
+        Dim drawn As Collection = cyl.colBushingRevolveEntities(cyl)
+        ' The bore opens at the bushing's large end; the bushing is drawn with its flange.
+        Assert.Equal(2.8125, cyl.dblBoreRadiusAtFace(cyl, True) * 2, 6)
+        Assert.Contains(bore.Cast(Of LineCI), Function(l) Math.Abs(l.Ys - 2.8125 / 2) < 0.000001 Or Math.Abs(l.Xs - 2.8125 / 2) < 0.000001)
+        Assert.Contains(drawn.Cast(Of LineCI), Function(l) Math.Abs(l.Ye - 3.875 / 2) < 0.000001)
+        style.SetValue(cyl, Bushing.MountingStyle.None)
+        Assert.Equal(cyl.dblBore / 2, cyl.dblBoreRadiusAtFace(cyl, False))
+        Assert.Equal(0, cyl.colBushingRevolveEntities(cyl).Count)
+    End Sub
+End Class
+
+''' <summary>The rules the segment editors and the hub bushing rest on.</summary>
+Public Class SegmentRuleTests
+
+    ''' <summary>A constant-velocity segment (3 in over 90 deg of a 1 s cycle: 0.25 s, mean 12 in/s) set up in its editor by act, then OK.</summary>
+    Private Shared Function SetCV(ByVal act As Action(Of ConfigureCV)) As CamPathSegment
+        Dim frm As frmBraleNex = NewSegment(SegmentType.Constant_Velocity)
+        Edit(frm, Sub(d) act(Grid(Of ConfigureCV)(d)))
+        Return objActivePath.colSegments(1)
+    End Function
+
+    <Fact>
+    Public Sub ConstantVelocityRampsEndAtTheSetVelocityForEveryLaw()
+        For Each t As ConfigureCV.MotionType In [Enum].GetValues(GetType(ConfigureCV.MotionType))
+            SetCV(Sub(c)
+                      c.a_Accel_Decel_Type = t
+                      c.b_Velocity_of_CV = "16"
+                  End Sub)
+            Dim a(,) As Double = Table()
+            Dim n As Integer = a.GetUpperBound(1)
+            Dim seg As CamPathSegment = objActivePath.colSegments(1)
+            Dim iAccel As Integer = CInt(seg.CV.dblAccelerationAngle), iDecel As Integer = n - CInt(seg.CV.dblDecelerationAngle)
+            ' Constant stretch at 16 in/s; the last step into it and the first step out of it within the step's sampling of the ramp.
+            Assert.Equal(16, Speed(a, n \ 2), 3)
+            Assert.InRange(Speed(a, iAccel - 1), 15.2, 16.01)
+            Assert.InRange(Speed(a, iDecel), 15.2, 16.01)
+            Assert.Equal({2.0, 5.0}, {a(0, 0), a(0, n)})
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SymmetryDecidesTheRampsAndAnUnreachableVelocityIsRefused()
+        Dim seg As CamPathSegment = SetCV(Sub(c) c.b_Velocity_of_CV = "16")
+        Assert.Equal(seg.CV.dblAccelerationAngle, seg.CV.dblDecelerationAngle, 9)
+        Assert.Equal(seg.CV.dblAccelerationDisplacement, seg.CV.dblDecelerationDisplacement, 9)
+        Dim pass As Boolean = True
+        seg = SetCV(Sub(c)
+                        c.a_Symmetry = ConfigureCV.Symmetrye.Asymmetrical
+                        c.b_Velocity_of_CV = "16"
+                        c.c_Acceleration_Angle = "10"
+                        c.b_Velocity_of_CV = "30"
+                        pass = c.d_Pass_Fail
+                    End Sub)
+        Assert.False(pass)
+        Assert.Equal({10.0, 16.0}, {seg.CV.dblAccelerationAngle, seg.CV.dblVelocityCV})
+        ' The cycloidal acceleration ramp (peak 2 d/t) still ends at 16 in/s; the deceleration takes the rest.
+        Assert.Equal(16, 2 * seg.CV.dblAccelerationDisplacement / (10 / 360), 6)
+        Assert.Equal(90 - 10 - seg.CV.dblDecelerationAngle, seg.CV.dblTimeAtCV * 360, 6)
+        Assert.Equal(3, seg.CV.dblAccelerationDisplacement + seg.CV.dblDecelerationDisplacement + 16 * seg.CV.dblTimeAtCV, 6)
+    End Sub
+
+    <Fact>
+    Public Sub TerminalVelocityStretchRunsAtTheSetVelocityAtEitherEndAndFailsAboveTheLawsPeak()
+        Dim frm As frmBraleNex = NewSegment(SegmentType.Terminal_Velocity)
+        Dim seg As CamPathSegment = objActivePath.colSegments(1)
+        For Each t As ConfigureTV.MotionType In [Enum].GetValues(GetType(ConfigureTV.MotionType))
+            Dim atStart, atEnd As Double(), pass As Boolean
+            Edit(frm, Sub(d)
+                          Dim c As ConfigureTV = Grid(Of ConfigureTV)(d)
+                          c.a_Motion_Type = t
+                          c.d_Velocity_of_TV = "10"
+                          pass = c.g_Pass_Fail
+                          atStart = {seg.TV.dblTVStartAngle, seg.TV.dblTVEndAngle}
+                          c.b_Terminal_Location = ConfigureTV.TerminalLocation.At_End_of_Segment
+                          atEnd = {seg.TV.dblTVStartAngle, seg.TV.dblTVEndAngle}
+                      End Sub)
+            Assert.True(pass)
+            Assert.Equal(18, atStart(1) - atStart(0), 6)
+            Assert.Equal(90 - atStart(1), atEnd(0), 6)
+            Assert.Equal(90 - atStart(0), atEnd(1), 6)
+            Assert.Equal(10, (seg.TV.dblTVEndOffset - seg.TV.dblTVStartOffset) / (18 / 360), 6)
+        Next
+        Dim failed As Boolean, back As Color
+        Edit(frm, Sub(d)
+                      Dim c As ConfigureTV = Grid(Of ConfigureTV)(d)
+                      c.d_Velocity_of_TV = "100"
+                      failed = Not c.g_Pass_Fail
+                      back = CType(d.Controls.Find("grdData", True)(0), PropertyGrid).ViewBackColor
+                  End Sub)
+        Assert.True(failed)
+        Assert.Equal(Color.Yellow, back)
+    End Sub
+
+    <Fact>
+    Public Sub BushingTablesGiveEachStyleItsTaperAndFlange()
+        Dim b As New Bushing
+        For Each s As Bushing.MountingStyle In [Enum].GetValues(GetType(Bushing.MountingStyle))
+            If s = Bushing.MountingStyle.None Then
+                Assert.Equal({0.0, 0, 0, 0, 0}, {b.dblBushingBore(s, 1), b.dblOD(s, 1), b.dblLength(s, 1), b.dblSmallEnd(s, 1), b.dblTapperAngleRad(s)})
+                Continue For
+            End If
+            Dim maxBore As Double = Val(s.ToString.Split({"_to_"}, StringSplitOptions.None)(1).Replace("_Bore", "").Replace("_", "."))
+            Dim flanged As Boolean = CInt(s) >= 30
+            Assert.Equal(flanged, b.dblFlangeThickness(s, 1) > 0 And b.dblUnderCutWidth(s, 1) > 0 And b.dblOD(s, 1) > b.dblBushingBore(s, 1))
+            Assert.Equal(If(flanged, Math.Atan(1 / 32), 4 * Math.PI / 180), b.dblTapperAngleRad(s), 9)
+            ' The taper narrows over the length left after flange and undercut, and still clears the largest bore.
+            Assert.Equal((b.dblBushingBore(s, 1) - b.dblSmallEnd(s, 1)) / 2, (b.dblLength(s, 1) - b.dblFlangeThickness(s, 1) - b.dblUnderCutWidth(s, 1)) * Math.Tan(b.dblTapperAngleRad(s)), 9)
+            Assert.True(b.dblSmallEnd(s, 1) > maxBore, s.ToString)
+            Assert.Equal(25.4 * b.dblOD(s, 1), b.dblOD(s, 25.4), 4)
+        Next
+    End Sub
+End Class
