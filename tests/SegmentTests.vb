@@ -93,19 +93,39 @@ Public Class SegmentTests
     End Sub
 
     <Fact>
-    Public Sub HubBushingStyleShapesTheBoreAndTheBushing()
+    Public Sub HubBushingStyleShapesTheBoreDrawnAndExported()
         Dim frm As frmBraleNex = NewSegment(SegmentType.Cycloidal)
         Dim cyl As CamBlankCylinder = objActivePath.objBlank
         frm.grdData.SelectedObject = cyl
-        Dim style As ComponentModel.PropertyDescriptor = ComponentModel.TypeDescriptor.GetProperties(cyl)("Mounting_Split_Taper_Bushing")
-        style.SetValue(cyl, Bushing.MountingStyle.SK_Bushing_0_500_to_2_625_Bore)
+        ComponentModel.TypeDescriptor.GetProperties(cyl)("Mounting_Split_Taper_Bushing").SetValue(cyl, Bushing.MountingStyle.SK_Bushing_0_500_to_2_625_Bore)
+        ' The bore opens at the bushing's large end (2.8125 in); the bushing is drawn with its 3.875 in flange.
         Dim bore As Collection = cyl.PartCAD.TaperBoreRevolve.SketchCI.Entities
-        Dim drawn As Collection = cyl.colBushingRevolveEntities(cyl)
-        ' The bore opens at the bushing's large end; the bushing is drawn with its flange.
-        Assert.Equal(2.8125, cyl.dblBoreRadiusAtFace(cyl, True) * 2, 6)
-        Assert.Contains(bore.Cast(Of LineCI), Function(l) Math.Abs(l.Ys - 2.8125 / 2) < 0.000001 Or Math.Abs(l.Xs - 2.8125 / 2) < 0.000001)
-        Assert.Contains(drawn.Cast(Of LineCI), Function(l) Math.Abs(l.Ye - 3.875 / 2) < 0.000001)
-        style.SetValue(cyl, Bushing.MountingStyle.None)
+        Assert.Contains(bore.Cast(Of LineCI), Function(l) Math.Abs(l.Ys - 1.40625) < 0.000001 Or Math.Abs(l.Xs - 1.40625) < 0.000001)
+        Assert.Contains(cyl.colBushingRevolveEntities(cyl).Cast(Of LineCI), Function(l) Math.Abs(l.Ye - 3.875 / 2) < 0.000001)
+        ' Exported: the model the CAD menu builds cuts that bore and carries the style.
+        objOptions.strTemplateFilePart = Path.Combine(Path.GetTempPath(), "cam template.par")
+        File.WriteAllText(objOptions.strTemplateFilePart, "")
+        BraleNex.My.MyProject.Forms.frmCreateModels = Nothing
+        BraleNex.My.MyProject.Forms.frmCreateModels.cboPathCreate.SelectedIndex = PathsToCreate.SegmentsOnly
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If f.GetType.FullName.Contains("MessageBox") Then f.Close()
+                                   If TypeOf f Is frmCreateModels AndAlso f.Visible Then CType(f, frmCreateModels).btnOK.PerformClick()
+                               Next
+                           End Sub
+        t.Start()
+        frm.mnuCADToolsCreateModels.PerformClick()
+        t.Dispose()
+        Dim part As Object = GetCAD(True, False).ActiveDocument
+        Dim profiles As New List(Of Object)
+        For i As Integer = 1 To part.Sketches.Count
+            profiles.Add(part.Sketches(i).Profiles(1))
+        Next
+        Assert.Equal(bore.Count + 1, profiles.Single(Function(p) p.Name = "BoreRevolveSketch").Lines2d.Count)
+        Assert.Equal("SK_Bushing_0_500_to_2_625_Bore", part.Properties("Custom")("Mounting Split Taper Bushing").Value)
+        ' Without a bushing the plain bore is cut and nothing is drawn for a bushing.
+        cyl.Mounting_Split_Taper_Bushing = Bushing.MountingStyle.None
         Assert.Equal(cyl.dblBore / 2, cyl.dblBoreRadiusAtFace(cyl, False))
         Assert.Equal(0, cyl.colBushingRevolveEntities(cyl).Count)
     End Sub
