@@ -16,7 +16,8 @@ Public Class RegistrationTests
 
     Public Sub New()
         For Each s In {m_strFile, m_strGridFile}
-            If File.Exists(s) Then File.Move(s, s & ".testbak")
+            If File.Exists(s) Then File.Copy(s, s & ".testbak", True)
+            File.Delete(s)
         Next
         Default1.objRegistration = New Registration
         m_frm.EnableBraleNex(True)
@@ -26,7 +27,7 @@ Public Class RegistrationTests
         BraleNex.My.MyProject.Forms.frmRegistration.Close()
         For Each s In {m_strFile, m_strGridFile}
             File.Delete(s)
-            If File.Exists(s & ".testbak") Then File.Move(s & ".testbak", s)
+            If File.Exists(s & ".testbak") Then File.Copy(s & ".testbak", s) : File.Delete(s & ".testbak")
         Next
         m_frm.EnableBraleNex(True)
     End Sub
@@ -45,7 +46,7 @@ Public Class RegistrationTests
         Dim shown As Form = Nothing
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
-                               shown = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso Not before.Contains(f))
+                               shown = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal AndAlso Not before.Contains(f))
                                If shown IsNot Nothing Then
                                    t.Stop()
                                    shown.DialogResult = result
