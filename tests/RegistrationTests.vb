@@ -53,8 +53,11 @@ Public Class RegistrationTests
                                End If
                            End Sub
         t.Start()
-        act()
-        t.Stop()
+        Try
+            act()
+        Finally
+            t.Stop()
+        End Try
         Return shown
     End Function
 
