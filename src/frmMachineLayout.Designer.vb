@@ -24,7 +24,6 @@ Partial Class frmMachineLayout
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(400, 300)
         Me.Name = "frmMachineLayout"
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "Machine Layout"
         Me.ResumeLayout(False)
 
