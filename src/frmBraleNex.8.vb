@@ -58,7 +58,7 @@ Partial Public Class frmBraleNex
 
         CaptureForm1()
 
-        System.Windows.Forms.Clipboard.SetDataObject(m_Image)
+        System.Windows.Forms.Clipboard.SetImage(m_Image)
         Dim strFile As String = "Cam.bmp"
         SaveFileDialog1.FileName = strFile
         SaveFileDialog1.CheckFileExists = False
@@ -203,7 +203,7 @@ Partial Public Class frmBraleNex
         Handles mnuFileCaptureToClipBoard.Click
 
         CaptureForm1()
-        System.Windows.Forms.Clipboard.SetDataObject(m_Image)
+        System.Windows.Forms.Clipboard.SetImage(m_Image)
 
         MessageBox.Show("The image was saved to the clipboard.", "EvroRixSE - Capture to clipboard")
     End Sub
@@ -365,6 +365,7 @@ Partial Public Class frmBraleNex
         tlsStandardViews.Visible = mnuViewToolbarsStandardViews.Checked
         mnuViewToolbarsView.Checked = objOptions.blnViewToolbarsView
         tlsView.Visible = mnuViewToolbarsView.Checked
+        mnuViewShowXYReadout.Checked = objOptions.Show_XY_Readout
         grdData.SelectedObject = objOptions
 
         ' Set up the Animation Menu so that it reflects the proper current speed.
