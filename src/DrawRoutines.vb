@@ -188,14 +188,17 @@ Public Module DrawRoutines
         g.DrawEllipse(pen, E.X - 0.04F, E.Y - 0.04F, 0.08F, 0.08F)
     End Sub
 
-    ''' <summary>Simulation cutter: a cylinder of toolDia from (x, y, z) along axisB for dblLength (negative: the other way), laid like a blank on axisA; filled when blnFilled.</summary>
+    ''' <summary>Simulation cutter of toolDia at the machine point (x, y, z): the tool runs along machine axisB for dblLength, drawn
+    ''' along the view's axisA (the two coordinates swapped, e.g. a cylinder's radial Z drawn along X); filled when blnFilled.</summary>
     Public Sub DrawCutterCYL(ByVal g As Graphics, ByVal toolDia As Double, ByVal dblLength As Double, ByVal x As Double, ByVal y As Double, ByVal z As Double, _
                              ByVal axisA As enmAxis, ByVal axisB As enmAxis, ByVal blnFilled As Boolean, ByVal rotX As Single, ByVal rotY As Single, ByVal rotZ As Single, ByVal zoom As Single)
-        Dim v As New View(0, 0, 0, rotX, rotY, rotZ, zoom, axisA)
-        Dim e() As Double = {x, y, z}
-        e(axisB) += dblLength
+        Dim v As New View(0, 0, 0, rotX, rotY, rotZ, zoom, enmAxis.Y)
+        Dim p() As Double = {x, y, z}
+        Dim t As Double = p(axisA) : p(axisA) = p(axisB) : p(axisB) = t
+        Dim e() As Double = CType(p.Clone(), Double())
+        e(axisA) += dblLength
         Using pen As New Pen(Color.DimGray, 1 / g.DpiX), br As New SolidBrush(Color.FromArgb(intAlpha, Color.DimGray))
-            Tube(g, pen, If(blnFilled, br, Nothing), Ring(v, x, y, z, toolDia / 2, axisB), Ring(v, e(0), e(1), e(2), toolDia / 2, axisB))
+            Tube(g, pen, If(blnFilled, br, Nothing), Ring(v, p(0), p(1), p(2), toolDia / 2, axisA), Ring(v, e(0), e(1), e(2), toolDia / 2, axisA))
         End Using
     End Sub
 
@@ -210,7 +213,7 @@ Public Module DrawRoutines
         If cyl.dblBore <= 0 Then Exit Sub
         g.DrawPolygon(pen, Ring(v, 0, y1, 0, cyl.dblBore / 2, 1))
         g.DrawPolygon(pen, Ring(v, 0, y2, 0, cyl.dblBore / 2, 1))
-        For Each e As Object In cyl.colKeyway(cyl)
+        For Each e As Object In If(cyl.colKeyway(cyl), New Collection)
             If TypeOf e Is LineCI Then
                 Dim xs As Double = e.Xs, zs As Double = e.Ys, xe As Double = e.Xe, ze As Double = e.Ye
                 RotatePointDBL(xs, zs, 0, 0, -iDir * driveAngle / Degree)
