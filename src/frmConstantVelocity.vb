@@ -487,7 +487,7 @@ Public Class frmConstantVelocity
         m_objConfigureCV.dblAccelerationDisplacement = m_CVhold.dblAccelerationDisplacement
         m_objConfigureCV.dblDecelerationAngle = m_CVhold.dblDecelerationAngle
         m_objConfigureCV.dblDecelerationDisplacement = m_CVhold.dblDecelerationDisplacement
-        m_objConfigureCV.a_Accel_Decel_Type = m_CVhold.Motion_Type
+        m_objConfigureCV.myMotionType = m_CVhold.Motion_Type
         m_objConfigureCV.dblVelocityCV = m_CVhold.dblVelocityCV
         m_objConfigureCV.dblTimeatConstantVelocity = m_CVhold.dblTimeAtCV
         Call Apply()
@@ -716,7 +716,7 @@ Public Class frmConstantVelocity
         ' The image also goes to the clipboard, and Save.bmp in the user's application data folder
         ' is overwritten each time.
         Clipboard.SetDataObject(m_Image)
-        myFile = Application.UserAppDataPath & "\Save.bmp"
+        myFile = System.IO.Path.Combine(Application.UserAppDataPath, "Save.bmp")
         m_Image.Save(myFile, Imaging.ImageFormat.Bmp)
         MessageBox.Show("The image was saved to " & myFile, "EvroRixSE - Capture to clipboard")
     End Sub
@@ -731,7 +731,7 @@ Public Class frmConstantVelocity
         CaptureForm1()
         Clipboard.SetDataObject(m_Image)
         Dim myFile As String
-        myFile = Application.UserAppDataPath & "\Save1.bmp"
+        myFile = System.IO.Path.Combine(Application.UserAppDataPath, "Save1.bmp")
         m_Image.Save(myFile, Imaging.ImageFormat.Bmp)
         ' Opens the file with whatever program the shell associates with .bmp.
         Process.Start(myFile)
