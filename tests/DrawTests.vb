@@ -169,15 +169,17 @@ Public Class DrawTests
         Assert.Equal(351.0, deg())
         frm.mnuToolsReverseAnimationDirection.PerformClick()
         frm.tlsVCRZero.PerformClick()
-        Dim t As New Timer With {.Interval = 500}
+        Dim blnPlaying As Boolean, dblAtStop As Double
+        Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                t.Stop()
+                               blnPlaying = Not frm.tlsVCRPlay.Enabled
+                               dblAtStop = deg()
                                frm.tlsVCRStop.PerformClick()
                            End Sub
         t.Start()
         frm.tlsVCRPlay.PerformClick()
-        Assert.NotEqual(0.0, deg())
-        Assert.True(frm.tlsVCRPlay.Enabled)
+        Assert.True(blnPlaying And dblAtStop <> 0 And frm.tlsVCRPlay.Enabled)
     End Sub
 
     <Fact>
