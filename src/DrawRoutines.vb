@@ -107,8 +107,8 @@ Public Module DrawRoutines
         Next
     End Sub
 
-    ''' <summary>One segment of a path from its CalcOffsets table dB (rows points from intFirst): the centre line dashed (columns 0-2; dual
-    ''' pass 1 draws only it) and the walls and bottoms (3-14; not on pass 1), turned with the cam by the drive angle (radians) the way the
+    ''' <summary>One segment of a path from its CalcOffsets table dB (rows points from intFirst): the centre line dashed (columns 0-2: a single
+    ''' path and dual pass 1) and the walls and bottoms (3-14: a single path and dual passes 2 and 3), turned with the cam by the drive angle (radians) the way the
     ''' follower code turns its points; Options.Show_Path_Lines adds a line across the path at each point.</summary>
     Public Sub DrawCamSegment(ByVal g As Graphics, ByVal pen As Pen, ByVal dB(,) As Double, ByVal path As CamPath, ByVal intFirst As Integer, _
                               ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal driveAngle As Single, ByVal rotX As Single, ByVal rotY As Single, ByVal rotZ As Single, _
