@@ -84,9 +84,10 @@ Public Class SegmentTests
         Dim seg As CamPathSegment = objActivePath.colSegments(1)
         Edit(frm, Sub(d) Grid(Of ConfigureTV)(d).d_Velocity_of_TV = "10")
         Dim dblStart As Double = seg.TV.dblTVStartAngle, dblEnd As Double = seg.TV.dblTVEndAngle
-        Assert.True(dblStart > 0 And dblEnd > dblStart)
-        ' The stretch runs at the set velocity: its rise over its time.
-        Assert.Equal(10, (seg.TV.dblTVEndOffset - seg.TV.dblTVStartOffset) / ((dblEnd - dblStart) / 360 * objActivePath.objBlank.dblCycleTime), 6)
+        ' The path moves at 10 in/s through the stretch the law leads into, and still ends at 5 in.
+        Dim a(,) As Double = Table()
+        Assert.Equal(10, Speed(a, CInt((dblStart + dblEnd) / 2)), 6)
+        Assert.Equal(5, a(0, a.GetUpperBound(1)), 6)
         Edit(frm, Sub(d) Grid(Of ConfigureTV)(d).a_Motion_Type = ConfigureTV.MotionType.Harmonic, False)
         Assert.Equal({dblStart, dblEnd}, {seg.TV.dblTVStartAngle, seg.TV.dblTVEndAngle})
         Assert.Equal(ConfigureTV.MotionType.Cycloidal, seg.TV.Motion_Type)
