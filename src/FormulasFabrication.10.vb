@@ -210,11 +210,9 @@ Partial Module FormulasFabrication
                                 sngYOffset = CSng((sngY2 - sngY1) / 2)
 
                                 stmWriter.WriteLine(myFab.strLinePreString & myFab.cncX & Format(sngX2 - sngOneHalfDual, "#0.0000") & " " & myFab.cncY & Format(sngY2, "#0.0000") & " " & myFab.cncI & Format(sngXOffset, "#0.0000") & " " & myFab.cncJ & Format(sngYOffset, "#0.0000") & .strNCEOB)
-                                ' The dual-follower center, upper and lower case calls
-                                ' strFinishCutUpperSurface without the pass number. Every offset
-                                ' pass therefore jumps to the same routine, while the
-                                ' single-surface cases pass intpass.
-                                stmWriter.WriteLine(.strNCJump & .strFinishCutUpperSurface & .strNCEOB)
+                                ' Each offset pass jumps to the subprogram of its own pass, as in the
+                                ' single-surface cases.
+                                stmWriter.WriteLine(.strNCJump & .strFinishCutUpperSurface(intpass.ToString) & .strNCEOB)
                                 stmWriter.WriteLine(.strNCCommentStart & " ARC THE CUTTER OUT OF THE UPPER SURFACE TO 0,0,0" & .strNCCommentEnd & .strNCEOB)
 
                                 '****************************************************************
@@ -349,7 +347,7 @@ Partial Module FormulasFabrication
 
                                 stmWriter.WriteLine(myFab.strLinePreString & myFab.cncX & Format(sngX2, "#0.0000") & " " & myFab.cncY & Format(sngY2, "#0.0000") & " " & myFab.cncI & Format(sngXOffset, "#0.0000") & " " & myFab.cncJ & Format(sngYOffset, "#0.0000") & .strNCEOB)
 
-                                stmWriter.WriteLine(.strNCJump & .strFinishCutLowerSurface & .strNCEOB)
+                                stmWriter.WriteLine(.strNCJump & .strFinishCutLowerSurface(intpass.ToString) & .strNCEOB)
                                 stmWriter.WriteLine(.strNCCommentStart & " ARC THE CUTTER OUT OF THE LOWER SURFACE TO 0,0,0" & .strNCCommentEnd & .strNCEOB)
 
                                 '****************************************************************

@@ -202,9 +202,9 @@ Partial Module FormulasFabrication
                 'Writes out linear and rotary depth cuts for heavy material removal
                 Call LinearCutsRough(stmWriter, myFab, myPath, dblStartAngle, dand, doffsetY, dblStockLeftOnSide, .dblToolDiameterRoughing, intMillDir, blnNeedCenterCutLin, intDir)
 
-                ' This call is made for every b_Cuts setting. The roughing call above is likewise
-                ' made for every setting.
-                Call LinearCutsFinish(stmWriter, myFab, myPath, .dblToolDiameterFinishing, intMillDir, dblStartAngle, dand, doffsetY, dtemp, intDir)
+                ' The finishing call is made unless only roughing is chosen, as the finishing
+                ' subprograms are. The roughing call above is made for every setting.
+                If .b_Cuts <> enmCuts.Rough_Cut_Only Then Call LinearCutsFinish(stmWriter, myFab, myPath, .dblToolDiameterFinishing, intMillDir, dblStartAngle, dand, doffsetY, dtemp, intDir)
 
                 'Now go to home position(0,0):
                 stmWriter.WriteLine(.strLineFeedString(" " & .cncZ & "0.0") & .strNCEOB)
@@ -299,8 +299,8 @@ Partial Module FormulasFabrication
                         End Select
 
                         ' For the both-surfaces setting, rough sections come out in this order:
-                        ' first surface on the upper side, then a second-surface section on the
-                        ' upper side, then a second-surface section on the lower side.
+                        ' first surface on the upper side, then the second surface on the lower
+                        ' side. The lower surface alone gets the second-surface section below.
                         Select Case .a_Surfaces_to_Cut
 
                             Case enmCutSurface.Center_Upper_and_Lower_Surfaces
@@ -325,20 +325,20 @@ Partial Module FormulasFabrication
 
                         'Second surface:
                         Select Case .a_Surfaces_to_Cut
-                            Case enmCutSurface.Center_Upper_and_Lower_Surfaces
+                            Case enmCutSurface.Lower_or_Inner_Surface_Only
                                 stmWriter.WriteLine(.strNCSubHead & .strRoughCutSecondSurface("") & .strNCSubTail & .strNCEOB)
 
                                 If (intDir = 1) Then
                                     If (intMillDir = -1) Then
-                                        Call Process_G_Code_Linear(stmWriter, myPath, myFab, CutSurface.Upper, dblOffset, (-intDir), db)
+                                        Call Process_G_Code_Linear(stmWriter, myPath, myFab, CutSurface.Lower, dblOffset, (-intDir), db)
                                     Else
-                                        Call Process_G_Code_Linear(stmWriter, myPath, myFab, CutSurface.Upper, dblOffset, (-intDir), db)
+                                        Call Process_G_Code_Linear(stmWriter, myPath, myFab, CutSurface.Lower, dblOffset, (-intDir), db)
                                     End If
                                 Else
                                     If (intMillDir = -1) Then
-                                        Call Process_G_Code_Linear(stmWriter, myPath, myFab, CutSurface.Upper, dblOffset, (-intDir), db)
+                                        Call Process_G_Code_Linear(stmWriter, myPath, myFab, CutSurface.Lower, dblOffset, (-intDir), db)
                                     Else
-                                        Call Process_G_Code_Linear(stmWriter, myPath, myFab, CutSurface.Upper, dblOffset, (-intDir), db)
+                                        Call Process_G_Code_Linear(stmWriter, myPath, myFab, CutSurface.Lower, dblOffset, (-intDir), db)
                                     End If
                                 End If
 
@@ -392,7 +392,7 @@ Partial Module FormulasFabrication
 
                                     dblOffset = CSng(((myPath.dblPathWidth / 2.0#) - (.dblToolDiameterFinishing / 2.0)) - dblPassOffset)
 
-                                    stmWriter.WriteLine(.strNCSubHead & .strFinishCutCenter("l") & .strNCSubTail & .strNCEOB)
+                                    stmWriter.WriteLine(.strNCSubHead & .strFinishCutCenter(i.ToString()) & .strNCSubTail & .strNCEOB)
 
                                     If (intDir = 1) Then
                                         If (intMillDir = 1) Then
@@ -487,7 +487,7 @@ Partial Module FormulasFabrication
                         End Select
 
                         Select Case .a_Surfaces_to_Cut
-                            Case enmCutSurface.Center_Upper_and_Lower_Surfaces
+                            Case enmCutSurface.Lower_or_Inner_Surface_Only
 
                                 For i = 1 To .intNumberofPassesFinishing
 
