@@ -770,7 +770,7 @@ Partial Module FormulasFabrication
             ' 0.25 / 2 = 0.115.
             sngRadiusOfFinishCutter = CSng(sngRadiusOfPath / 2 - myFab.dblToolDiameterRoughing / 2) 'Some we are Barrel Cutting, we don't have a true radius.
 
-            If myFab.a_Surfaces_to_Cut = enmCutSurface.Center_only Then
+            If myFab.a_Surfaces_to_Cut = enmCutSurface.Center_only And blnDoFinishPass Then
                 'name change 'R' to 'F' 3/6/2012
                 stmWriter.WriteLine(myFab.strNCSubHead & myFab.strRoughCutCenter("") & myFab.strNCSubTail & myFab.strNCEOB)
                 If myPath.Follower_Type = FollowerType.Oscillating Then

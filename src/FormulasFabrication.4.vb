@@ -724,7 +724,7 @@ Partial Module FormulasFabrication
                 sngX4 = z / 2 - .dblToolDiameterRoughing / 2
 
                 'The cut direction does NOT change for the sides of the cam.  Only for where the path is CLOSEST to the machine zero.
-                If .a_Surfaces_to_Cut = enmCutSurface.Center_only Then    'DO CENTER
+                If .a_Surfaces_to_Cut = enmCutSurface.Center_only And bln Then    'DO CENTER
                     stmWriter.WriteLine(.strNCSubHead & .strRoughCutCenter("") & .strNCSubTail & .strNCEOB)
                     Process_G_Code_XYA_Barrel_SwingingArm(stmWriter, myFab, myPath, .d_Mill_Direction, 0, CutSurface.Center, intSubLoopCount, db, .dblFeedRateRoughing)
                     If .h_Use_G93 = True Then stmWriter.WriteLine(.strNCFeedRate & .FeedRateRoughingNC)

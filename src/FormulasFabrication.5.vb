@@ -664,7 +664,7 @@ GetCutterFit:
             ' each wall. For example, a width of 1.0, stock of 0.02 and a 0.5 tool give 0.96 / 2 -
             ' 0.25 = 0.23, which puts the tool edge at 0.48, 0.02 short of a wall at 0.5.
             dblComp = dblMaxToolDiameterRoughing / 2 - myFab.dblToolDiameterRoughing / 2
-            If myFab.a_Surfaces_to_Cut = enmCutSurface.Center_only Then
+            If myFab.a_Surfaces_to_Cut = enmCutSurface.Center_only And boolBiggerRougherBarrel Then
                 stmWriter.WriteLine(myFab.strNCSubHead & myFab.strRoughCutCenter("") & myFab.strNCSubTail & myFab.strNCEOB)
                 Process_G_Code_Barrel(stmWriter, myFab, myPath, myFab.d_Mill_Direction, 0, CutSurface.Center, intOffsetIndex, db, myFab.dblFeedRateRoughing)
                 If myFab.h_Use_G93 Then
