@@ -1,0 +1,208 @@
+Imports System.ComponentModel
+Imports System.Reflection
+Imports System.Text.RegularExpressions
+
+''' <summary>The Fabrication menu jobs run from the main window, then the NC text rules of the controllers.</summary>
+Public Class FabricationTests
+    Private Shared ReadOnly strDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "BraleNexFabTests")).FullName
+
+#Region "Helpers"
+    ''' <summary>Adds a cam through the Insert menu with one path on the surface; a separation makes it a dual follower path.</summary>
+    Private Shared Function NewPath(surface As PathSurface, Optional dblDualSeparation As Double = 0) As frmBraleNex
+        Dim frm = TestStart.MainWindow()
+        If surface <= PathSurface.Bottom Then frm.mnuInsertBlankCylinder.PerformClick() Else frm.mnuInsertBlankCube.PerformClick()
+        Dim items = {frm.mnuInsertPathCylinderSurface, frm.mnuInsertPathTopSurface, frm.mnuInsertPathBottomSurface, frm.mnuInsertPathUpperSurface, frm.mnuInsertPathLowerSurface}
+        items(surface).PerformClick()
+        objActivePath.dblDualFollowerSeparation = dblDualSeparation
+        Return frm
+    End Function
+
+    ''' <summary>Answers the next modal window from a timer, as a user would.</summary>
+    Private Shared Sub AnswerNext(answer As Action(Of Form))
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim dlg = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                               If dlg Is Nothing Then Exit Sub
+                               t.Stop()
+                               answer(dlg)
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Types the file name into the open or save dialog and presses its Open/Save button.</summary>
+    Private Shared Sub AnswerFile(dialog As FileDialog, strFile As String)
+        Dim bf = BindingFlags.NonPublic Or BindingFlags.Instance
+        AnswerNext(Sub(f)
+                       CType(GetType(FileDialog).GetField("fileNameComboBox", bf).GetValue(dialog), ComboBox).Text = strFile
+                       GetType(FileDialog).GetMethod("OnClickOpenSaveButton", bf).Invoke(dialog, {Nothing, EventArgs.Empty})
+                   End Sub)
+    End Sub
+
+    Private Shared Sub AnswerMessage(result As DialogResult)
+        AnswerNext(Sub(f) f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = result.ToString).PerformClick())
+    End Sub
+
+    ''' <summary>Fabrication > Process NC File into a new file; returns its lines.</summary>
+    Private Shared Function ProcessNCFile(frm As frmBraleNex, strName As String) As String()
+        Dim strFile = Path.Combine(strDir, strName & ".nc")
+        File.Delete(strFile)
+        AnswerFile(frm.SaveFileDialog1, strFile)
+        frm.mnuFabricationProcessNCFile.PerformClick()
+        Return File.ReadAllLines(strFile)
+    End Function
+
+    ''' <summary>Subprogram calls and subprogram labels of a program, by the controller's call and label forms.</summary>
+    Private Shared Function CallsAndLabels(nc As String(), fab As Fabrication) As String()()
+        Dim calls = nc.Where(Function(l) l.StartsWith(fab.strNCJump)).Select(Function(l) l.Substring(fab.strNCJump.Length)).Distinct.ToArray
+        Dim iEnd = Array.FindIndex(nc, Function(l) l.StartsWith(fab.strNCEndOfProg))
+        Dim labels = nc.Skip(iEnd + 1).Where(Function(l) l.StartsWith(fab.strNCSubHead) AndAlso l.EndsWith(fab.strNCSubTail)) _
+            .Select(Function(l) l.Substring(fab.strNCSubHead.Length, l.Length - fab.strNCSubHead.Length - fab.strNCSubTail.Length)).ToArray
+        Return {calls, labels}
+    End Function
+#End Region
+
+#Region "Jobs"
+    <Fact>
+    Public Sub ActivateFabricationShowsThePathSettingsForEditing()
+        Dim frm = NewPath(PathSurface.Cylinder)
+        frm.mnuFabricationActivateFabrication.PerformClick()
+        Assert.Same(objActivePath.objFabrication, frm.grdData.SelectedObject)
+        Dim props = TypeDescriptor.GetProperties(frm.grdData.SelectedObject).Cast(Of PropertyDescriptor).Where(Function(p) p.IsBrowsable)
+        Assert.Contains(props, Function(p) p.Name = "dblToolDiameterRoughing")
+        Assert.DoesNotContain(props, Function(p) p.Name = "strNCEOB")
+        props.First(Function(p) p.Name = "a_Machine_Controller").SetValue(frm.grdData.SelectedObject, enmMachineController.HAAS)
+        Assert.Equal("(", objActivePath.objFabrication.strNCCommentStart)
+    End Sub
+
+    <Fact>
+    Public Sub ProcessNCFileWritesTheProgramOfTheActivePath()
+        Dim frm = NewPath(PathSurface.Cylinder)
+        Dim nc = ProcessNCFile(frm, "job")
+        Assert.Contains("* MACHINE CONTROLLER: Generic_G_Code", nc)
+        Assert.Contains("* ROUGH CUTTER DIA= 0.25", nc)
+        Assert.Contains("M30 (End of Program)", nc)
+    End Sub
+
+    <Fact>
+    Public Sub SaveFabricationAsThenOpenSavedFabricationRestoresTheSettings()
+        Dim frm = NewPath(PathSurface.Top)
+        frm.mnuFabricationActivateFabrication.PerformClick()
+        objActivePath.objFabrication.a_Machine_Controller = enmMachineController.Heidenhain
+        objActivePath.objFabrication.dblToolDiameterFinishing = 0.375
+        Dim strFile = Path.Combine(strDir, "saved.ctxfab")
+        File.Delete(strFile)
+        AnswerFile(frm.SaveFileDialog1, strFile)
+        frm.mnuFabricationSaveFabricationAs.PerformClick()
+        objActivePath.objFabrication = New Fabrication
+        frm.mnuFabricationActivateFabrication.PerformClick()
+        AnswerFile(frm.OpenFileDialog1, strFile)
+        frm.mnuFabricationOpenSavedFabrication.PerformClick()
+        Assert.Equal(enmMachineController.Heidenhain, objActivePath.objFabrication.a_Machine_Controller)
+        Assert.Equal(0.375, objActivePath.objFabrication.dblToolDiameterFinishing)
+        Assert.Same(objActivePath.objFabrication, frm.grdData.SelectedObject)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsDefaultThenOpenDefaultFabricationRestoresTheSettings()
+        Dim frm = NewPath(PathSurface.Upper)
+        Dim strDefault = Application.UserAppDataPath & "\default.ctxfab"
+        Try
+            frm.mnuFabricationActivateFabrication.PerformClick()
+            objActivePath.objFabrication.a_Machine_Controller = enmMachineController.MAZAK
+            objActivePath.objFabrication.intNumberofPassesFinishing = 3
+            AnswerMessage(DialogResult.Yes)
+            frm.mnuFabricationSaveAsDefaultFabrication.PerformClick()
+            objActivePath.objFabrication = New Fabrication
+            frm.mnuFabricationActivateFabrication.PerformClick()
+            frm.mnuFabricationOpenDefaultFabrication.PerformClick()
+            Assert.Equal(enmMachineController.MAZAK, objActivePath.objFabrication.a_Machine_Controller)
+            Assert.Equal(3, objActivePath.objFabrication.intNumberofPassesFinishing)
+            ' A new path starts from the default too.
+            frm.mnuInsertPathUpperSurface.PerformClick()
+            Assert.Equal(enmMachineController.MAZAK, objActivePath.objFabrication.a_Machine_Controller)
+        Finally
+            File.Delete(strDefault)
+        End Try
+    End Sub
+#End Region
+
+#Region "NC writers and controller rules"
+    ''' <summary>Each surface and follower writer: every cut choice gives a program whose subprogram calls all have their subprogram, once.</summary>
+    <Theory>
+    <InlineData(PathSurface.Cylinder, 0.0, False)>
+    <InlineData(PathSurface.Cylinder, 1.5, False)>
+    <InlineData(PathSurface.Cylinder, 0.0, True)>
+    <InlineData(PathSurface.Cylinder, 1.5, True)>
+    <InlineData(PathSurface.Bottom, 0.0, False)>
+    <InlineData(PathSurface.Top, 1.5, False)>
+    <InlineData(PathSurface.Lower, 0.0, False)>
+    <InlineData(PathSurface.Upper, 1.5, False)>
+    Public Sub EveryCutChoiceCallsOnlyWrittenSubprograms(surface As PathSurface, dblDualSeparation As Double, blnOscillating As Boolean)
+        Dim frm = NewPath(surface, dblDualSeparation)
+        If blnOscillating Then objActivePath.Follower_Type = FollowerType.Oscillating
+        Dim fab = objActivePath.objFabrication
+        Dim intCalls = 0
+        For Each surfaces As enmCutSurface In [Enum].GetValues(GetType(enmCutSurface))
+            For Each cuts As enmCuts In [Enum].GetValues(GetType(enmCuts))
+                fab.a_Surfaces_to_Cut = surfaces
+                fab.b_Cuts = cuts
+                Dim cl = CallsAndLabels(ProcessNCFile(frm, surface.ToString & dblDualSeparation & blnOscillating & surfaces & cuts), fab)
+                Assert.Empty(cl(0).Except(cl(1)))
+                Assert.Equal(cl(1).Length, cl(1).Distinct.Count)
+                intCalls += cl(0).Length
+            Next
+        Next
+        Assert.True(intCalls > 0)
+    End Sub
+
+    ''' <summary>The dual linear writer cuts the first (upper) wall half a separation lower and the second (lower) wall half a separation higher.</summary>
+    <Fact>
+    Public Sub DualLinearPathCutsEachWallAlongItsOwnFollower()
+        Dim frm = NewPath(PathSurface.Upper)
+        Dim nc = ProcessNCFile(frm, "single")
+        objActivePath.dblDualFollowerSeparation = 1.5
+        Dim ncDual = ProcessNCFile(frm, "dual")
+        Assert.Contains("* DUAL FOLLOWER SEPARATION= 1.5", ncDual)
+        Dim Y = Function(lines As String(), strLabel As String) Val(Regex.Match(lines(Array.IndexOf(lines, strLabel) + 1), "Y(\S+)").Groups(1).Value)
+        Assert.Equal(-0.75, Y(ncDual, "O2301") - Y(nc, "O2301"), 3)
+        Assert.Equal(0.75, Y(ncDual, "O2401") - Y(nc, "O2401"), 3)
+    End Sub
+
+    ''' <summary>Each controller's program start, main program end, last line, comments, subprogram label, call and return.</summary>
+    <Theory>
+    <InlineData(enmMachineController.Generic_G_Code, "%", "M30 (End of Program)", "M99", "* MACHINE CONTROLLER: Generic_G_Code", "O1100", "M98 P1100")>
+    <InlineData(enmMachineController.HAAS, "%", "M30 (End Of Program)", "%", "(MACHINE CONTROLLER: HAAS)", "N1100", "M97 P1100")>
+    <InlineData(enmMachineController.Heidenhain, "BEGIN PGM heidenhain", "END PGM heidenhain", "LBL 0", "; MACHINE CONTROLLER: Heidenhain", "LBL ""RoughCutCenter""", "CALL LBL ""RoughCutCenter""")>
+    Public Sub ControllerProgramFrameCommentsAndSubprograms(controller As enmMachineController, strStart As String, strEnd As String, strLast As String, strComment As String, strLabel As String, strCall As String)
+        Dim frm = NewPath(PathSurface.Cylinder)
+        Dim fab = objActivePath.objFabrication
+        fab.a_Machine_Controller = controller
+        Dim nc = ProcessNCFile(frm, controller.ToString.ToLower.Replace("_g_code", ""))
+        Assert.Contains(strStart, nc.TakeWhile(Function(l) Not l.StartsWith("G")))
+        Dim iEnd = Array.FindIndex(nc, Function(l) l.StartsWith(fab.strNCEndOfProg))
+        Assert.Equal(strEnd, nc(iEnd))
+        Assert.Equal(strLast, nc.Last)
+        Assert.Contains(strComment, nc)
+        Assert.InRange(Array.IndexOf(nc, strCall), 0, iEnd)
+        Dim iLabel = Array.IndexOf(nc, strLabel)
+        Assert.True(iLabel > iEnd)
+        Assert.Equal(fab.strNCRET, nc.Skip(iLabel + 1).First(Function(l) l = fab.strNCRET OrElse l.StartsWith(fab.strNCSubHead)))
+    End Sub
+    ''' <summary>MAZAK: N numbers from 100 by 2, no empty comments, calls jump to the N number of their label.</summary>
+    <Fact>
+    Public Sub MazakProgramIsNumberedAndCallsJumpToLabelLines()
+        Dim frm = NewPath(PathSurface.Cylinder)
+        objActivePath.objFabrication.a_Machine_Controller = enmMachineController.MAZAK
+        Dim nc = ProcessNCFile(frm, "mazak")
+        For i = 0 To nc.Length - 1
+            Assert.StartsWith("N" & (100 + 2 * i) & " ", nc(i).TrimStart(ChrW(&HFEFF)))
+        Next
+        Assert.DoesNotContain(nc, Function(l) l.EndsWith(" ()"))
+        Dim calls = nc.Select(Function(l) Regex.Match(l, "M98 H(\d+) \((\w+)\)$")).Where(Function(m) m.Success).ToArray
+        Assert.NotEmpty(calls)
+        For Each m In calls
+            Assert.Contains("N" & m.Groups(1).Value & " (" & m.Groups(2).Value & ")", nc)
+        Next
+    End Sub
+#End Region
+End Class
