@@ -121,7 +121,7 @@ Partial Public Class frmBraleNex
                 CapturePicWindow()       ' capture the image
 
                 System.Windows.Forms.Clipboard.SetDataObject(m_Image)
-                strFileName = strFolderPath & "\cam" & Format(i8, "000") & ".jpg"
+                strFileName = System.IO.Path.Combine(strFolderPath, "cam" & Format(i8, "000") & ".jpg")
                 m_Image.Save(strFileName, System.Drawing.Imaging.ImageFormat.Jpeg)
 
             Next
@@ -147,7 +147,7 @@ Partial Public Class frmBraleNex
         Dim dc1 As IntPtr = picGraphics.GetHdc
         Dim dc2 As IntPtr = g.GetHdc
 
-        BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -2, -2, &HCC0020)
+        GDI32.BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -2, -2, &HCC0020)
 
         picGraphics.ReleaseHdc(dc1)
         g.ReleaseHdc(dc2)
@@ -169,7 +169,7 @@ Partial Public Class frmBraleNex
         Dim dc1 As IntPtr = formGraphics.GetHdc
         Dim dc2 As IntPtr = g.GetHdc
 
-        BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -4, -24, &HCC0020)
+        GDI32.BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -4, -24, &HCC0020)
 
         formGraphics.ReleaseHdc(dc1)
         g.ReleaseHdc(dc2)
@@ -192,7 +192,7 @@ Partial Public Class frmBraleNex
         Dim dc1 As IntPtr = picGraphics.GetHdc
         Dim dc2 As IntPtr = g.GetHdc
 
-        BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -2, -2, &HCC0020)
+        GDI32.BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -2, -2, &HCC0020)
 
         picGraphics.ReleaseHdc(dc1)
         g.ReleaseHdc(dc2)
@@ -216,7 +216,7 @@ Partial Public Class frmBraleNex
         CaptureForm1()
         System.Windows.Forms.Clipboard.SetDataObject(m_Image)
         ' Save the image to the user's application data folder under the name Save1.bmp
-        strFile2Save = System.Windows.Forms.Application.UserAppDataPath & "\" & "Save1.bmp"
+        strFile2Save = System.IO.Path.Combine(System.Windows.Forms.Application.UserAppDataPath, "Save1.bmp")
         m_Image.Save(strFile2Save, System.Drawing.Imaging.ImageFormat.Bmp)
 
         ' Open the image in its default program
@@ -245,7 +245,7 @@ Partial Public Class frmBraleNex
             CapturePicScreen()
 
             System.Windows.Forms.Clipboard.SetDataObject(m_Image)
-            strFile2Save = System.Windows.Forms.Application.UserAppDataPath & "\" & "Save" & Format(dblPosition, "000") & ".bmp"
+            strFile2Save = System.IO.Path.Combine(System.Windows.Forms.Application.UserAppDataPath, "Save" & Format(dblPosition, "000") & ".bmp")
             m_Image.Save(strFile2Save, System.Drawing.Imaging.ImageFormat.Bmp)
 
         Next dblPosition

@@ -168,10 +168,10 @@ Public Class frmCadEditModels
                 ' Each value is the bore radius at the face plus the bore chamfer: for example,
                 ' 0.5 + 0.03 = 0.53.
                 Dim dblNewTopBoreDiameter As Double
-                dblNewTopBoreDiameter = .dblBoreRadiusAtFace(True)
+                dblNewTopBoreDiameter = .dblBoreRadiusAtFace(CType(objPartCI, CamBlankCylinder), True)
                 dblNewTopBoreDiameter += .dblBoreChamfer
                 Dim dblNewBottomBoreDiameter As Double
-                dblNewBottomBoreDiameter = .dblBoreRadiusAtFace(True)
+                dblNewBottomBoreDiameter = .dblBoreRadiusAtFace(CType(objPartCI, CamBlankCylinder), False)
                 dblNewBottomBoreDiameter += .dblBoreChamfer
             End With
         End If
@@ -209,6 +209,9 @@ Public Class frmCadEditModels
         ' AliceBlue marks the main view while the dialog is open; FormClosing restores the colour
         ' from the options.
         frmBraleNex.picScreen.BackColor = Color.AliceBlue
+        ' Cancel copies the snapshot taken here back into the cam being edited.
+        objChance = objActiveComponent
+        If objChance IsNot Nothing Then MakeDuplicate(objChance)
         Me.Width = 540
         Me.Height = 135
     End Sub
@@ -239,10 +242,12 @@ Public Class frmCadEditModels
     End Function
 
     ''' <summary>
+    ''' Links the active CAD document to the cam; Update CAD is offered once they are linked.
     ''' blnRecalculate is set before Refresh, because Refresh paints synchronously and the repaint
     ''' must see the flag. The view is then set to isometric and zoomed to fit.
     ''' </summary>
     Private Sub btnReload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReload.Click
+        btnUpdateCAD.Enabled = LinkToCADPart(GetCAD(True, False)?.ActiveDocument, "")
         blnRecalculate = True
         frmBraleNex.picScreen.Refresh()
         frmBraleNex.subIsometric()
@@ -370,7 +375,7 @@ Public Class frmCadEditModels
                                                            objCyl.LengthUnits, objCyl.dblHubDiameterSide(1), objCyl.Inch * 2, _
                                                            objCyl, "HubSketchSide1")
                         strInfo &= Get_N_Check(CADDoc, strConfig, "Hub Bottom Side Projection", "HubFace1", _
-                                                           objCyl.LengthUnits, objCyl.dblHubFace(1), objCyl.Inch, _
+                                                           objCyl.LengthUnits, objCyl.dblHubProjectionSide(1), objCyl.Inch, _
                                                            objCyl, "HubSketchSide1")
                         ' The top-side calls reuse the bottom-side dimension names. Only the
                         ' sketch name HubSketchSide2 and the target index 2 differ.
@@ -381,7 +386,7 @@ Public Class frmCadEditModels
                                                            objCyl.LengthUnits, objCyl.dblHubDiameterSide(2), objCyl.Inch * 2, _
                                                            objCyl, "HubSketchSide2")
                         strInfo &= Get_N_Check(CADDoc, strConfig, "Hub Top Side Projection", "HubFace1", _
-                                                           objCyl.LengthUnits, objCyl.dblHubFace(2), objCyl.Inch, _
+                                                           objCyl.LengthUnits, objCyl.dblHubProjectionSide(2), objCyl.Inch, _
                                                            objCyl, "HubSketchSide2")
 
                         strInfo = strCustomInfo(CADDoc, strConfig, False, "Mounting Bushing Side")
@@ -698,22 +703,20 @@ Public Class frmCadEditModels
                                 strInfo = strCustomInfo(CADDoc, strConfig, False, strHeader & ".Velocity CV")
                                 ExtractVelocityValue(strInfo, objCS.CV.dblVelocityCV, 5, objCyl.Units, blnValueOK)
                                 strMotionTypeTV = strCustomInfo(CADDoc, strConfig, False, strHeader & ".Motion Type CV")
-                                ' These cases compare the property text with the enum values
-                                ' themselves, not with their ToString() names, so the text is
-                                ' converted and matched as a number. If nothing matches,
-                                ' Motion_Type is left unchanged.
+                                ' The property text holds the motion type's name. If nothing
+                                ' matches, Motion_Type is left unchanged.
                                 Select Case strMotionTypeTV
-                                    Case ConfigureCV.MotionType.Constant_Acceleration
+                                    Case ConfigureCV.MotionType.Constant_Acceleration.ToString()
                                         objCS.CV.Motion_Type = ConfigureCV.MotionType.Constant_Acceleration
-                                    Case ConfigureCV.MotionType.Cycloidal
+                                    Case ConfigureCV.MotionType.Cycloidal.ToString()
                                         objCS.CV.Motion_Type = ConfigureCV.MotionType.Cycloidal
-                                    Case ConfigureCV.MotionType.Cycloidal_Harmonic
+                                    Case ConfigureCV.MotionType.Cycloidal_Harmonic.ToString()
                                         objCS.CV.Motion_Type = ConfigureCV.MotionType.Cycloidal_Harmonic
-                                    Case ConfigureCV.MotionType.Harmonic
+                                    Case ConfigureCV.MotionType.Harmonic.ToString()
                                         objCS.CV.Motion_Type = ConfigureCV.MotionType.Harmonic
-                                    Case ConfigureCV.MotionType.Harmonic_Cycloidal
+                                    Case ConfigureCV.MotionType.Harmonic_Cycloidal.ToString()
                                         objCS.CV.Motion_Type = ConfigureCV.MotionType.Harmonic_Cycloidal
-                                    Case ConfigureCV.MotionType.Modified_Sine
+                                    Case ConfigureCV.MotionType.Modified_Sine.ToString()
                                         objCS.CV.Motion_Type = ConfigureCV.MotionType.Modified_Sine
                                 End Select
                                 strInfo = strCustomInfo(CADDoc, strConfig, False, strHeader & ".Acceleration Angle CV")
@@ -1086,6 +1089,7 @@ Public Class frmCadEditModels
         Dim strPathName As String
         Dim m_prtDoc As SolidEdgePart.PartDocument = Nothing
         Dim objCad As SolidEdgeFramework.Application = CType(GetCAD(False, False), SolidEdgeFramework.Application)
+        If TypeOf objCad?.ActiveDocument Is SolidEdgePart.PartDocument Then m_prtDoc = objCad.ActiveDocument
         Dim intPaths As Integer
         If TypeOf m_prtDoc Is SolidEdgePart.PartDocument Then
             'This part is currently not a model part in CADPart, therefore 
@@ -1246,7 +1250,19 @@ Public Class frmCadEditModels
                                            ByVal objPartCI As Object, _
                                            ByRef intSegmentsInPath() As Integer, _
                                            ByRef intPaths As Integer)
-
+        ' The counts come back from the custom properties the part was created with: "n.Name
+        ' Path" for path n and "n.m.Motion Type" for its segment m.
+        Dim objCustom As Object = objCadPart.Properties("Custom")
+        intPaths = 0
+        Do While strCustomInfo(objCustom, "", False, (intPaths + 1).ToString & ".Name Path") <> "0"
+            intPaths += 1
+        Loop
+        ReDim intSegmentsInPath(intPaths - 1)
+        For intPath As Integer = 1 To intPaths
+            Do While strCustomInfo(objCustom, "", False, intPath.ToString & "." & (intSegmentsInPath(intPath - 1) + 1).ToString & ".Motion Type") <> "0"
+                intSegmentsInPath(intPath - 1) += 1
+            Loop
+        Next intPath
     End Sub
 
     Private Sub btnUpdateCAD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateCAD.Click
@@ -1395,6 +1411,43 @@ Public Class frmCadEditModels
             Next objCS
         Next objPT
         objCube = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Duplicate a cylinder object. The blank, hub, bore, keyway and material values are copied
+    ''' into sOut, and the saved paths replace its paths, so the cam reads as it did when the window
+    ''' opened.
+    ''' </summary>
+    Sub DuplicateCylinder(ByVal sIn As CamBlankCylinder, ByRef sOut As CamBlankCylinder)
+        sOut.dblBlankDiameter = sIn.dblBlankDiameter
+        sOut.dblBlankHeight = sIn.dblBlankHeight
+        sOut.dblBlankChamfer = sIn.dblBlankChamfer
+        sOut.dblBore = sIn.dblBore
+        sOut.dblBoreChamfer = sIn.dblBoreChamfer
+        sOut.dblRPM = sIn.dblRPM
+        sOut.Direction_Rotation = sIn.Direction_Rotation
+        sOut.Keyway = sIn.Keyway
+        sOut.dblKeywayAngle = sIn.dblKeywayAngle
+        sOut.dblKeyWidthD = sIn.dblKeyWidthD
+        sOut.dblKeyDepthE = sIn.dblKeyDepthE
+        sOut.Mounting_Split_Taper_Bushing = sIn.Mounting_Split_Taper_Bushing
+        sOut.Mounting_Bushing_Side = sIn.Mounting_Bushing_Side
+        sOut.sngBrinellHardness = sIn.sngBrinellHardness
+        sOut.sngCompressiveYieldStrengthPSI = sIn.sngCompressiveYieldStrengthPSI
+        sOut.sngModulusOfElasticityKSI = sIn.sngModulusOfElasticityKSI
+        sOut.sngPoissonsRatio = sIn.sngPoissonsRatio
+        sOut.sngSafeBendingStressPSI = sIn.sngSafeBendingStressPSI
+        sOut.sngSpecificWeightofMaterial = sIn.sngSpecificWeightofMaterial
+        sOut.sngTensileStrengthUltimatePSI = sIn.sngTensileStrengthUltimatePSI
+        sOut.sngX = sIn.sngX
+        sOut.sngY = sIn.sngY
+        sOut.sngZ = sIn.sngZ
+        For intSide As Short = 0 To 2
+            sOut.dblHubDiameterSide(intSide) = sIn.dblHubDiameterSide(intSide)
+            sOut.dblHubProjectionSide(intSide) = sIn.dblHubProjectionSide(intSide)
+            sOut.dblHubFilletSide(intSide) = sIn.dblHubFilletSide(intSide)
+        Next intSide
+        sOut.colPaths = sIn.colPaths
     End Sub
 
     Private Sub grdEditModels_PropertyValueChanged(ByVal s As Object, _

@@ -368,15 +368,15 @@ Public Class frmRegistration
 
     Public Function RegImageFilePath() As String
         If Default1.objRegistration.strPictureLocation = "" Then
-            Dim strImageFilePath As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments) & "\" & RegImageName()
+            Dim strImageFilePath As String = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments), RegImageName())
             Return strImageFilePath
         Else
-            Return Default1.objRegistration.strPictureLocation & "\" & RegImageName()
+            Return System.IO.Path.Combine(Default1.objRegistration.strPictureLocation, RegImageName())
         End If
     End Function
 
     Public Function RegImageFilePathAlternative() As String
-        Dim strImageFilePath As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonDocuments) & "\" & RegImageName()
+        Dim strImageFilePath As String = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonDocuments), RegImageName())
         Return strImageFilePath
     End Function
 
@@ -666,7 +666,7 @@ Public Class frmRegistration
     End Sub
 
     Private Sub btnReadLicense_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadLicense.Click
-        Dim strLicenseFilePath As String = Application.StartupPath & "\LicenseCT64.txt"
+        Dim strLicenseFilePath As String = System.IO.Path.Combine(Application.StartupPath, "LicenseCT64.txt")
         If System.IO.File.Exists(strLicenseFilePath) Then
             Try
                 System.Diagnostics.Process.Start(strLicenseFilePath)
@@ -853,7 +853,7 @@ Public Class frmRegistration
     End Sub
 
     Private Sub picRegistrationImage_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles [picRegistrationImage].DoubleClick
-        Process.Start("explorer.exe", System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments))
+        Process.Start(System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments))
 
     End Sub
 
