@@ -17,11 +17,11 @@ Public Class FabricationTests
         Return frm
     End Function
 
-    ''' <summary>Answers the next modal window from a timer, as a user would.</summary>
-    Private Shared Sub AnswerNext(answer As Action(Of Form))
+    ''' <summary>Answers the dialog the program shows next, as a user would, once it is up.</summary>
+    Private Shared Sub AnswerNext(isDialog As Func(Of Form, Boolean), answer As Action(Of Form))
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
-                               Dim dlg = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                               Dim dlg = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso isDialog(f))
                                If dlg Is Nothing Then Exit Sub
                                t.Stop()
                                answer(dlg)
@@ -32,14 +32,16 @@ Public Class FabricationTests
     ''' <summary>Types the file name into the open or save dialog and presses its Open/Save button.</summary>
     Private Shared Sub AnswerFile(dialog As FileDialog, strFile As String)
         Dim bf = BindingFlags.NonPublic Or BindingFlags.Instance
-        AnswerNext(Sub(f)
+        AnswerNext(Function(f) f Is GetType(FileDialog).GetField("form", bf).GetValue(dialog),
+                   Sub(f)
                        CType(GetType(FileDialog).GetField("fileNameComboBox", bf).GetValue(dialog), ComboBox).Text = strFile
                        GetType(FileDialog).GetMethod("OnClickOpenSaveButton", bf).Invoke(dialog, {Nothing, EventArgs.Empty})
                    End Sub)
     End Sub
 
     Private Shared Sub AnswerMessage(result As DialogResult)
-        AnswerNext(Sub(f) f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = result.ToString).PerformClick())
+        AnswerNext(Function(f) f.GetType.Name = "MessageBoxForm",
+                   Sub(f) f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = result.ToString).PerformClick())
     End Sub
 
     ''' <summary>Fabrication > Process NC File into a new file; returns its lines.</summary>
