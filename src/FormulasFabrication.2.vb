@@ -160,8 +160,8 @@ Partial Module FormulasFabrication
         sw = Nothing
 
         ' The file is overwritten, not appended to. Every line is already held in lst_strings, so
-        ' nothing is lost by truncating it.
-        sw = My.Computer.FileSystem.OpenTextFileWriter(strFileName, False)
+        ' nothing is lost by truncating it. No byte order mark, as the NC writers write none.
+        sw = My.Computer.FileSystem.OpenTextFileWriter(strFileName, False, New System.Text.UTF8Encoding(False))
 
         ' Reset the flag so the second pass again starts in the main program.
         bolEndOfProgram = False

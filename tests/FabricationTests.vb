@@ -197,7 +197,7 @@ Public Class FabricationTests
         objActivePath.objFabrication.a_Machine_Controller = enmMachineController.MAZAK
         Dim nc = ProcessNCFile(frm, "mazak")
         For i = 0 To nc.Length - 1
-            Assert.StartsWith("N" & (100 + 2 * i) & " ", nc(i).TrimStart(ChrW(&HFEFF)))
+            Assert.StartsWith("N" & (100 + 2 * i) & " ", nc(i))
         Next
         Assert.DoesNotContain(nc, Function(l) l.EndsWith(" ()"))
         Dim calls = nc.Select(Function(l) Regex.Match(l, "M98 H(\d+) \((\w+)\)$")).Where(Function(m) m.Success).ToArray
