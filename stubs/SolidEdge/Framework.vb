@@ -85,9 +85,10 @@ Namespace SolidEdgeFramework
             Return Logged(Properties("Custom")(Name), Me, "Item", Name)
         End Function
 
-        ''' <summary>The stand-in writes no model file: the document only takes the name.</summary>
+        ''' <summary>Takes the name and writes a file there holding the document's log name, so an assembly can place it.</summary>
         Public Sub SaveAs(NewName As String)
             m_strFullName = NewName
+            File.WriteAllText(NewName, ToString())
             Logged(NewName, Me, "SaveAs", NewName)
         End Sub
     End Class
