@@ -27,7 +27,10 @@ Public Class CadTests
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
                                    If f.GetType.FullName.Contains("MessageBox") Then f.Close()
-                                   If TypeOf f Is frmCreateModels AndAlso f.Visible Then CType(f, frmCreateModels).btnOK.PerformClick()
+                                   If TypeOf f Is frmCreateModels AndAlso f.Visible AndAlso f.Tag Is Nothing Then
+                                       f.Tag = "OK"
+                                       f.BeginInvoke(Sub() CType(f, frmCreateModels).btnOK.PerformClick())
+                                   End If
                                Next
                            End Sub
         t.Start()
