@@ -1419,6 +1419,10 @@ Public Class frmCadEditModels
     ''' opened.
     ''' </summary>
     Sub DuplicateCylinder(ByVal sIn As CamBlankCylinder, ByRef sOut As CamBlankCylinder)
+        ' Units first: switching them rescales sOut, and the saved values below then replace it.
+        sOut.Units = sIn.Units
+        sOut.Axis = sIn.Axis
+        sOut.Color_Cam_Blank = sIn.Color_Cam_Blank
         sOut.dblBlankDiameter = sIn.dblBlankDiameter
         sOut.dblBlankHeight = sIn.dblBlankHeight
         sOut.dblBlankChamfer = sIn.dblBlankChamfer
@@ -1432,6 +1436,8 @@ Public Class frmCadEditModels
         sOut.dblKeyDepthE = sIn.dblKeyDepthE
         sOut.Mounting_Split_Taper_Bushing = sIn.Mounting_Split_Taper_Bushing
         sOut.Mounting_Bushing_Side = sIn.Mounting_Bushing_Side
+        sOut.Mounting_Bushing_Modeling = sIn.Mounting_Bushing_Modeling
+        sOut.Standard_set_screw = sIn.Standard_set_screw
         sOut.sngBrinellHardness = sIn.sngBrinellHardness
         sOut.sngCompressiveYieldStrengthPSI = sIn.sngCompressiveYieldStrengthPSI
         sOut.sngModulusOfElasticityKSI = sIn.sngModulusOfElasticityKSI
