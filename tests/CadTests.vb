@@ -5,12 +5,12 @@
 Public Class CadTests
 
     ''' <summary>A main window behind the check, one cylinder cam with a two-segment path on its cylinder surface, a part template set.</summary>
-    Private Shared Function NewCylinderCam(Optional surface As PathSurface = PathSurface.Cylinder) As CamBlankCylinder
+    Private Shared Function NewCylinderCam() As CamBlankCylinder
         Dim frm As frmBraleNex = TestStart.MainWindow()
         BraleNex.My.MyProject.Forms.frmCreateModels = Nothing
         colComponents.Clear()
         frm.AddBlank(True)
-        frm.InsertPath(surface)
+        frm.InsertPath(PathSurface.Cylinder)
         Dim seg As New CamPathSegment With {.dblStartAngle = 90, .dblEndAngle = 180, .enmMotionType = SegmentType.Dwell}
         seg.dblStartOffset = objActivePath.colSegments(1).dblEndOffset
         seg.dblEndOffset = seg.dblStartOffset
