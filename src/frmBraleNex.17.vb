@@ -129,8 +129,9 @@ Partial Public Class frmBraleNex
                 'Find a unique path name for non-multiaxis paths.
 
                 For Each objCamPathTemp As CamPath In objActiveComponent.colpaths
-                    If objCamPathTemp.strName = OpenFileDialog1.FileName Then
-                        OpenFileDialog1.FileName = CStr(objActiveComponent.colpaths.count + 1) & OpenFileDialog1.FileName
+                    If objCamPathTemp.strName = objPath.strName Then
+                        objPath.strName = CStr(objActiveComponent.colpaths.count + 1) & objPath.strName
+                        objActivePath = objPath     ' renaming refreshes the selector, which picks the old path
                     End If
                 Next
 

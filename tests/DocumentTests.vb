@@ -127,7 +127,7 @@ Public Class DocumentTests
         Assert.Equal(Segments(objActivePath), Segments(saved))
         Give(F("path1.ctxpth"))
         frm.mnuAddPathFromFile.PerformClick()
-        Assert.Equal(2, objActiveComponent.colPaths.Count)
+        Assert.Equal({"Path1", "2Path1"}, CType(objActiveComponent.colPaths, Collection).Cast(Of CamPath).Select(Function(p) p.strName))
         Assert.Equal("Cylinder", objActivePath.Path_Surface)
     End Sub
 
