@@ -7,9 +7,11 @@ Imports BraleNex.Default1
 Public Class DocumentTests
     Implements IClassFixture(Of DocumentsBesideHost)
     Private ReadOnly frm As frmBraleNex = TestStart.MainWindow()
-    Friend Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "BraleNexDocs" & Process.GetCurrentProcess().Id)).FullName
+    Friend Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "BraleNexDocs")).FullName
 
     Public Sub New()
+        frm.OpenFileDialog1.InitialDirectory = Dir
+        frm.SaveFileDialog1.InitialDirectory = Dir
         Give(DialogResult.No)
         frm.mnuFileNew.PerformClick()
     End Sub
@@ -27,16 +29,16 @@ Public Class DocumentTests
         Tmr.Start()
     End Sub
 
-    Private Shared Sub Answer() Handles Tmr.Tick
-        For Each dlg In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToArray()
-            If dlg.GetType().Name = "MessageBoxForm" Then
-                Shown.Add(dlg.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg))
-                dlg.DialogResult = If(Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is DialogResult, Answers.Dequeue(), DialogResult.OK)
-            ElseIf dlg.GetType().Name = "DialogForm" AndAlso Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is String Then
-                dlg.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Answers.Dequeue()
-                CType(dlg.AcceptButton, Button).PerformClick()
-            End If
-        Next
+    Private Shared Sub Answer() Handles Tmr.Tick     ' one dialog a tick, message boxes first
+        Dim dlg = Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).OrderBy(Function(x) x.GetType().Name <> "MessageBoxForm").FirstOrDefault()
+        If dlg Is Nothing Then Return
+        If dlg.GetType().Name = "MessageBoxForm" Then
+            Shown.Add(dlg.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg))
+            dlg.DialogResult = If(Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is DialogResult, Answers.Dequeue(), DialogResult.OK)
+        ElseIf dlg.GetType().Name = "DialogForm" AndAlso Answers.Count > 0 AndAlso TypeOf Answers.Peek() Is String Then
+            dlg.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Answers.Dequeue()
+            dlg.BeginInvoke(New Action(AddressOf CType(dlg.AcceptButton, Button).PerformClick))    ' after this tick, to answer what it asks
+        End If
     End Sub
 
     ''' <summary>A blank (cylinder or cube) with one path of two segments on the given surface, named name, its file in Dir.</summary>
@@ -57,6 +59,10 @@ Public Class DocumentTests
         Using s As New FileStream(file, FileMode.Open)
             Return New SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File)).Deserialize(s)
         End Using
+    End Function
+
+    Private Shared Function Columns(name As String) As Integer()
+        Return File.ReadAllLines(name).Select(Function(l) l.Split(vbTab).Length).Distinct().ToArray()
     End Function
 
     Private Shared Function Names() As String()
@@ -325,7 +331,7 @@ Public Class DocumentTests
     End Sub
 
     <Fact>
-    Public Sub DataSheetDisplacementAndXYAsText()
+    Public Sub DataSheetDisplacementXYAndXYZAsText()
         Cam("text", PathSurface.Upper)
         Give(F("sheet.txt"))
         frm.mnuToolsCreateNewDataTextFile.PerformClick()
@@ -335,7 +341,11 @@ Public Class DocumentTests
         frm.mnuToolsCreateTextXYFile.PerformClick()
         Assert.Contains("FOLLOWER SPECIFICATION: TRANSLATING", File.ReadAllText(F("sheet.txt")))
         Assert.True(File.ReadAllLines(F("disp.txt")).Length > 90)
-        Assert.True(File.ReadAllLines(F("xy.txt")).All(Function(l) l.Split(vbTab).Length = 2))
+        Assert.Equal({2}, Columns(F("xy.txt")))
+        Cam("xyz", PathSurface.Cylinder)
+        Give(F("xyz.txt"))
+        frm.mnuToolsCreateTextXYFile.PerformClick()
+        Assert.Equal({3}, Columns(F("xyz.txt")))
     End Sub
 
     <Fact>
@@ -344,8 +354,7 @@ Public Class DocumentTests
         For Each b In Directory.GetFiles(Path.GetTempPath(), "Excel-stand-in Book*.txt") : File.Delete(b) : Next
         Give(DialogResult.Yes)
         frm.mnuToolsCreateExcelXYFile.PerformClick()
-        Dim rows = File.ReadAllLines(Directory.GetFiles(Path.GetTempPath(), "Excel-stand-in Book*.txt").Single())
-        Assert.True(rows.Skip(1).All(Function(r) r.Split(vbTab).Length = 3))
+        Assert.Equal({1, 3}, Columns(Directory.GetFiles(Path.GetTempPath(), "Excel-stand-in Book*.txt").Single()))   ' sheet line, x y z
     End Sub
 
     <Fact>
@@ -456,6 +465,7 @@ Public Class DocumentsBesideHost
     End Function
 
     Public Sub New()
+        For Each made In Directory.GetFiles(DocumentTests.Dir) : File.Delete(made) : Next
         For Each n In m_strCopied
             Dim strFrom = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, n)
             If Directory.Exists(strFrom) Then My.Computer.FileSystem.CopyDirectory(strFrom, Beside(n)) Else File.Copy(strFrom, Beside(n))
@@ -463,7 +473,7 @@ Public Class DocumentsBesideHost
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(DocumentTests.Dir, True)
+        For Each made In Directory.GetFiles(DocumentTests.Dir) : File.Delete(made) : Next
         For Each n In m_strCopied
             If Directory.Exists(Beside(n)) Then Directory.Delete(Beside(n), True) Else File.Delete(Beside(n))
         Next
