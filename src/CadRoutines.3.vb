@@ -6,7 +6,7 @@ Partial Module CadRoutines
     ''' <summary>
     ''' The profile DrawSketch has just inserted; DrawSketchEntitiesOnly draws into it.
     ''' </summary>
-    Private m_objOpenSketch As Object
+    Friend m_objOpenSketch As Object
     ''' <summary>
     ''' Inserts a new profile on objRefPlane, or on the base plane Plane when objRefPlane is Nothing,
     ''' draws the entities of Col into it, names it strSketchName and returns it. When an axis line

@@ -30,7 +30,7 @@ Public Class frmCadEditModels
 
         If TypeOf objPartCI Is CamBlankCube Then
             With CType(objPartCI, CamBlankCube)
-
+                RedrawSketch(objCadPart, strSketchName, .PartCAD.SketchExtrudeBase.SketchCI.Entities, CadScale(objPartCI, CadUnits.ciIN))
             End With
         End If
 
@@ -50,7 +50,7 @@ Public Class frmCadEditModels
 
         If TypeOf objPartCI Is CamBlankCylinder Then
             With CType(objPartCI, CamBlankCylinder)
-
+                RedrawSketch(objCadPart, strSketchName, .PartCAD.SketchRevolveBase.SketchCI.Entities, CadScale(objPartCI, CadUnits.ciIN))
             End With
         End If
 
@@ -86,12 +86,36 @@ Public Class frmCadEditModels
         Dim strReticuX As String = ""
         Dim strReticuY As String = ""
         Dim strReturn As String = ""
+        strReturn = UpdateSketchWithSpline(objCadPart, mySketchCI, intPath, intSeg)
         Return strReturn
     End Function
+    ''' <summary>
+    ''' Redraws a segment's sketch, named as the create job names it: "Sketch-2-3" for segment 3
+    ''' of path 2, and index 0 for a "SingleSurface..." sketch.
+    ''' </summary>
     Private Function UpdateSketchWithSpline(ByVal objCadPart As Object, ByVal mySketchCI As SketchCI, _
                                                 ByVal intPath As Int16, ByVal intSeg As Int16)
+        If mySketchCI.SketchName.StartsWith("SingleSurface") Then intSeg = 0
+        RedrawSketch(objCadPart, mySketchCI.SketchName & "-" & intPath.ToString & "-" & intSeg.ToString, mySketchCI.Entities, _
+                     CadScale(objActiveComponent, CadUnits.ciIN))
         Return ""
     End Function
+
+    ''' <summary>
+    ''' Clears the part's profile named strSketchName, keeping its axis, and draws colEntities into
+    ''' it. A part without that profile, or no entities, is left as it is.
+    ''' </summary>
+    Private Sub RedrawSketch(ByVal objCadPart As Object, ByVal strSketchName As String, _
+                             ByVal colEntities As Collection, ByVal dblScale As Double)
+        If colEntities Is Nothing Then Exit Sub
+        For intIndex As Short = 1 To objCadPart.Sketches.Count
+            If GetSketchName(objCadPart, intIndex) = strSketchName Then
+                m_objOpenSketch = objCadPart.Sketches(intIndex).Profiles(1)
+                DeleteSketchEntities(objCadPart, m_objOpenSketch, True)
+                DrawSketchEntitiesOnly(objCadPart, colEntities, dblScale, 0)
+            End If
+        Next intIndex
+    End Sub
     Public Function Edit3PointPlane(ByVal objCad As Object, _
                                     ByVal objCadPart As Object, _
                                     ByVal dblPoints(,) As Double, _
@@ -105,6 +129,13 @@ Public Class frmCadEditModels
     End Function
 
     Public Function DeleteSketchEntities(ByVal objCadPart As Object, ByVal objSketch As Object, ByVal blnLeaveAxis As Boolean) As Boolean
+        ' Last first, so the positions still to be read stay in place. With blnLeaveAxis the
+        ' construction lines, the axis DrawSketch adds for a revolve, stay.
+        For Each colElements As Object In {objSketch.Lines2d, objSketch.Circles2d, objSketch.Arcs2d, objSketch.BSplineCurves2d}
+            For intIndex As Integer = colElements.Count To 1 Step -1
+                If Not (blnLeaveAxis And colElements(intIndex).Style.DashName <> "") Then colElements(intIndex).Delete()
+            Next intIndex
+        Next colElements
         Return True
     End Function
 
@@ -118,8 +149,8 @@ Public Class frmCadEditModels
         Dim blnCreateFeature As Boolean
 
         If TypeOf objPartCI Is CamBlankCylinder Then
-            With CType(objPartCI, CamBlankCylinder)
-
+            With CType(objPartCI, CamBlankCylinder).PartCAD.Keyway.SketchCI
+                RedrawSketch(objCadPart, .SketchName, .Entities, CadScale(objPartCI, CadUnits.ciIN))
             End With
         End If
 
@@ -139,8 +170,8 @@ Public Class frmCadEditModels
         Dim blnCreateFeature As Boolean
 
         If TypeOf objPartCI Is CamBlankCylinder Then
-            With CType(objPartCI, CamBlankCylinder)
-
+            With If(blnSide1, CType(objPartCI, CamBlankCylinder).PartCAD.HubRevolve1, CType(objPartCI, CamBlankCylinder).PartCAD.HubRevolve2).SketchCI
+                RedrawSketch(objCadPart, .SketchName, .Entities, CadScale(objPartCI, CadUnits.ciIN))
             End With
         End If
 
@@ -173,6 +204,8 @@ Public Class frmCadEditModels
                 Dim dblNewBottomBoreDiameter As Double
                 dblNewBottomBoreDiameter = .dblBoreRadiusAtFace(CType(objPartCI, CamBlankCylinder), False)
                 dblNewBottomBoreDiameter += .dblBoreChamfer
+                ' The bore profile is redrawn from the entities built on these diameters.
+                RedrawSketch(objCadPart, strSketchName, .PartCAD.TaperBoreRevolve.SketchCI.Entities, CadScale(objPartCI, CadUnits.ciIN))
             End With
         End If
 
@@ -186,6 +219,7 @@ Public Class frmCadEditModels
 
     Private Function GetSketchName(ByVal objCadPart As Object, ByVal intIndex As Short) As String
         Dim strSCName As String = ""
+        strSCName = objCadPart.Sketches(intIndex).Profiles(1).Name
         Return strSCName
     End Function
 

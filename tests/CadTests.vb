@@ -112,20 +112,27 @@ Public Class CadTests
     End Sub
 
     <Fact>
-    Public Sub EditCancelRestoresTheCamAndUpdateRewritesTheProperties()
+    Public Sub EditCancelRestoresTheCamAndUpdateRedrawsThePart()
         Dim cam = NewCylinderCam()
-        Answering(Sub() Create.CreatCADPart(1))
-        Dim diameter As Double = cam.dblBlankDiameter
+        cam.colPaths.Clear()
+        TestStart.MainWindow().InsertPath(PathSurface.Top)
+        Answering(Sub() Create.CreatCADPart(3))
+        Dim diameter As Double = cam.dblBlankDiameter, offset As Double = cam.colPaths(1).colSegments(1).dblEndOffset
         Dim edit As New frmCadEditModels
         edit.Show()
         cam.dblBlankDiameter = diameter * 2
-        cam.colPaths.Clear()
+        cam.colPaths(1).colSegments(1).dblEndOffset = offset / 2
         Answering(Sub() edit.btnReload.PerformClick())
+        Dim log As String = Path.Combine(Path.GetTempPath(), "SolidEdge-stand-in.log"), before As Integer = File.ReadAllLines(log).Length
         Answering(Sub() edit.btnUpdateCAD.PerformClick())
-        Assert.Equal(cam.Blank_Diameter, CustomValue(CAD().ActiveDocument, "Blank Diameter"))
+        Dim part = CAD().ActiveDocument, updated = File.ReadAllLines(log).Skip(before)
+        Assert.Equal(cam.Blank_Diameter, CustomValue(part, "Blank Diameter"))
+        Assert.Equal(cam.colRevolveEntities.Count + 1, part.Sketches(1).Profiles(1).Lines2d.Count)
+        Assert.Contains(updated, Function(l) l.Contains("""CamSketchRevolve"".Lines2d.AddBy2Points") And l.Contains((cam.dblBlankDiameter / 2 * 0.0254).ToString(Globalization.CultureInfo.InvariantCulture)))
+        Assert.Contains(updated, Function(l) l.Contains("""Sketch-1-1"".BSplineCurves2d.AddByPoints"))
         edit.btnCancel.PerformClick()
         Assert.Equal(diameter, cam.dblBlankDiameter)
-        Assert.Equal(1, cam.colPaths.Count)
+        Assert.Equal(offset, cam.colPaths(1).colSegments(1).dblEndOffset)
     End Sub
 
     <Fact>

@@ -5,10 +5,15 @@ Imports SolidEdgeFramework
 
 Namespace SolidEdgeFrameworkSupport
 
-    ''' <summary>Base of the 2-D elements: their Style.</summary>
+    ''' <summary>Base of the 2-D elements: their Style, and Delete, which takes one out of its profile.</summary>
     Public MustInherit Class Geometry2d
         Inherits StandInObject
         Public ReadOnly Property Style As New GeometryStyle2d With {.Owner = Me}
+
+        Public Sub Delete()
+            Write(ToString() & ".Delete()")
+            Unkeep()
+        End Sub
     End Class
 
     Public Class Line2d

@@ -60,6 +60,8 @@ Namespace SolidEdgeFramework
         Friend m_strName As String = ""
         ''' <summary>The object this one is a part of, such as the profile of a Lines2d.</summary>
         Friend Owner As StandInObject
+        ''' <summary>Takes the object out of the collection that keeps it.</summary>
+        Friend Unkeep As Action
 
         Public Property Name As String
             Get
@@ -111,6 +113,7 @@ Namespace SolidEdgeFramework
 
         Friend Function Keep(NewItem As T) As T
             Items.Add(NewItem)
+            NewItem.Unkeep = Sub() Items.Remove(NewItem)
             Return NewItem
         End Function
     End Class
