@@ -248,8 +248,10 @@ Partial Module CadRoutines
         End With
     End Function
     Private Sub SetToIsometricView()
+        objCAD.ActiveWindow.View.ApplyNamedView("Iso")
     End Sub
     Private Sub SetToHiddenEdgeRendering()
+        objCAD.ActiveWindow.View.RenderModeType = SolidEdgeFramework.seRenderModeType.seRenderModeVHL
     End Sub
     Public Function AddComponentToAssembly(myCad As Object, myAssy As Object, strName As String, strText As String, _
                                      X As Double, Y As Double, Z As Double, sngRotationRAD As Single, chrAxis As Char)

@@ -70,6 +70,7 @@ Public Class CadTests
         Assert.Equal(8, part.Constructions.KeyPointCurves.Count)
         Assert.Equal(cam.Blank_Diameter, CustomValue(part, "Blank Diameter"))
         Assert.Equal("Dwell", CustomValue(part, "1.2.Motion Type"))
+        Assert.Equal(SolidEdgeFramework.seRenderModeType.seRenderModeVHL, CAD().ActiveWindow.View.RenderModeType)
     End Sub
 
     <Theory>

@@ -17,6 +17,7 @@ Namespace SolidEdgeFramework
 
         Public ReadOnly Property Documents As New Documents With {.Owner = Me}
         Public ReadOnly Property TransientGeometry As New TransientGeometry With {.Owner = Me}
+        Public ReadOnly Property ActiveWindow As New Window With {.Owner = Me}
 
         ''' <summary>Solid Edge 2021 is major version 221, the release this program's build 2021.221 is made for.</summary>
         Public ReadOnly Property Version As String
@@ -150,6 +151,37 @@ Namespace SolidEdgeFramework
     Public Class [Property]
         Inherits StandInObject
         Public Property Value As Object
+    End Class
+
+    ''' <summary>The window the documents are shown in, and how its view shows them.</summary>
+    Public Class Window
+        Inherits StandInObject
+        Public ReadOnly Property View As New View With {.Owner = Me}
+    End Class
+
+    Public Enum seRenderModeType
+        seRenderModeVHL = 2
+    End Enum
+
+    Public Class View
+        Inherits StandInObject
+        Private m_RenderModeType As seRenderModeType
+        Friend NamedView As String = ""
+
+        Public Property RenderModeType As seRenderModeType
+            Get
+                Return m_RenderModeType
+            End Get
+            Set(value As seRenderModeType)
+                m_RenderModeType = value
+                LogSet(Me, "RenderModeType", value)
+            End Set
+        End Property
+
+        Public Sub ApplyNamedView(Name As String)
+            NamedView = Name
+            Write(ToString() & ".ApplyNamedView(" & Text(Name) & ")")
+        End Sub
     End Class
 
     Public Class TransientGeometry
