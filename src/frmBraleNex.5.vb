@@ -67,6 +67,8 @@ Partial Public Class frmBraleNex
         Me.tlsInsert.Location = pt1
         pt1.Y = 0
         Me.tlsInsert.Location = pt1
+        'The panel keeps the menu's row below the toolbars in view (Mono's panel does not grow to its rows).
+        Me.ToolStripContainer1.TopToolStripPanel.MinimumSize = New Size(0, tlsInsert.Height + MainMenu.Height)
         sngZeroX = picScreen.Width / 2
         sngZeroY = picScreen.Height / 2
         Call LoadGridColors()

@@ -1,7 +1,8 @@
 Public Class StartTests
     <Fact>
     Public Sub MainWindowOpensLockedBehindRegistration()
-        TestStart.MainWindow()
+        Dim frm As frmBraleNex = TestStart.MainWindow()
         Assert.True(TestStart.LockedAtStart)
+        Assert.True(frm.MainMenu.Bottom <= frm.ToolStripContainer1.TopToolStripPanel.Height, "the menu bar is in view")
     End Sub
 End Class
