@@ -34,8 +34,11 @@ Public Class CadTests
                                Next
                            End Sub
         t.Start()
-        job()
-        t.Stop()
+        Try
+            job()
+        Finally
+            t.Stop()
+        End Try
     End Sub
 
     ''' <summary>The program's own default instance of the Create CAD Models dialog, the one Quick Create uses.</summary>

@@ -5,7 +5,7 @@ Imports BraleNex.Default1
 ''' <summary>The File, Edit, Insert, Sample Cams, Tools and Help jobs through the main window behind the registration check,
 ''' then the rules the files rest on. Each test starts from File > New; the files are made in a temp folder.</summary>
 Public Class DocumentTests
-    Implements IClassFixture(Of DocumentsBesideHost)
+    Implements IClassFixture(Of DocumentsBesideHost), IDisposable
     Private ReadOnly frm As frmBraleNex = TestStart.MainWindow()
     Friend Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "BraleNexDocs")).FullName
 
@@ -27,6 +27,10 @@ Public Class DocumentTests
         Answers.Clear() : Shown.Clear()
         For Each a In answer : Answers.Enqueue(a) : Next
         Tmr.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose     ' no answers left over for the next test
+        Tmr.Stop()
     End Sub
 
     Private Shared Sub Answer() Handles Tmr.Tick     ' one dialog a tick, message boxes first

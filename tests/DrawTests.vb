@@ -54,8 +54,11 @@ Public Class DrawTests
                                Next
                            End Sub
         t.Start()
-        act()
-        t.Stop()
+        Try
+            act()
+        Finally
+            t.Stop()
+        End Try
         Return seen
     End Function
 
