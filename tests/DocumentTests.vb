@@ -5,7 +5,7 @@ Imports BraleNex.Default1
 ''' <summary>The File, Edit, Insert, Sample Cams, Tools and Help jobs through the main window behind the registration check,
 ''' then the rules the files rest on. Each test starts from File > New; the files are made in a temp folder.</summary>
 Public Class DocumentTests
-    Implements IClassFixture(Of DocumentsBesideHost)
+    Implements IClassFixture(Of DocumentsBesideHost), IDisposable
     Private ReadOnly frm As frmBraleNex = TestStart.MainWindow()
     Friend Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "BraleNexDocs")).FullName
 
@@ -14,6 +14,12 @@ Public Class DocumentTests
         frm.SaveFileDialog1.InitialDirectory = Dir
         Give(DialogResult.No)
         frm.mnuFileNew.PerformClick()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose     ' leaves the dialogs to the other tests
+        Tmr.Stop()
+        frm.OpenFileDialog1.InitialDirectory = ""
+        frm.SaveFileDialog1.InitialDirectory = ""
     End Sub
 
 #Region "Helpers"
