@@ -16,6 +16,12 @@ Public Class DocumentTests
         frm.mnuFileNew.PerformClick()
     End Sub
 
+    Public Sub Dispose() Implements IDisposable.Dispose     ' leaves the dialogs to the other tests
+        Tmr.Stop()
+        frm.OpenFileDialog1.InitialDirectory = ""
+        frm.SaveFileDialog1.InitialDirectory = ""
+    End Sub
+
 #Region "Helpers"
     Private Shared ReadOnly Answers As New Queue(Of Object)
     Private Shared ReadOnly Shown As New List(Of String)
