@@ -35,10 +35,6 @@ Public Class DocumentTests
         Tmr.Start()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose     ' no answers left over for the next test
-        Tmr.Stop()
-    End Sub
-
     Private Shared Sub Answer() Handles Tmr.Tick     ' one dialog a tick, message boxes first
         Dim dlg = Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).OrderBy(Function(x) x.GetType().Name <> "MessageBoxForm").FirstOrDefault()
         If dlg Is Nothing Then Return
