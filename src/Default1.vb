@@ -99,11 +99,11 @@ Module Default1
 
 
     ''' <summary>
-    ''' Each major version gets its own folder under ProgramData. The folder is created if it is
+    ''' Each major version gets its own folder under the user's application data. The folder is created if it is
     ''' missing, so callers can write into the returned path straight away.
     ''' </summary>
     Public Function Path_Options() As String
-        Path_Options = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Oblavio, Inc", "BraleNex-" & My.Application.Info.Version.Major.ToString)
+        Path_Options = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Oblavio, Inc", "BraleNex-" & My.Application.Info.Version.Major.ToString)
         If DetermineIfDirectoryExists(Path_Options) = True Then
         Else
             System.IO.Directory.CreateDirectory(Path_Options)
