@@ -1522,8 +1522,7 @@ Public Class CamBlankCylinder
             If myPath.Path_Type = PathType.Outside.ToString Or myPath.Path_Type = PathType.Positive.ToString Then
                 objTempCol.Add(objTempSplineInside)
 
-                dblTemp1(0) = dblTemp1(dblTemp1.Length - 2)
-                dblTemp1(1) = dblTemp1(dblTemp1.Length - 1)
+                If myPath.GetPathEndAngle - myPath.GetPathStartAngle = 360 Then dblTemp1(0) = dblTemp1(dblTemp1.Length - 2) : dblTemp1(1) = dblTemp1(dblTemp1.Length - 1)
             End If
             If myPath.Path_Type = PathType.Inside_Surface_Only.ToString Or myPath.Path_Type = PathType.Inside.ToString Then
                 objTempCol.Add(objTempSplineOutside)
@@ -1554,8 +1553,7 @@ Public Class CamBlankCylinder
 
                 If myPath.Path_Type = PathType.Positive.ToString Then
                     objTempCol.Add(objTempSplineOutside)
-                    dblTemp2(0) = dblTemp2(dblTemp2.Length - 2)
-                    dblTemp2(1) = dblTemp2(dblTemp2.Length - 1)
+                    If myPath.GetPathEndAngle - myPath.GetPathStartAngle = 360 Then dblTemp2(0) = dblTemp2(dblTemp2.Length - 2) : dblTemp2(1) = dblTemp2(dblTemp2.Length - 1)
                 End If
             End If
             If blnLine1 And blnLine2 Then

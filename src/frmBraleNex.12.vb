@@ -63,9 +63,9 @@ Partial Public Class frmBraleNex
                     CamFormulas.GetSegmentData(path, segment, Coordinates, segment.enmPrecision, 0, True, False)
                     Dim y As Single = segment.sngPrecisionFactor
                     Dim Conversion As Double
-                    ' Metric values in the velocity, acceleration and pulse columns are scaled by
-                    ' 0.001, so 2500 is written as 2.5. The other columns are written unscaled.
-                    If path.Units = ciUnits.Inches Then
+                    ' Metric translating paths scale the velocity, acceleration and pulse columns by
+                    ' 0.001, so 2500 is written as 2.5. Oscillating (rad) and other columns are unscaled.
+                    If path.Units = ciUnits.Inches Or path.Follower_Type = FollowerType.Oscillating Then
                         Conversion = 1
                     Else
                         Conversion = 0.001

@@ -252,7 +252,7 @@ Public Class frmChart
         ' segments that draw no markers, stay at 0.
         Dim intAnglePoint As Short = 0
         'size the array for the rectangular corner markers
-        ReDim m_sngMarkers(((objActivePath.colSegments.Count * 2) + 1), 1)
+        If intPic = 1 Then ReDim m_sngMarkers(((objActivePath.colSegments.Count * 2) + 1), 1)
         'loop through data and draw it
 
         For Each objSeg In objActivePath.colSegments

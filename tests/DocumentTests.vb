@@ -334,6 +334,13 @@ Public Class DocumentTests
         Assert.Contains("[Summary Sheet]", text)
         Assert.Contains(vbTab & "CAM DIRECTION:" & vbTab & "CLOCKWISE", text)
         Assert.Contains(vbTab & "1" & vbTab & "Cycloidal" & vbTab, text)
+        ' An oscillating path's angular velocity, acceleration and pulse (row 31, 1 degree) read the same in mm as in inches.
+        Dim row = Function(book As String) File.ReadAllLines(Path.Combine(Path.GetTempPath(), $"Excel-stand-in BraleNex {book}Oscillating.xls.txt")).SkipWhile(Function(l) l <> "[Summary Sheet]").ElementAt(31).Split(vbTab)
+        objActivePath.Follower_Type = FollowerType.Oscillating
+        frm.mnuToolsCreateNewSheetUsingExcel.PerformClick()
+        objActivePath.Units = ciUnits.Metric
+        frm.mnuToolsCreateNewSheetUsingExcel.PerformClick()
+        For Each c In {3, 4, 10} : Assert.Equal(Val(row("")(c)), Val(row("SI Units ")(c)), 6) : Next
     End Sub
 
     <Fact>
@@ -348,6 +355,12 @@ Public Class DocumentTests
         Assert.Contains("FOLLOWER SPECIFICATION: TRANSLATING", File.ReadAllText(F("sheet.txt")))
         Assert.True(File.ReadAllLines(F("disp.txt")).Length > 90)
         Assert.Equal({2}, Columns(F("xy.txt")))
+        ' A disk path of 0-180 degrees: each of its two splines starts at its own first point, next to its second.
+        Cam("disk")
+        Give(F("disk.txt"))
+        frm.mnuToolsCreateTextXYFile.PerformClick()
+        Dim xy = File.ReadAllLines(F("disk.txt")).Select(Function(l) l.Split(vbTab).Select(AddressOf Val).ToArray()).ToArray()
+        For Each i In {0, xy.Length \ 2} : Assert.InRange(Math.Abs(xy(i)(0) - xy(i + 1)(0)) + Math.Abs(xy(i)(1) - xy(i + 1)(1)), 0, 0.1) : Next
         Cam("xyz", PathSurface.Cylinder)
         Give(F("xyz.txt"))
         frm.mnuToolsCreateTextXYFile.PerformClick()
