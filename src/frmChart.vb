@@ -248,11 +248,11 @@ Public Class frmChart
         Dim sngX1 As Double = 0
         Dim sngY1 As Double = 0
 
-        ' The marker array gets 2 rows per segment plus 2 spare. Spare rows, and the rows of
-        ' segments that draw no markers, stay at 0.
+        ' The marker array gets 2 rows per segment. The rows of segments that draw no markers
+        ' stay at 0.
         Dim intAnglePoint As Short = 0
         'size the array for the rectangular corner markers
-        If intPic = 1 Then ReDim m_sngMarkers(((objActivePath.colSegments.Count * 2) + 1), 1)
+        If intPic = 1 Then ReDim m_sngMarkers(((objActivePath.colSegments.Count * 2) - 1), 1)
         'loop through data and draw it
 
         For Each objSeg In objActivePath.colSegments

@@ -200,14 +200,19 @@ Public Class DrawTests
         Assert.Equal(208, chart.btnSlider1.Left)
         Assert.All({chart.txtChart1, chart.txtChart2, chart.txtChart3, chart.txtChart4}, Sub(t) Assert.EndsWith("cam angle: 22.0", t.Text))
         ' Left-dragging the path's end corner (x 567) in chart 1 sets its end offset; the markers outlast the four charts' repaint, so each drag does.
+        ' A press at the chart's left edge, where no marker is, drags nothing.
         Dim seg As CamPathSegment = Default1.objActivePath.colSegments(Default1.objActivePath.colSegments.Count)
+        Dim drag = Sub(x As Integer, y As Integer)
+                       For Each ev In {"MouseDown", "MouseMove", "MouseUp"}
+                           GetType(Control).GetMethod("On" & ev, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(chart.pic1, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+                       Next
+                   End Sub
         For Each y In {40, 20}
             Dim dblBefore As Double = seg.dblEndOffset
-            For Each ev In {"MouseDown", "MouseMove", "MouseUp"}
-                GetType(Control).GetMethod("On" & ev, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(chart.pic1, {New MouseEventArgs(MouseButtons.Left, 1, 567, y, 0)})
-            Next
+            drag(567, y)
             Assert.NotEqual(dblBefore, seg.dblEndOffset)
         Next
+        drag(3, 3)
         chart.Close()
     End Sub
 
