@@ -788,6 +788,19 @@ L31:
             End With
             ' Refreshes the grid so the displayed segment values match the rescaled path.
             frmBraleNex.UpdateSegmentGrid()
+        ElseIf TypeOf myObj Is Fabrication Then
+            With DirectCast(myObj, Fabrication)
+                .dblToolDiameterRoughing = .dblToolDiameterRoughing * myFactor
+                .dblToolDiameterFinishing = .dblToolDiameterFinishing * myFactor
+                .dblStockforFinishing = .dblStockforFinishing * myFactor
+                .dblFeedRateRoughing = .dblFeedRateRoughing * myFactor
+                .dblFeedRateFinishing = .dblFeedRateFinishing * myFactor
+                .dblFeedRateZ = .dblFeedRateZ * myFactor
+                .dblRapidToAboveStockRoughing = .dblRapidToAboveStockRoughing * myFactor
+                .dblRapidToAboveStockFinishing = .dblRapidToAboveStockFinishing * myFactor
+                .dblToolZeroAboveStockRoughing = .dblToolZeroAboveStockRoughing * myFactor
+                .dblToolZeroAboveStockFinishing = .dblToolZeroAboveStockFinishing * myFactor
+            End With
         ElseIf TypeOf myObj Is Options Then
 
         End If

@@ -4,7 +4,7 @@ Imports System.ComponentModel
 ''' NC settings of one cam path, shown in the property grid and saved with the path and in .ctxfab
 ''' files. The a_ to j_ settings, the tools, feeds, depths and heights are the user's; the NC text
 ''' pieces, axis words and subprogram labels follow from a_Machine_Controller and the axis settings.
-''' Generic_G_Code writes "* " comment lines (the lines the BraleNex simulation reads) and O/M98 P
+''' Generic_G_Code writes "* " comment lines (the simulation reads each controller's form) and O/M98 P
 ''' subprograms; HAAS writes local N/M97 P subprograms; MAZAK writes labels that AddLineNumbers turns
 ''' into M98 H jumps; Heidenhain writes LBL/CALL LBL and ends with END PGM.
 ''' </summary>

@@ -180,11 +180,11 @@ Partial Module FormulasFabrication
         Dim dblSegmentData(,) As Double = Nothing
         Dim myBlank As CamBlankCube = CType(myPath.objBlank, CamBlankCube)
         Dim dblBlankLength As Double = myBlank.dblBlankLength
-        ' For a dual follower (ProcessLinearDualPath) the upper wall follows the follower half a
-        ' separation below the path (position 3) and the lower wall the one above it (position 2).
+        ' For a dual follower (ProcessLinearDualPath) the walls of the rib between the two grooves are cut:
+        ' the upper wall along the follower at plus half the separation (position 2), the lower at minus half (3).
         Dim intDualPos As Short = 0
-        If blnLinearDualPath And mySurface = CutSurface.Upper Then intDualPos = 3
-        If blnLinearDualPath And mySurface = CutSurface.Lower Then intDualPos = 2
+        If blnLinearDualPath And mySurface = CutSurface.Upper Then intDualPos = 2
+        If blnLinearDualPath And mySurface = CutSurface.Lower Then intDualPos = 3
         For Each mySegment In myPath.colSegments
             Default1.blnRecalculate = True
             CamFormulas.GetSegmentData(myPath, mySegment, dblSegmentData, mySegment.enmPrecision, intDualPos, True, True)

@@ -74,6 +74,7 @@ Partial Module FormulasFabrication
                 stmWriter.WriteLine(.strNCCommentStart & "SOME OF THESE COMMENTS ARE REQUIRE TO RUN A SIMULATION IN BraleNex, OTHERWISE THEY MAY BE DELETED." & .strNCCommentEnd & .strNCEOB)
                 stmWriter.WriteLine(.strNCCommentStart & "MACHINE CONTROLLER: " & .a_Machine_Controller.ToString() & .strNCCommentEnd & .strNCEOB)
                 stmWriter.WriteLine(.strNCCommentStart & "PATH WIDTH= " & Math.Round(myPath.dblPathWidth, 4).ToString() & .strNCCommentEnd & .strNCEOB)
+                If blnLinearDualPath Then stmWriter.WriteLine(.strNCCommentStart & "DUAL FOLLOWER SEPARATION= " & Math.Round(myPath.dblDualFollowerSeparation, 4).ToString() & .strNCCommentEnd & .strNCEOB)
                 ' The rough cutter diameter is listed only when roughing is selected. The finish
                 ' cutter diameter is likewise listed only when finishing is selected.
                 If ((.b_Cuts = enmCuts.Finish_and_Rough_Cuts) Or (.b_Cuts = enmCuts.Rough_Cut_Only)) Then
@@ -558,18 +559,17 @@ Partial Module FormulasFabrication
     End Sub
 
     ''' <summary>
-    ''' Set only while ProcessLinearDualPath runs; Process_G_Code_Linear then cuts each wall along
-    ''' its own follower of the pair.
+    ''' Set only while ProcessLinearDualPath runs; ProcessLinearPath then notes the separation in its
+    ''' header and Process_G_Code_Linear cuts each wall along its own follower of the pair.
     ''' </summary>
     Private blnLinearDualPath As Boolean
 
     ''' <summary>
     ''' Writes the NC program for an upper or lower linear path with a dual follower. The program
-    ''' is the one ProcessLinearPath writes, with the walls cut along the two followers, which sit
+    ''' is the one ProcessLinearPath writes, with the rib walls cut along the two followers, which sit
     ''' half the dual follower separation above and below the path, as in the cylinder dual writer.
     ''' </summary>
     Public Sub ProcessLinearDualPath(stmWriter As StreamWriter, strFileName As String, myBlank As CamBlankCube, myFab As BraleNex.Fabrication, myPath As BraleNex.CamPath, db As Double(,))
-        stmWriter.WriteLine(myFab.strNCCommentStart & "DUAL FOLLOWER SEPARATION= " & Math.Round(myPath.dblDualFollowerSeparation, 4).ToString() & myFab.strNCCommentEnd & myFab.strNCEOB)
         blnLinearDualPath = True
         Try
             ProcessLinearPath(stmWriter, strFileName, myBlank, myFab, myPath, db)

@@ -142,15 +142,16 @@ Public Class Simulation
     Public Function GetCutterFinishDiameter() As Double
         Dim strIdentifier As String
         Dim sint As Short
-        ' set identifier for finish cutter
-        strIdentifier = "* FINISH CUTTER DIA="
-        ' The first line wins. The marker must start the line exactly, and the remainder goes to
-        ' CDbl, so "* FINISH CUTTER DIA=0.25" gives 0.25. Text that is not numeric makes CDbl
-        ' throw.
+        ' set identifier for finish cutter, in the comment form of the file's controller
+        myFab.a_Machine_Controller = MachineController
+        strIdentifier = myFab.strNCCommentStart & "FINISH CUTTER DIA="
+        ' The first line wins. The marker may follow a MAZAK block number, and the rest of the line
+        ' less the comment end goes to CDbl, so "(FINISH CUTTER DIA=0.25)" gives 0.25 for HAAS.
+        ' Text that is not numeric makes CDbl throw.
         For sint = 0 To m_strNCFile.Length - 1
-            If Left(m_strNCFile(sint), strIdentifier.Length) = strIdentifier Then
-                Dim strDia As String = Right(m_strNCFile(sint), m_strNCFile(sint).Length - strIdentifier.Length)
-                Return CDbl(strDia)
+            If InStr(m_strNCFile(sint), strIdentifier) <> 0 Then
+                Dim strDia As String = Mid(m_strNCFile(sint), InStr(m_strNCFile(sint), strIdentifier) + strIdentifier.Length)
+                Return CDbl(Replace(strDia, myFab.strNCCommentEnd, ""))
             End If
         Next
         ' -1 means the file has no finish cutter line.
@@ -161,26 +162,28 @@ Public Class Simulation
         Dim strIdentifier As String
         Dim sint As Short
         ' set identifier for roughing cutter
-        strIdentifier = "* ROUGH CUTTER DIA="
-        ' Same rule as the finish scan: "* ROUGH CUTTER DIA=0.5" gives 0.5, and text that is not
-        ' numeric makes CDbl throw.
+        myFab.a_Machine_Controller = MachineController
+        strIdentifier = myFab.strNCCommentStart & "ROUGH CUTTER DIA="
+        ' Same rule as the finish scan: "* ROUGH CUTTER DIA=0.5" gives 0.5 for Generic_G_Code, and
+        ' text that is not numeric makes CDbl throw.
         For sint = 0 To m_strNCFile.Length - 1
-            If Left(m_strNCFile(sint), strIdentifier.Length) = strIdentifier Then
-                Dim strDia As String = Right(m_strNCFile(sint), m_strNCFile(sint).Length - strIdentifier.Length)
-                Return CDbl(strDia)
+            If InStr(m_strNCFile(sint), strIdentifier) <> 0 Then
+                Dim strDia As String = Mid(m_strNCFile(sint), InStr(m_strNCFile(sint), strIdentifier) + strIdentifier.Length)
+                Return CDbl(Replace(strDia, myFab.strNCCommentEnd, ""))
             End If
         Next
         Return -1
     End Function
-    ' Go back to the first * ROUGH in the file
+    ' Go back to the first ROUGH CUTTER DIA comment in the file
     Private Function FindSubStart() As Short
         Dim strIdentifier As String
         Dim sint As Short
-        strIdentifier = "* ROUGH CUTTER DIA="
+        myFab.a_Machine_Controller = MachineController
+        strIdentifier = myFab.strNCCommentStart & "ROUGH CUTTER DIA="
         For sint = 0 To m_strNCFile.Length - 1
-            If Left(m_strNCFile(sint), strIdentifier.Length) = strIdentifier Then
-                Dim strDia As String = Right(m_strNCFile(sint), m_strNCFile(sint).Length - strIdentifier.Length)
-                Return CShort(CDbl(strDia))
+            If InStr(m_strNCFile(sint), strIdentifier) <> 0 Then
+                Dim strDia As String = Mid(m_strNCFile(sint), InStr(m_strNCFile(sint), strIdentifier) + strIdentifier.Length)
+                Return CShort(CDbl(Replace(strDia, myFab.strNCCommentEnd, "")))
             End If
         Next
         ' 0 when the file has no rough cutter line.

@@ -148,15 +148,17 @@ Partial Public Class frmBraleNex
         ' is. Otherwise the grid is first switched to it. With no active path nothing happens.
         If TypeOf grdData.SelectedObject Is Fabrication Then
             If (Not (objActivePath Is Nothing)) Then
-                ' Units are copied from the active component before processing, so the fabrication
-                ' output uses the component's units.
+                ' Units are copied from the active component to the path and its fabrication before
+                ' processing, each rescaling its lengths, so the fabrication output uses the component's units.
                 objActivePath.Units = CType(Default1.objActiveComponent.units, ciUnits)
+                objActivePath.objFabrication.Units = objActivePath.Units
                 FormulasFabrication.ProcessFab(objActivePath.objFabrication)
             End If
         Else
 
             If (Not (objActivePath Is Nothing)) Then
                 objActivePath.Units = CType(Default1.objActiveComponent.units, ciUnits)
+                objActivePath.objFabrication.Units = objActivePath.Units
                 grdData.SelectedObject = objActivePath.objFabrication
                 grdData.Refresh()
                 objActivePath.Units = CType(Default1.objActiveComponent.units, ciUnits)

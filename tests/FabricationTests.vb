@@ -76,13 +76,20 @@ Public Class FabricationTests
         Assert.Equal("(", objActivePath.objFabrication.strNCCommentStart)
     End Sub
 
+    ''' <summary>An inch cam gives an inch program; switched to metric, its tools and feeds are millimetres too.</summary>
     <Fact>
-    Public Sub ProcessNCFileWritesTheProgramOfTheActivePath()
+    Public Sub ProcessNCFileWritesTheProgramOfTheActivePathInTheCamsUnits()
         Dim frm = NewPath(PathSurface.Cylinder)
         Dim nc = ProcessNCFile(frm, "job")
         Assert.Contains("* MACHINE CONTROLLER: Generic_G_Code", nc)
         Assert.Contains("* ROUGH CUTTER DIA= 0.25", nc)
+        Assert.Contains("G20", nc)
         Assert.Contains("M30 (End of Program)", nc)
+        objActiveComponent.Units = ciUnits.Metric
+        nc = ProcessNCFile(frm, "metric")
+        Assert.Contains("G21", nc)
+        Assert.Equal(6.35, Val(nc.First(Function(l) l.StartsWith("* ROUGH CUTTER DIA=")).Substring(19)), 4)
+        Assert.Equal(254.0, objActivePath.objFabrication.dblFeedRateRoughing, 3)
     End Sub
 
     <Fact>
@@ -157,17 +164,18 @@ Public Class FabricationTests
         Assert.True(intCalls > 0)
     End Sub
 
-    ''' <summary>The dual linear writer cuts the first (upper) wall half a separation lower and the second (lower) wall half a separation higher.</summary>
+    ''' <summary>The dual linear writer cuts the rib walls, as the cylinder dual writer does: the first (upper) wall half a separation
+    ''' higher, the second (lower) wall half a separation lower; the separation is noted with the path width in the header.</summary>
     <Fact>
-    Public Sub DualLinearPathCutsEachWallAlongItsOwnFollower()
+    Public Sub DualLinearPathCutsTheRibWallsAlongTheirOwnFollowers()
         Dim frm = NewPath(PathSurface.Upper)
         Dim nc = ProcessNCFile(frm, "single")
         objActivePath.dblDualFollowerSeparation = 1.5
         Dim ncDual = ProcessNCFile(frm, "dual")
-        Assert.Contains("* DUAL FOLLOWER SEPARATION= 1.5", ncDual)
+        Assert.StartsWith("* PATH WIDTH=", ncDual(Array.IndexOf(ncDual, "* DUAL FOLLOWER SEPARATION= 1.5") - 1))
         Dim Y = Function(lines As String(), strLabel As String) Val(Regex.Match(lines(Array.IndexOf(lines, strLabel) + 1), "Y(\S+)").Groups(1).Value)
-        Assert.Equal(-0.75, Y(ncDual, "O2301") - Y(nc, "O2301"), 3)
-        Assert.Equal(0.75, Y(ncDual, "O2401") - Y(nc, "O2401"), 3)
+        Assert.Equal(0.75, Y(ncDual, "O2301") - Y(nc, "O2301"), 3)
+        Assert.Equal(-0.75, Y(ncDual, "O2401") - Y(nc, "O2401"), 3)
     End Sub
 
     ''' <summary>Each controller's program start, main program end, last line, comments, subprogram label, call and return.</summary>
@@ -190,6 +198,25 @@ Public Class FabricationTests
         Assert.True(iLabel > iEnd)
         Assert.Equal(fab.strNCRET, nc.Skip(iLabel + 1).First(Function(l) l = fab.strNCRET OrElse l.StartsWith(fab.strNCSubHead)))
     End Sub
+
+    ''' <summary>With the simulation open, each controller's program loads into it and its cutter comments give the cutters.</summary>
+    <Fact>
+    Public Sub SimulationReadsTheCuttersOfEveryControllersProgram()
+        Dim frm = NewPath(PathSurface.Cylinder)
+        objActivePath.objFabrication.dblToolDiameterFinishing = 0.375
+        frm.mnuFabricationSimulate.PerformClick()
+        Try
+            For Each controller As enmMachineController In [Enum].GetValues(GetType(enmMachineController))
+                objActivePath.objFabrication.a_Machine_Controller = controller
+                AnswerMessage(DialogResult.Yes)
+                ProcessNCFile(frm, "sim" & controller.ToString)
+                Assert.Equal({0.25, 0.375}, {objActiveSim.dblCutterRoughDiameter, objActiveSim.GetCutterFinishDiameter()})
+            Next
+        Finally
+            BraleNex.My.MyProject.Forms.frmSimulation.Close()
+        End Try
+    End Sub
+
     ''' <summary>MAZAK: N numbers from 100 by 2, no empty comments, calls jump to the N number of their label.</summary>
     <Fact>
     Public Sub MazakProgramIsNumberedAndCallsJumpToLabelLines()

@@ -90,7 +90,7 @@ Public Class SimulationTests
     End Sub
 
     <Fact>
-    Public Sub CutterDiametersComeFromMarkerLinesAtTheLineStart()
+    Public Sub CutterDiametersComeFromCutterCommentsInTheFilesControllerForm()
         Dim sim As New Simulation With {.strNCFile = {"(ROUGH CUTTER DIA= 0.1)", "* FINISH CUTTER DIA= 0.25", "* ROUGH CUTTER DIA= 0.5",
                                                       "* TOOL CHANGE, FINISH CUTTER"}}
         Assert.Equal(0.5, sim.dblCutterRoughDiameter)
