@@ -67,8 +67,11 @@ Partial Public Class frmBraleNex
         Me.tlsInsert.Location = pt1
         pt1.Y = 0
         Me.tlsInsert.Location = pt1
-        'The panel keeps the menu's row below the toolbars in view (Mono's panel does not grow to its rows).
-        Me.ToolStripContainer1.TopToolStripPanel.MinimumSize = New Size(0, tlsInsert.Height + MainMenu.Height)
+        'Mono's panel keeps each toolbar in the row it made, not at these locations, and does not grow to its rows:
+        'a change of its padding lays the toolbars out in their rows again, and it is made as high as all its rows.
+        Me.ToolStripContainer1.TopToolStripPanel.Padding = New Padding(0, 1, 0, 0)
+        Me.ToolStripContainer1.TopToolStripPanel.Padding = Padding.Empty
+        Me.ToolStripContainer1.TopToolStripPanel.MinimumSize = New Size(0, ToolStripContainer1.TopToolStripPanel.Rows.Sum(Function(r) r.Bounds.Height))
         sngZeroX = picScreen.Width / 2
         sngZeroY = picScreen.Height / 2
         Call LoadGridColors()
