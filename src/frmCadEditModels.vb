@@ -59,14 +59,20 @@ Public Class frmCadEditModels
 
     ''' <summary>
     ''' intPath is the 1-based position of objPathCI in objPartCI.colPaths. UpdateCAD calls this
-    ''' only for paths that have loft objects.
+    ''' only for paths that have loft objects. Each loft object is drawn again from the path's
+    ''' current segments, numbered 1, 2, 3 as the added-segment branch of UpdateCAD numbers them.
     ''' </summary>
     Public Function UpdateLoftPaths(ByVal objCAD As Object, ByVal objCadPart As Object, _
                                     ByVal objPartCI As PartFeaturesALL, _
                                     ByVal objPathCI As PathCI, ByVal intPath As Integer) As String
-        Dim strReturn As String
+        Dim strReturn As String = ""
         Dim intReturn As Integer
         Dim intCrossSection As Integer
+        For Each objLoft As LoftCI In objPathCI.colLoftObjects
+            intCrossSection += 1
+            CreateLoft3dCI(objCAD, objCadPart, objPathCI, objLoft, CadScale(objActiveComponent, CadUnits.ciM), False, "Curve-", _
+                           CShort(intPath), CShort(intCrossSection), objPartCI.CamAxis)
+        Next objLoft
 
         Return strReturn
     End Function
@@ -1376,6 +1382,9 @@ Public Class frmCadEditModels
                 DuplicateCylinder(CType(customObject, CamBlankCylinder), objChance)
             End If
         End If
+        ' The selector is rebuilt from the restored paths and picks the active path again by its name,
+        ' so the grids show the restored path.
+        frmBraleNex.UpdateActivePartLists(False)
         frmBraleNex.picScreen.Refresh()
     End Sub
 

@@ -139,6 +139,39 @@ Public Class CadTests
         Assert.Equal(offset, cam.colPaths(1).colSegments(1).dblEndOffset)
     End Sub
 
+    ''' <summary>A cylinder cam created in CAD, the Edit CAD Models window opened from the CAD menu and linked, segment 2's end offset changed in the segment grid.</summary>
+    Private Shared Function EditedCylinderPath() As frmCadEditModels
+        NewCylinderCam()
+        Answering(Sub() Create.CreatCADPart(3))
+        Dim frm = TestStart.MainWindow()
+        frm.mnuCADEditModels.PerformClick()
+        Dim edit = BraleNex.My.MyProject.Forms.frmCadEditModels
+        Answering(Sub() edit.btnReload.PerformClick())
+        frm.UpdateSegmentGrid()
+        frm.SegmentGrid(3, 1).Value = "6"
+        Return edit
+    End Function
+
+    <Fact>
+    Public Sub EditUpdateRedrawsTheLoftCurvesOfACylinderPath()
+        Dim edit = EditedCylinderPath(), cam = objActiveComponent
+        Dim log As String = Path.Combine(Path.GetTempPath(), "SolidEdge-stand-in.log"), before As Integer = File.ReadAllLines(log).Length
+        Answering(Sub() edit.btnUpdateCAD.PerformClick())
+        edit.Close()
+        Dim curve As GuideCurveCI = CType(cam.PartCAD.colPaths(1), PathCI).colLoftObjects(2).colGuideCurves(1)
+        Dim endPoint As String = (curve.Y(curve.Length - 1) * 0.0254).ToString(Globalization.CultureInfo.InvariantCulture)
+        Assert.Contains(File.ReadAllLines(log).Skip(before), Function(l) l.Contains("KeyPointCurves.AddEx") And l.Contains(endPoint))
+    End Sub
+
+    <Fact>
+    Public Sub EditCancelMakesTheRestoredPathActive()
+        Dim edit = EditedCylinderPath(), frm = TestStart.MainWindow()
+        edit.btnCancel.PerformClick()
+        Assert.Same(objActiveComponent.colPaths(1), objActivePath)
+        Assert.Equal(objActivePath.colSegments(2).dblEndOffset, Val(frm.SegmentGrid(3, 1).Value) * objActivePath.Inch)
+        Assert.Same(objActivePath, frm.grdData.SelectedObject)
+    End Sub
+
     <Fact>
     Public Sub InsertSegmentListWritesOneRowPerSegmentIntoTheDrawing()
         NewCylinderCam()
