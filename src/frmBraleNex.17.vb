@@ -140,6 +140,7 @@ Partial Public Class frmBraleNex
                 grdData.SelectedObject = objActivePath
                 UpdateSegmentGrid()
                 UpdateActivePartLists(True)
+                cboActivePart.SelectedItem = objPath.Cam_Blank_Name & " <" & objPath.strName & ">"
 
             Catch ex As Exception
 
@@ -257,6 +258,7 @@ Partial Public Class frmBraleNex
 
             Dim intResult As Short = -1
 
+            ListAssemblyComponents()
             Dim objStream As System.IO.FileStream = New System.IO.FileStream(objAssyCI.strFullName, System.IO.FileMode.Create)
             objSF.Serialize(objStream, objAssyCI)
 

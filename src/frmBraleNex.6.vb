@@ -513,6 +513,7 @@ Partial Public Class frmBraleNex
             grdData.SelectedObject = objActivePath
             UpdateSegmentGrid()
             UpdateActivePartLists(True)
+            cboActivePart.SelectedItem = Cam.strName & " <" & pth.strName & ">"
             blnRecalculate = True
             picScreen.Refresh()
 

@@ -602,59 +602,9 @@ Partial Public Class frmBraleNex
         If SaveFileDialog1.ShowDialog = _
             Windows.Forms.DialogResult.OK Then
 
-            ' Check for open relationship.  We have to make sure that
-            ' when we take a perfectly good linked Master cam and 
-            ' which is symmetrically defined, that we figure out what the
-            ' Conjugate_Master_CamPath is.  This is how we regenerate
-            ' the path of a conjugate follower.  The user is allowed to
-            ' use open geometry in designing an instance part that has
-            ' multiple entries.  (Think of a contact point between the
-            ' cam and the follower - in one part but not in the other.)
-
-            Dim objPath As CamPath
-            Dim strModelName As String = objActiveComponent.strName     ' The Model Name
-            Dim strCamPathName As String = ""
-            Dim strNewCamPathName As String = ""
-
             strFileName = SaveFileDialog1.FileName
 
-            objActiveComponent.strFullPathName = strFileName
-
-            ' Now loop through the Cam Paths, find the Conjugate-Master, 
-            ' If the Conjugate-Master is what we are saving, do the substitution
-            ' of the old name in the Conjugate_Master_CamPath with the
-            ' new file name
-
-
-            For Each objPath In objActiveComponent.colPaths
-
-                If objPath.isConjugate Then
-
-                    ' Example: "Original.Segment <2>"
-
-                    strCamPathName = ""
-                    strNewCamPathName = ""
-
-                    Dim idx As Short = VB.InStr(objPath.Conjugate_Master_CamPath, "<")
-
-                    If idx > 0 Then strCamPathName = VB.Left(objPath.Conjugate_Master_CamPath, idx - 2)
-
-                    If strModelName = strCamPathName Then
-                        ' Create the new string to put in the activeconjugate's 
-                        strNewCamPathName = objActiveComponent.strName _
-                            + VB.Right(objPath.Conjugate_Master_CamPath, objPath.Conjugate_Master_CamPath.Length - idx + 2)
-
-                        objPath.Conjugate_Master_CamPath = strNewCamPathName
-
-                    End If
-
-
-                End If
-
-
-            Next
-
-
+            SetComponentFileName(objActiveComponent, strFileName)
 
             Dim fsComponentFile As New FileStream(SaveFileDialog1.FileName,
                                                   FileMode.Create)
@@ -663,6 +613,7 @@ Partial Public Class frmBraleNex
             soapFormatter.Serialize(fsComponentFile,
                                     objActiveComponent)
             fsComponentFile.Close()
+            objActiveComponent.isdirty = False
 
             ' Reload grid window, to account for a new filename, etc.
             grdData.Refresh()
@@ -678,6 +629,59 @@ Partial Public Class frmBraleNex
         ' Update some States & MRU Menu
         objOptions.AddRecentFile(objActiveComponent.strFullPathName + ".ctxcom")
 
+    End Sub
+
+    ''' <summary>Gives the component the file name chosen in a Save dialog, and points its conjugate paths at the new name.</summary>
+    Sub SetComponentFileName(ByVal objComponent As Object, ByVal strFileName As String)
+        ' Check for open relationship.  We have to make sure that
+        ' when we take a perfectly good linked Master cam and 
+        ' which is symmetrically defined, that we figure out what the
+        ' Conjugate_Master_CamPath is.  This is how we regenerate
+        ' the path of a conjugate follower.  The user is allowed to
+        ' use open geometry in designing an instance part that has
+        ' multiple entries.  (Think of a contact point between the
+        ' cam and the follower - in one part but not in the other.)
+
+        Dim objPath As CamPath
+        Dim strModelName As String = objComponent.strName     ' The Model Name
+        Dim strCamPathName As String = ""
+        Dim strNewCamPathName As String = ""
+
+        objComponent.strFullPathName = strFileName
+
+        ' Now loop through the Cam Paths, find the Conjugate-Master, 
+        ' If the Conjugate-Master is what we are saving, do the substitution
+        ' of the old name in the Conjugate_Master_CamPath with the
+        ' new file name
+
+
+        For Each objPath In objComponent.colPaths
+
+            If objPath.isConjugate Then
+
+                ' Example: "Original.Segment <2>"
+
+                strCamPathName = ""
+                strNewCamPathName = ""
+
+                Dim idx As Short = VB.InStr(objPath.Conjugate_Master_CamPath, "<")
+
+                If idx > 0 Then strCamPathName = VB.Left(objPath.Conjugate_Master_CamPath, idx - 2)
+
+                If strModelName = strCamPathName Then
+                    ' Create the new string to put in the activeconjugate's 
+                    strNewCamPathName = objComponent.strName _
+                        + VB.Right(objPath.Conjugate_Master_CamPath, objPath.Conjugate_Master_CamPath.Length - idx + 2)
+
+                    objPath.Conjugate_Master_CamPath = strNewCamPathName
+
+                End If
+
+
+            End If
+
+
+        Next
     End Sub
 
 End Class

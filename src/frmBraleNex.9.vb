@@ -19,7 +19,6 @@ Partial Public Class frmBraleNex
         Dim intIndex As Short
         Dim binFormatter As New SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
         Dim fs As FileStream
-        Dim strFile As String
 
         SaveFileDialog1.CheckFileExists = False
         SaveFileDialog1.Filter = "EvroRixSE Assemblies *.ctxasm|*.ctxasm"
@@ -52,7 +51,7 @@ Partial Public Class frmBraleNex
                 SaveFileDialog1.FilterIndex = 2
                 SaveFileDialog1.Title = "Save As"
                 If SaveFileDialog1.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-                    objComponent.strFullPathName = SaveFileDialog1.FileName
+                    SetComponentFileName(objComponent, SaveFileDialog1.FileName)
                     objComponent.strName = objComponent.strName
                     grdData.Refresh()
                     Call UpdateActivePartLists(False)
@@ -75,6 +74,28 @@ Partial Public Class frmBraleNex
                 objComponent.isdirty = False
             End If
         Next
+        ListAssemblyComponents()
+
+        'Save the assembly file too and update assembly data as dirty = false
+        If Formulas.DetermineIfDirectoryExists(objAssyCI.strAssyPath) Then
+            ' FileMode.Create overwrites any existing assembly file.
+            fs = New FileStream(objAssyCI.strFullName, FileMode.Create)
+            binFormatter.Serialize(fs, objAssyCI)
+            fs.Close()
+            ' IsDirty stays True when the assembly could not be written.
+            objAssyCI.IsDirty = False
+        Else
+            MessageBox.Show("The assembly path does not exist, the assembly was not saved, msg267995. " & objAssyCI.strAssyPath)
+        End If
+        Call UpdateBraleNexTitle()
+
+    End Sub
+
+    ''' <summary>Lists the files of the open components in the assembly.</summary>
+    Sub ListAssemblyComponents()
+        Dim objComponent As Object
+        Dim strFile As String
+
         'clear Components array in assembly option
         ReDim objAssyCI.strComponents(0)
 
@@ -91,20 +112,6 @@ Partial Public Class frmBraleNex
             End If
             objAssyCI.strComponents(objAssyCI.strComponents.Length - 1) = strFile
         Next
-
-        'Save the assembly file too and update assembly data as dirty = false
-        If Formulas.DetermineIfDirectoryExists(objAssyCI.strAssyPath) Then
-            ' FileMode.Create overwrites any existing assembly file.
-            fs = New FileStream(objAssyCI.strFullName, FileMode.Create)
-            binFormatter.Serialize(fs, objAssyCI)
-            fs.Close()
-            ' IsDirty stays True when the assembly could not be written.
-            objAssyCI.IsDirty = False
-        Else
-            MessageBox.Show("The assembly path does not exist, the assembly was not saved, msg267995. " & objAssyCI.strAssyPath)
-        End If
-        Call UpdateBraleNexTitle()
-
     End Sub
 
     Private Sub mnuFileSaveAllAs_Click(sender As Object, e As EventArgs) Handles mnuFileSaveAllAs.Click
@@ -133,7 +140,7 @@ Partial Public Class frmBraleNex
                 SaveFileDialog1.FilterIndex = 2
                 SaveFileDialog1.Title = "Save As"
                 If SaveFileDialog1.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-                    objComponent.strFullPathName = SaveFileDialog1.FileName
+                    SetComponentFileName(objComponent, SaveFileDialog1.FileName)
                     grdData.Refresh()
                     Call UpdateActivePartLists(False)
                 Else

@@ -128,18 +128,26 @@ Public Class DocumentTests
         frm.mnuFileSaveComponentAs.PerformClick()
         Assert.Equal("saveas1", Read(F("saveas1.ctxcom")).strName)
         Assert.Equal("saveas1", objActiveComponent.strName)
+        Assert.False(objActiveComponent.isdirty)
     End Sub
 
     <Fact>
-    Public Sub SavePathAsAndAddPathFromFile()
-        Cam("p", PathSurface.Cylinder)
+    Public Sub SavePathAsThenInsertPathAndAddPathFromFileIntoAnEarlierBlank()
+        Dim blank = Cam("p", PathSurface.Cylinder)
         Give(F("path1.ctxpth"))
         frm.mnuFileSavePathAs.PerformClick()
         Dim saved As CamPath = Read(F("path1.ctxpth"))
         Assert.Equal(Segments(objActivePath), Segments(saved))
+        Cam("q", PathSurface.Cylinder)
+        frm.cboActivePart.SelectedItem = "p <cam blank>"
+        frm.mnuInsertPathCylinderSurface.PerformClick()
+        Assert.Equal("p <Path2>", frm.cboActivePart.Text)
         Give(F("path1.ctxpth"))
         frm.mnuAddPathFromFile.PerformClick()
-        Assert.Equal({"Path1", "2Path1"}, CType(objActiveComponent.colPaths, Collection).Cast(Of CamPath).Select(Function(p) p.strName))
+        Assert.Equal({"Path1", "Path2", "3Path1"}, CType(blank.colPaths, Collection).Cast(Of CamPath).Select(Function(p) p.strName))
+        Assert.Equal("p <3Path1>", frm.cboActivePart.Text)
+        Assert.Same(blank, objActiveComponent)
+        Assert.Same(objActivePath, frm.grdData.SelectedObject)
         Assert.Equal("Cylinder", objActivePath.Path_Surface)
     End Sub
 
@@ -158,6 +166,8 @@ Public Class DocumentTests
     Public Sub SaveAllAsAsksForEveryNameThenOpenAssembliesReadsThemBack()
         Cam("a1")
         Cam("a2")
+        frm.InsertPath(PathSurface.Bottom)
+        objActivePath.Conjugate_Master_CamPath = "a2 <Path1>"
         Give(F("allas.ctxasm"), F("allas1.ctxcom"), F("allas2.ctxcom"))
         frm.mnuFileSaveAllAs.PerformClick()
         Give(DialogResult.No)
@@ -165,6 +175,7 @@ Public Class DocumentTests
         Give(F("allas.ctxasm"))
         frm.mnuFileOpenAssembly.PerformClick()
         Assert.Equal({"allas1", "allas2"}, Names())
+        Assert.Equal("allas2 <Path1>", colComponents(2).colPaths(2).Conjugate_Master_CamPath)
     End Sub
 
     <Fact>
@@ -172,7 +183,9 @@ Public Class DocumentTests
         Cam("asm1")
         Give(F("asmonly.ctxasm"))
         frm.mnuFileSaveAssemblyAs.PerformClick()
-        Assert.Equal(F("asmonly.ctxasm"), Read(F("asmonly.ctxasm")).strFullName.Replace("\", "/"))
+        Dim asm As BraleNex.Assembly = Read(F("asmonly.ctxasm"))
+        Assert.Equal(F("asmonly.ctxasm"), asm.strFullName.Replace("\", "/"))
+        Assert.Equal({F("asm1.ctxcom")}, asm.strComponents.Select(Function(s) s.Replace("\", "/")))
         Assert.False(File.Exists(F("asm1.ctxcom")))
     End Sub
 
