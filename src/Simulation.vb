@@ -138,54 +138,39 @@ Public Class Simulation
         End Set
     End Property
 
-    ' Loop through the file looking for the first cutter defined in the file
-    Public Function GetCutterFinishDiameter() As Double
+    ' Loop through the file looking for the first cutter comment strName ("ROUGH CUTTER DIA=") defined in the file,
+    ' in the comment form of the file's controller. The first line wins and the marker may follow a MAZAK block
+    ' number; the rest of the line less the comment end is returned, Nothing when no line has the comment.
+    Private Function CutterComment(ByVal strName As String) As String
         Dim strIdentifier As String
         Dim sint As Short
-        ' set identifier for finish cutter, in the comment form of the file's controller
         myFab.a_Machine_Controller = MachineController
-        strIdentifier = myFab.strNCCommentStart & "FINISH CUTTER DIA="
-        ' The first line wins. The marker may follow a MAZAK block number, and the rest of the line
-        ' less the comment end goes to CDbl, so "(FINISH CUTTER DIA=0.25)" gives 0.25 for HAAS.
-        ' Text that is not numeric makes CDbl throw.
+        strIdentifier = myFab.strNCCommentStart & strName
         For sint = 0 To m_strNCFile.Length - 1
             If InStr(m_strNCFile(sint), strIdentifier) <> 0 Then
                 Dim strDia As String = Mid(m_strNCFile(sint), InStr(m_strNCFile(sint), strIdentifier) + strIdentifier.Length)
-                Return CDbl(Replace(strDia, myFab.strNCCommentEnd, ""))
+                Return Replace(strDia, myFab.strNCCommentEnd, "")
             End If
         Next
+        Return Nothing
+    End Function
+    ' "(FINISH CUTTER DIA=0.25)" gives 0.25 for HAAS. Text that is not numeric makes CDbl throw.
+    Public Function GetCutterFinishDiameter() As Double
+        Dim strDia As String = CutterComment("FINISH CUTTER DIA=")
+        If strDia IsNot Nothing Then Return CDbl(strDia)
         ' -1 means the file has no finish cutter line.
         Return -1
     End Function
-    ' Loop through the file looking for the first cutter defined in the file
+    ' Same rule as the finish scan: "* ROUGH CUTTER DIA=0.5" gives 0.5 for Generic_G_Code.
     Public Function GetCutterRoughDiameter() As Double
-        Dim strIdentifier As String
-        Dim sint As Short
-        ' set identifier for roughing cutter
-        myFab.a_Machine_Controller = MachineController
-        strIdentifier = myFab.strNCCommentStart & "ROUGH CUTTER DIA="
-        ' Same rule as the finish scan: "* ROUGH CUTTER DIA=0.5" gives 0.5 for Generic_G_Code, and
-        ' text that is not numeric makes CDbl throw.
-        For sint = 0 To m_strNCFile.Length - 1
-            If InStr(m_strNCFile(sint), strIdentifier) <> 0 Then
-                Dim strDia As String = Mid(m_strNCFile(sint), InStr(m_strNCFile(sint), strIdentifier) + strIdentifier.Length)
-                Return CDbl(Replace(strDia, myFab.strNCCommentEnd, ""))
-            End If
-        Next
+        Dim strDia As String = CutterComment("ROUGH CUTTER DIA=")
+        If strDia IsNot Nothing Then Return CDbl(strDia)
         Return -1
     End Function
     ' Go back to the first ROUGH CUTTER DIA comment in the file
     Private Function FindSubStart() As Short
-        Dim strIdentifier As String
-        Dim sint As Short
-        myFab.a_Machine_Controller = MachineController
-        strIdentifier = myFab.strNCCommentStart & "ROUGH CUTTER DIA="
-        For sint = 0 To m_strNCFile.Length - 1
-            If InStr(m_strNCFile(sint), strIdentifier) <> 0 Then
-                Dim strDia As String = Mid(m_strNCFile(sint), InStr(m_strNCFile(sint), strIdentifier) + strIdentifier.Length)
-                Return CShort(CDbl(Replace(strDia, myFab.strNCCommentEnd, "")))
-            End If
-        Next
+        Dim strDia As String = CutterComment("ROUGH CUTTER DIA=")
+        If strDia IsNot Nothing Then Return CShort(CDbl(strDia))
         ' 0 when the file has no rough cutter line.
         Return 0
     End Function
