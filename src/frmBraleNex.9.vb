@@ -120,7 +120,6 @@ Partial Public Class frmBraleNex
         Dim intIndex As Short
         Dim binFormatter As New SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
         Dim fs As FileStream
-        Dim strFile As String
 
         SaveFileDialog1.CheckFileExists = False
         SaveFileDialog1.Filter = "EvroRixSE Assemblies *.ctxasm|*.ctxasm"
@@ -154,24 +153,7 @@ Partial Public Class frmBraleNex
                 objComponent.isdirty = False
             Next
 
-            'clear Components array in assembly option
-            ReDim objAssyCI.strComponents(0)
-
-            For Each objComponent In colComponents
-                ' This tests the last character, the same check as Strings.Right.
-                If Mid(objComponent.strPath, Len(objComponent.strpath), 1) = "\" Then
-                    strFile = objComponent.strPath & objComponent.strName & ".ctxcom"
-                Else
-                    strFile = objComponent.strPath & "\" & objComponent.strName & ".ctxcom"
-                End If
-
-                'add components path to assembly
-                If objAssyCI.strComponents(0) <> "" Then
-                    ReDim Preserve objAssyCI.strComponents(objAssyCI.strComponents.Length)
-                End If
-                objAssyCI.strComponents(objAssyCI.strComponents.Length - 1) = strFile
-            Next
-
+            ListAssemblyComponents()
 
             'Save the assembly file too.
             fs = New FileStream(objAssyCI.strFullName, FileMode.Create)
