@@ -5,7 +5,7 @@ Imports BraleNex.Default1
 ''' <summary>The File, Edit, Insert, Sample Cams, Tools and Help jobs through the main window behind the registration check,
 ''' then the rules the files rest on. Each test starts from File > New; the files are made in a temp folder.</summary>
 Public Class DocumentTests
-    Implements IClassFixture(Of DocumentsBesideHost), IDisposable
+    Implements IClassFixture(Of DocumentFilesCleared), IDisposable
     Private ReadOnly frm As frmBraleNex = TestStart.MainWindow()
     Friend Shared ReadOnly Dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "BraleNexDocs")).FullName
 
@@ -485,29 +485,15 @@ Public Class DocumentTests
 #End Region
 End Class
 
-''' <summary>The jobs look beside the program (Application.StartupPath); under the test host that is the host's folder, so what
-''' the build puts beside the tests for them (documents, licence, updater) is copied there for these tests when it is missing.
-''' The files the tests make go away with them.</summary>
-Public Class DocumentsBesideHost
+''' <summary>The files the document tests make in Dir go away before and after them.</summary>
+Public Class DocumentFilesCleared
     Implements IDisposable
-    Private ReadOnly m_strCopied As String() = {"Documents", "LicenseCT64.txt", "BraleNexSE Updater"}.Where(Function(n) Not File.Exists(Beside(n)) AndAlso Not Directory.Exists(Beside(n))).ToArray()
-
-    Private Shared Function Beside(strName As String) As String
-        Return Path.Combine(Application.StartupPath, strName)
-    End Function
 
     Public Sub New()
-        For Each made In Directory.GetFiles(DocumentTests.Dir) : File.Delete(made) : Next
-        For Each n In m_strCopied
-            Dim strFrom = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, n)
-            If Directory.Exists(strFrom) Then My.Computer.FileSystem.CopyDirectory(strFrom, Beside(n)) Else File.Copy(strFrom, Beside(n))
-        Next
+        Dispose()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each made In Directory.GetFiles(DocumentTests.Dir) : File.Delete(made) : Next
-        For Each n In m_strCopied
-            If Directory.Exists(Beside(n)) Then Directory.Delete(Beside(n), True) Else File.Delete(Beside(n))
-        Next
     End Sub
 End Class
