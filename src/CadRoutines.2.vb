@@ -182,8 +182,8 @@ Partial Module CadRoutines
                             Dim strSolidExtrudeName As String = lngExtrudeCount.ToString & "-" & intSurfaceLoft.ToString & "-" & objExtrude.Name
                             objFeature = ExtrudeSketchCI(objMyPart, objSketch, True, objExtrude.Flip, objExtrude.DirRev, objExtrude.intSESide, False, _
                                         objExtrude.Depth1, objExtrude.Depth2, dblScale, strSolidExtrudeName)
+                            If Not objFeature Is Nothing Then colSingleExtrudes.Add(objFeature)
                         End If
-                        If Not objFeature Is Nothing Then colSingleExtrudes.Add(objFeature)
                     Next
                 End If
             Next
