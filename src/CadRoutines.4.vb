@@ -266,7 +266,6 @@ Partial Module CadRoutines
     End Function
 
     Public Function CreatePlaneAtOffset(objCadPart As Object, objPlane As Object, PlaneCI As PartFeaturesALL.PlanesCI, dblDist As Double, blnFlipDir As Boolean, strName As String) As Object
-        If objPlane Is Nothing Then Return Nothing
         Dim objWorkPln As Object = Nothing
         Dim objBasePlane As Object
 
@@ -321,7 +320,7 @@ Partial Module CadRoutines
         End If
 
 
-        objDoc = SE_App.ActiveDocument
+        objDoc = CType(objCadPart, SolidEdgePart.PartDocument)
 
         'convert to metric
         X1(0) = dblPlanePoints(0, 0) * Scale
@@ -423,6 +422,7 @@ Partial Module CadRoutines
             ' Cuts go into the first model, so a protrusion must already exist in the part.
             Model = objDoc.Models.Item(1)
             revcut = Model.RevolvedCutouts.AddFinite(objSketch, RevAxis, 1)
+            retrev = revcut
         Else
 
             ' Protrusions always revolve a full turn of 2π. The resulting model is kept in
@@ -430,6 +430,7 @@ Partial Module CadRoutines
             RevModel = objDoc.Models.AddFiniteRevolvedProtrusion(1, rev, RevAxis, 1, 2 * Math.PI)
             Model = RevModel
             Default1.objBaseModel = Model
+            retrev = RevModel
         End If
 
         Return retrev
