@@ -51,16 +51,18 @@ Partial Module CadRoutines
                             objExtrude = objBaseModel.ExtrudedCutouts.AddFinite(objProfile, intSESide, SolidEdgePart.FeaturePropertyConstants.igLeft, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
                         End If
                     Catch ex As Exception
+                        MessageBox.Show(ex.Message, "EvroRixSE", MessageBoxButtons.OK)
                     End Try
                 Else
                     Try
                         objExtrude = objBaseModel.ExtrudedCutouts.AddThroughAll(objProfile, intSESide, 6)
                     Catch ex As Exception
+                        MessageBox.Show(ex.Message, "EvroRixSE", MessageBoxButtons.OK)
                     End Try
                 End If
             Else
                 ' This branch runs when the lookup above gave no base model. It picks the side
-                ' from the depths. The other branch is always symmetric, whatever the depths are.
+                ' from the depths. The other branch picks the side in the same way.
                 If objBaseModel Is Nothing Then
                     Dim objDoc As SolidEdgePart.PartDocument = objPart
                     ' Two slots are declared, but only element 0 is set, and the count passed is
@@ -80,7 +82,13 @@ Partial Module CadRoutines
                     Dim objDoc As SolidEdgePart.PartDocument = objPart
                     Dim aryProfiles(1) As Object
                     aryProfiles(0) = objSketch
-                    objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igSymmetric, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
+                    If dblDepth1 <> 0 And dblDepth2 = 0 Then
+                        objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igRight, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
+                    ElseIf dblDepth2 <> 0 And dblDepth1 = 0 Then
+                        objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igLeft, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
+                    Else
+                        objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igSymmetric, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
+                    End If
                 End If
             End If
 
@@ -127,6 +135,7 @@ Partial Module CadRoutines
             objCirPattern.Name = strName
             Return objCirPattern
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "EvroRixSE", MessageBoxButtons.OK)
         End Try
 
         Return Nothing
@@ -284,9 +293,9 @@ Partial Module CadRoutines
 
             Dim myBoxCI As New SketchCI
             Dim myColBoxLine As New Collection
-            ' BoxX is the XZ distance between the first and third points, using absolute
+            ' BoxX is the XZ distance between the first and third points, using signed
             ' coordinates. For example, (3, _, 4) and (0, _, 0) give Sqrt(9 + 16) = 5.
-            Dim BoxX As Double = Sqrt((Abs(txPoints2(0)) - Abs(txPoints2(6))) ^ 2 + (Abs(txPoints2(2)) - Abs(txPoints2(8))) ^ 2)
+            Dim BoxX As Double = Sqrt((txPoints2(0) - txPoints2(6)) ^ 2 + (txPoints2(2) - txPoints2(8)) ^ 2)
             ' BoxY is the Y of the first point minus the Y of the second. For example, 2 and 0.5
             ' give 1.5.
             Dim BoxY As Double = txPoints2(1) - txPoints2(4)
@@ -352,10 +361,11 @@ Partial Module CadRoutines
             Dim mnormalFlip2(0) As Object
             mnormalFlip2(0) = 0
 
-            ' The swept feature is not returned, and this function always returns Nothing.
+            ' The swept feature is returned to the caller.
             Dim objSweptFeature As SolidEdgePart.Model = mydoc.Models.AddSweptProtrusion(3, aryMySpineCurves, maryMyUsageForSpine, 1, maryMySweptProfiles _
                                                                     , maryMySecProfileNormalUsage, mnormalFlip2, 0, SolidEdgePart.FeaturePropertyConstants.igLeft _
                                                                     , 44, 0.0, Nothing, 44, 0.0, Nothing)
+            Return objSweptFeature
 
 
         Else
@@ -389,7 +399,7 @@ Partial Module CadRoutines
 
             Dim myBoxCI As New SketchCI
             Dim myColBoxLine As New Collection
-            Dim BoxX As Double = Sqrt((Abs(txPoints3(0)) - Abs(txPoints3(6))) ^ 2 + (Abs(txPoints3(2)) - Abs(txPoints3(8))) ^ 2)
+            Dim BoxX As Double = Sqrt((txPoints3(0) - txPoints3(6)) ^ 2 + (txPoints3(2) - txPoints3(8)) ^ 2)
             Dim BoxY As Double = txPoints3(1) - txPoints3(4)
 
             Dim Box1 As New LineCI
