@@ -172,9 +172,11 @@ Partial Module CadRoutines
 
                     myDim = myDims.AddDistanceBetweenObjects _
                     (objEntity1, 0.0, 0.0, 0.0, False, objEntity2, 0.0, 0.0, 0.0, False)
+                    myDim.ExposeName = strName
                 ElseIf TypeOf objEntity2 Is SolidEdgePart.RefAxis Then
 
                     myDim = myDims.AddDistanceBetweenObjects(objEntity1, 0.0, 0.0, 0.0, False, objEntity2, 0.0, 0.0, 0.0, False)
+                    myDim.ExposeName = strName
 
                 End If
             End If
