@@ -224,6 +224,7 @@ Partial Module CadRoutines
             Next
         End If
 
+        blnResult = (intPathCreate >= 0 AndAlso intPathCreate <= 2)
         Return blnResult
 
     End Function
