@@ -52,15 +52,15 @@ Imports System.ComponentModel
 
             newCAD.SketchExtrudeBase.SketchCI.Entities = Me.colBaseExtrudeEntities(Me)
             newCAD.SketchExtrudeBase.SketchCI.SketchName = "CamSketchExtrude"
-            ' Y and Z both sketch on the Top plane. Any other axis leaves the plane at its
-            ' default.
+            ' Y sketches on the Top plane and Z on the Front plane. Any other axis leaves the
+            ' plane at its default.
             Select Case Me.Axis
                 Case enmAxis.X
                     newCAD.SketchExtrudeBase.SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
                 Case enmAxis.Y
                     newCAD.SketchExtrudeBase.SketchCI.Plane = PartFeaturesALL.PlanesCI.Top
                 Case enmAxis.Z
-                    newCAD.SketchExtrudeBase.SketchCI.Plane = PartFeaturesALL.PlanesCI.Top
+                    newCAD.SketchExtrudeBase.SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
             End Select
 
             Dim myPath As New CamPath("NewPath")
