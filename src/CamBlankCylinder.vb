@@ -163,8 +163,8 @@ Public Class CamBlankCylinder
             Dim blnOK As Boolean
             ExtractLinearValue(Value, dblTemp, 4, LengthUnits, blnOK)
             If blnOK Then
-                ' A zero height is ignored, and a failed parse leaves the old height in place.
-                If dblTemp <> 0 Then
+                ' A height that is not positive is ignored, and a failed parse leaves the old height in place.
+                If dblTemp > 0 Then
                     If m_dblBlankHeight <> dblTemp Then
                         IsDirty = True
                     End If
@@ -816,7 +816,7 @@ Public Class CamBlankCylinder
                                         End If
                                     Else ' objTempPath.Path_Surface = PathSurface.Bottom.ToString
                                         objTempPathFeature.enmPathSurface = PathSurface.Bottom
-                                        objTempExtrude.Depth1 = objTempPath2.dblPathDepth
+                                        objTempExtrude.Depth1 = objTempPath2.dblPathDepth * Inch / objTempPath2.Inch
                                         Select Case Axis
                                             Case enmAxis.X
                                                 objTempSketch.Plane = PartFeaturesALL.PlanesCI.Right
@@ -865,7 +865,7 @@ Public Class CamBlankCylinder
                                         End If
                                     Else ' objTempPath.Path_Surface = PathSurface.Bottom.ToString
                                         objTempPathFeature.enmPathSurface = PathSurface.Bottom
-                                        objTempExtrude.Depth1 = objTempPath2.dblPathDepth
+                                        objTempExtrude.Depth1 = objTempPath2.dblPathDepth * Inch / objTempPath2.Inch
                                         Select Case Axis
                                             Case enmAxis.X
                                                 objTempSketch.Plane = PartFeaturesALL.PlanesCI.Right
@@ -912,7 +912,7 @@ Public Class CamBlankCylinder
                                         End If
                                     Else ' objTempPath.Path_Surface = PathSurface.Bottom.ToString
                                         objTempPathFeature.enmPathSurface = PathSurface.Bottom
-                                        objTempExtrude.Depth1 = objTempPath2.dblPathDepth
+                                        objTempExtrude.Depth1 = objTempPath2.dblPathDepth * Inch / objTempPath2.Inch
                                         objTempSketch.Plane = PartFeaturesALL.PlanesCI.Bottom
                                         objTempExtrude.DirRev = True
                                         If Direction_Rotation = DirectionRotational.ClockWise Then
@@ -1016,9 +1016,9 @@ Public Class CamBlankCylinder
                                     objTempPathFeature.enmPathSurface = PathSurface.Top
                                     objTempExtrude2.DirRev = False
                                     If Direction_Rotation = DirectionRotational.ClockWise Then
-                                        objTempExtrude.intSESide = 2
+                                        objTempExtrude2.intSESide = 2
                                     Else
-                                        objTempExtrude.intSESide = 1
+                                        objTempExtrude2.intSESide = 1
                                     End If
                                 Else
                                     objTempExtrude2.Depth1 = objTempPath2.dblPathDepth * Inch / objTempPath2.Inch
@@ -1035,9 +1035,9 @@ Public Class CamBlankCylinder
                                     End Select
                                     objTempPathFeature.enmPathSurface = PathSurface.Bottom
                                     If Direction_Rotation = DirectionRotational.ClockWise Then
-                                        objTempExtrude.intSESide = 1
+                                        objTempExtrude2.intSESide = 1
                                     Else
-                                        objTempExtrude.intSESide = 2
+                                        objTempExtrude2.intSESide = 2
                                     End If
                                 End If
                                 objTempPathFeature.colExtrudes.Add(objTempExtrude2)
@@ -1907,8 +1907,8 @@ Public Class CamBlankCylinder
         Get
             Dim sng360 As Single = Inch
             If Not m_colRevolveEntities Is Nothing Then
-                For intCounter As Int16 = 0 To m_colRevolveEntities.Count
-                    m_colRevolveEntities.Remove(0)
+                For intCounter As Int16 = 1 To m_colRevolveEntities.Count
+                    m_colRevolveEntities.Remove(1)
                 Next intCounter
             End If
             Dim objTempLine As New LineCI
