@@ -111,7 +111,7 @@ Partial Module CamFormulas
 
         ''Formulas to find beginning, end, change in angle, and change in offset for this line segment
         dblDeltaOffset = dblEndOffset - dblStartOffset
-        dblDeltaArmAngle = dblEndArmAngle - dblStartArmAngle
+        dblDeltaArmAngle = mySegment.dblEndArmAngle(myPath) - mySegment.dblStartArmAngle(myPath)
         dblDeltaAngle = dblEndAngle - dblStartAngle
         dblOStartOffset = dblStartOffset
         dblOEndOffset = dblEndOffset
@@ -195,13 +195,13 @@ Partial Module CamFormulas
         If myPath.Path_Surface = PathSurface.Cylinder.ToString Then
 
             If blnForFab = True Then
-                sngTV = Math.PI * dblCircumference * (objBlank.dblRPM / 60)
+                sngTV = dblCircumference * (objBlank.dblRPM / 60)
             Else
-                sngTV = Math.PI * (dblCircumference - dblPitchRadius) * (objBlank.dblRPM / 60)
+                sngTV = (dblCircumference - Math.PI * dblPitchRadius) * (objBlank.dblRPM / 60)
             End If
 
         ElseIf myPath.Path_Surface = PathSurface.Top.ToString Or myPath.Path_Surface = PathSurface.Bottom.ToString Then
-            sngTV = (Math.PI * dblCircumference) * (myPath.objBlank.dblRPM / 60)
+            sngTV = dblCircumference * (myPath.objBlank.dblRPM / 60)
         ElseIf myPath.Path_Surface = PathSurface.Upper.ToString Or myPath.Path_Surface = PathSurface.Lower.ToString Then
             sngTV = (objBlank.dblblankWidth) * ((objBlank.dblRPM / 60))
         End If
@@ -261,9 +261,9 @@ Partial Module CamFormulas
                         Case ConfigureTV.MotionType.Cycloidal.GetHashCode
                             ''TV segment
 
-                            dblAngleVelocity = ((dblTVRise / 360) * Physics.dblConvtoRAD) * ((1 - Math.Cos(Physics.dblConvtoRAD * sngAFA)) / sngTime)
-                            dblAngleAccelertion = dblAngleVelocity * (Physics.dblConvtoRAD * Math.Sin(Physics.dblConvtoRAD * sngAFA) / sngTime)
-                            dblOffset = ((dblTVRise) * (sngAFA - Math.Sin(sngAFA * Physics.dblConvtoRAD) / Physics.dblConvtoRAD))
+                            dblAngleVelocity = ((dblTVRise / 360) * Physics.dblConvtoRAD) * ((1 - Math.Cos(2 * Math.PI * sngAFA)) / sngTime)
+                            dblAngleAccelertion = dblAngleVelocity * (2 * Math.PI * Math.Sin(2 * Math.PI * sngAFA) / sngTime)
+                            dblOffset = ((dblTVRise) * (sngAFA - Math.Sin(sngAFA * 2 * Math.PI) / (2 * Math.PI)))
                             dblOAccelertion = (((dblTVRise * 2) / ((dblTVTotalAngle * Physics.dblConvtoRAD) ^ 3)) * Math.Cos(Physics.dblConvtoRAD * sngAFA)) * ((objBlank.dblRPM * Physics.dblConvtoRAD / 60) ^ 3)
                             dblRPMFirstDerivative = (Math.PI) ^ 2 * ((dblTVRise * 2) / ((dblTVTotalAngle * Physics.dblConvtoRAD) ^ 3)) * Math.Cos(Physics.dblConvtoRAD * sngAFA) * ((objBlank.dblRPM * Physics.dblConvtoRAD / 60) ^ 3)
                         Case ConfigureTV.MotionType.Harmonic.GetHashCode
@@ -288,7 +288,7 @@ Partial Module CamFormulas
                                 dblOffset = (dblTVRise) - (2 * (dblTVRise) * ((1 - sngAFA) ^ 2))
                                 dblAngleAccelertion = -(4 * (dblTVRise) / sngTime ^ 2)
                                 dblOAccelertion = 0
-                                dblRPMFirstDerivative = 4 * ((dblDeltaArmAngle / 360 * Physics.dblConvtoRAD) * sngAFA) / sngTime
+                                dblRPMFirstDerivative = 4 * ((dblDeltaArmAngle / 360 * Physics.dblConvtoRAD) * (1 - sngAFA)) / sngTime
 
                             End If
 
@@ -303,7 +303,7 @@ Partial Module CamFormulas
                                 dblOAccelertion = 0
                             ElseIf 0.125 < sngAFA And sngAFA < 0.875 Then
                                 dblOffset = (((dblTVRise) * ((0.4399 * sngAFA) - 0.31505 * Math.Cos(((4 * sngAFA) * Math.PI) - (Math.PI / 6)) + 0.28005)))
-                                dblAngleVelocity = (((dblTVRise / 360 * Physics.dblConvtoRAD) * 0.4399 + 1.31967 * Math.Sin((4 * Math.PI * sngAFA) - (Math.PI / 6))) / sngTime)
+                                dblAngleVelocity = (((dblTVRise / 360 * Physics.dblConvtoRAD) * (0.4399 + 1.31967 * Math.Sin((4 * Math.PI * sngAFA) - (Math.PI / 6)))) / sngTime)
                                 dblOAccelertion = 0
                             Else
                                 ' At a fraction of 1 the sine term is 0 and 0.5601 + 0.4399 = 1,
@@ -352,8 +352,6 @@ Partial Module CamFormulas
             If dblDeltaAngle < sngTVStartArmAngle Then sngTVStartArmAngle = dblDeltaAngle
             'Segment Array Entry
 
-            sngTV = (Math.PI * dblCircumference) * (objBlank.dblRPM / 60)
-
             ' Past the terminal-velocity end the same motion laws run again with dblTVRise added
             ' to each offset, so this part starts from the rise already covered. The fraction here
             ' is measured against the whole segment span.
@@ -365,9 +363,9 @@ Partial Module CamFormulas
                     Select Case mySegment.TV.Motion_Type
                         Case ConfigureTV.MotionType.Cycloidal.GetHashCode
                             ''TV segment
-                            dblOffset = ((dblTVRise) * (sngAFA - Math.Sin((Physics.dblConvtoRAD * (dblDeltaAngle - (dblTVTotalAngle))) / dblTotalSAAngle) / Physics.dblConvtoRAD)) + (dblTVRise)
-                            dblAngleVelocity = ((dblTVRise / 360) * Physics.dblConvtoRAD) * ((1 - Math.Cos(Physics.dblConvtoRAD * sngAFA)) / sngTime)
-                            dblAngleAccelertion = dblAngleVelocity * (Physics.dblConvtoRAD * Math.Sin(Physics.dblConvtoRAD * sngAFA) / sngTime)
+                            dblOffset = ((dblTVRise) * (sngAFA - Math.Sin((2 * Math.PI * (dblDeltaAngle - (dblTVTotalAngle))) / dblTotalSAAngle) / (2 * Math.PI))) + (dblTVRise)
+                            dblAngleVelocity = ((dblTVRise / 360) * Physics.dblConvtoRAD) * ((1 - Math.Cos(2 * Math.PI * sngAFA)) / sngTime)
+                            dblAngleAccelertion = dblAngleVelocity * (2 * Math.PI * Math.Sin(2 * Math.PI * sngAFA) / sngTime)
                             dblOAccelertion = (((dblTotalRise * 2) / ((dblTotalSAAngle * Physics.dblConvtoRAD) ^ 3)) * Math.Cos(Physics.dblConvtoRAD * sngAFA)) * ((objBlank.dblRPM * Physics.dblConvtoRAD / 60) ^ 3)
                         Case ConfigureTV.MotionType.Harmonic.GetHashCode
                             dblPathPosAngle = dblTVRise / (1 + dblInc)
@@ -394,7 +392,7 @@ Partial Module CamFormulas
                                 dblOAccelertion = 0
                             ElseIf 0.125 < sngAFA And sngAFA < 0.875 Then
                                 dblOffset = (((dblTVRise) * ((0.4399 * sngAFA) - 0.31505 * Math.Cos(((4 * sngAFA) * Math.PI) - (Math.PI / 6)) + 0.28005))) + dblTVRise
-                                dblAngleVelocity = (((dblTVRise / 360 * Physics.dblConvtoRAD) * 0.4399 + 1.31967 * Math.Sin((4 * Math.PI * sngAFA) - (Math.PI / 6))) / sngTime)
+                                dblAngleVelocity = (((dblTVRise / 360 * Physics.dblConvtoRAD) * (0.4399 + 1.31967 * Math.Sin((4 * Math.PI * sngAFA) - (Math.PI / 6)))) / sngTime)
                                 dblOAccelertion = 0
                             Else
                                 dblOffset = ((dblTVRise) * (0.5601 + (0.4399 * sngAFA) - 0.035011 * Math.Sin((2 * Math.PI) * ((2 * sngAFA) - 1)))) + dblTVRise
@@ -418,7 +416,7 @@ Partial Module CamFormulas
 
             ' Each pass hands one point to LoadSASegmentArray. This loop never advances intRow
             ' itself.
-            CamFormulas.LoadSASegmentArray(objBlank, myPath, mySegment, s, dblStartArmAngle, dblOffset, dblArmTime, dblfv, dblCircumference, dblTaperAngle, dblTotalOffset, dblDeltaAngle, dblStartAngle, dblStartArmAngle, dblAngleVelocity, sngTV, dblOVelocity, dblOAccelertion, intRow, SegmentArray)
+            CamFormulas.LoadSASegmentArray(objBlank, myPath, mySegment, s, dblStartArmAngle, dblOffset, dblArmTime, dblfv, dblRadius * 2, dblTaperAngle, dblTotalOffset, dblDeltaAngle, dblStartAngle, dblStartArmAngle, dblAngleVelocity, sngTV, dblOVelocity, dblOAccelertion, intRow, SegmentArray)
 
         Next
         CamFormulas.GetRadiusofCurvature(myBlank:=objBlank, myPath:=myPath, mySeg:=mySegment, SegmentArray:=SegmentArray)
@@ -431,16 +429,18 @@ Partial Module CamFormulas
 
     ''' <summary>
     ''' Runs Get_TwistTrax for every segment and packs rows 0 and 1 of each table into one flat
-    ''' array of offset and angle pairs. dblSegArray lives outside the loop, so a segment that
-    ''' leaves it untouched keeps the previous segment's table.
+    ''' array of offset and angle pairs. dblSegArray is cleared before each segment, so a segment
+    ''' that leaves it untouched adds nothing.
     ''' </summary>
     Public Sub CreateTwistSurface(ByVal myPath As CamPath)
         Dim dblSegArray(,) As Double
         Dim arModifier() As Double
         Dim arTVArray() As Double
         Dim blnFirstSegment As Boolean = True
+        Dim intNext As Integer = 0
 
         For Each mySegment As CamPathSegment In myPath.colSegments
+            dblSegArray = Nothing
             Call Get_TwistTrax(myPath, mySegment, dblSegArray, mySegment.enmMotionType, mySegment.enmPrecision)
 
             If dblSegArray IsNot Nothing Then
@@ -452,23 +452,27 @@ Partial Module CamFormulas
                     ReDim Preserve arTVArray((arTVArray.Length - 1) + ((dblSegArray.Length - 1) * 2) + 1)
                 End If
                 If blnFirstSegment = True Then
-                    For i As Short = 0 To dblSegArray.Length - 1 Step 2
-                        arTVArray(i) = dblSegArray(0, i)
-                        arTVArray(i + 1) = dblSegArray(1, i)
+                    For i As Short = 0 To dblSegArray.GetUpperBound(1)
+                        arTVArray(intNext) = dblSegArray(0, i)
+                        arTVArray(intNext + 1) = dblSegArray(1, i)
+                        intNext += 2
                     Next
                 Else
-                    For i As Short = 1 To dblSegArray.Length - 1 Step 2
-                        arTVArray(i) = dblSegArray(0, i)
-                        arTVArray(i + 1) = dblSegArray(1, i)
+                    For i As Short = 1 To dblSegArray.GetUpperBound(1)
+                        arTVArray(intNext) = dblSegArray(0, i)
+                        arTVArray(intNext + 1) = dblSegArray(1, i)
+                        intNext += 2
                     Next
                 End If
                 blnFirstSegment = False
             End If
         Next
-        If arModifier Is Nothing Then
-            ReDim arModifier(((dblSegArray.Length - 1) * 3) + 2)
-        Else
-            ReDim Preserve arModifier((arModifier.Length - 1) + ((dblSegArray.Length - 1) * 3) + 2)
+        If dblSegArray IsNot Nothing Then
+            If arModifier Is Nothing Then
+                ReDim arModifier(((dblSegArray.Length - 1) * 3) + 2)
+            Else
+                ReDim Preserve arModifier((arModifier.Length - 1) + ((dblSegArray.Length - 1) * 3) + 2)
+            End If
         End If
 
     End Sub
