@@ -85,9 +85,9 @@ Partial Module CamFormulas
 					If blnForFab Then
 						' dOmega here is surface speed, pi * D * rev/s, so the pressure angle is
 						' atan(velocity / surface speed). For fabrication the diameter is
-						' increased by 0.1 times the blank's Inch; otherwise the path bottom,
+						' increased by 0.1 times the path's Inch; otherwise the path bottom,
 						' diameter minus depth, is used.
-						dOmega = (Math.PI * (dBlankDiameter + (0.1 * myBlank.Inch))) * (myBlank.dblRPM / 60)
+						dOmega = (Math.PI * (dBlankDiameter + (0.1 * myPath.Inch))) * (myBlank.dblRPM / 60)
 					Else
 						dOmega = (Math.PI * (dBlankDiameter - dDepth)) * (myBlank.dblRPM / 60)
 					End If
@@ -395,6 +395,9 @@ Partial Module CamFormulas
 			ReDim SegmentArray(13, iCalcSteps)
 
 			For dAngle = 0 To dTotalAngle + 0.000001 Step dSegAngleInc
+				If dAngle > dTotalAngle Then
+					dAngle = dTotalAngle
+				End If
 				If dAngle <= dPreRadiusAngle Then
 					If dPreRadiusAngle = 0 Then Exit Sub
 					dCurveTime = dAngle / (2 * dPreRadiusAngle)
