@@ -141,7 +141,7 @@ Partial Module CamFormulas
         ' The 0.00001 margin matches the loop bound, so a span that is a whole number of steps
         ' still gets its last point despite rounding. For example, 90 degrees at 0.5 per step
         ' gives index 180, or 181 columns.
-        intUpperIndex = CInt((dblThetaTotal + 0.00001) / dblStepInc)
+        intUpperIndex = CInt(Math.Floor((dblThetaTotal + 0.00001) / dblStepInc))
 
         ' There are rows 0 to 13 per step. The loop fills rows 0 to 8, 11 and 12, and leaves 9, 10
         ' and 13 at zero.
@@ -391,7 +391,7 @@ Partial Module CamFormulas
         End Select
 
         dblStepInc = mySegment.GetStepInc
-        intUpperIndex = CInt((dblThetaTotal + 0.00001) / dblStepInc)
+        intUpperIndex = CInt(Math.Floor((dblThetaTotal + 0.00001) / dblStepInc))
 
         ReDim SegmentArray(13, intUpperIndex)
 
