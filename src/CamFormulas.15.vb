@@ -131,7 +131,7 @@ Partial Module CamFormulas
             bytStepInc = mySegment.GetStepInc
             ' ReDim bounds are inclusive, so intRows + 1 columns are allocated. When the step
             ' divides the span evenly, that is one column per loop pass, counting both ends.
-            intRows = CInt((dblTotalDegrees + 0.00001) / bytStepInc)
+            intRows = CInt(Math.Floor((dblTotalDegrees + 0.00001) / bytStepInc))
             ReDim SegmentArray(13, intRows)
         End If
 
@@ -389,7 +389,7 @@ Partial Module CamFormulas
             Exit Sub
         Else
             bytStepInc = mySegment.GetStepInc
-            intRows = CInt((dblTotalDegrees + 0.00001) / bytStepInc)
+            intRows = CInt(Math.Floor((dblTotalDegrees + 0.00001) / bytStepInc))
             ReDim SegmentArray(13, intRows)
         End If
 
@@ -409,7 +409,7 @@ Partial Module CamFormulas
             ' At dblX = 0 the bracket is -5.2683, the same bracket value the rise ends on, so
             ' acceleration starts nonzero.
             dblAcc = -dblOffset / dblDegrees ^ 2 * (-5.2683 + 55.611 * dblX ^ 3 + 95.118 * dblX ^ 4 - 288.8739 * dblX ^ 5 + 143.4132 * dblX ^ 6) / objBlank.dblCycleTime ^ 2 * 360 ^ 2
-            dblJerk = dblOffset / dblDegrees ^ 3 * (0 + 166.833 * dblX ^ 2 + 380.472 * dblX ^ 3 - 1444.3695 * dblX ^ 4 + 860.4792 * dblX ^ 5) / objBlank.dblCycleTime ^ 3 * 360 ^ 3
+            dblJerk = -dblOffset / dblDegrees ^ 3 * (0 + 166.833 * dblX ^ 2 + 380.472 * dblX ^ 3 - 1444.3695 * dblX ^ 4 + 860.4792 * dblX ^ 5) / objBlank.dblCycleTime ^ 3 * 360 ^ 3
 
 
             dblSpringRate = GetSpringCompRate(myPath, dblZ + arrOffset)
