@@ -332,7 +332,7 @@ skippy:
 
                     End Try
                     Try
-                        Jk = (dblOffset / dblTheta ^ 3) * ((840 * dblOffset * x) - (5040 * dblOffset * (x ^ 2)) + ((8400 * dblOffset * x ^ 3) - (4200 * dblOffset * x ^ 4))) / .dblCycleTime ^ 3 * 46656000.0
+                        Jk = (dblOffset / dblTheta ^ 3) * ((840 * x) - (5040 * (x ^ 2)) + ((8400 * x ^ 3) - (4200 * x ^ 4))) / .dblCycleTime ^ 3 * 46656000.0
                     Catch ex As Exception
 
                     End Try
