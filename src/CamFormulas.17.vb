@@ -86,7 +86,7 @@ Partial Module CamFormulas
                     ' The 0.00001 keeps the last step from being lost to rounding. A 90 degree
                     ' range with 1 degree steps gives intEnd = 90 and columns 0 to 90, one per
                     ' loop pass.
-                    intEnd = CInt((sngAngleRange + 0.00001) / sngStepInc)
+                    intEnd = CInt(Floor((sngAngleRange + 0.00001) / sngStepInc))
 
                     'Set array size accordingly
                     ReDim SegmentArray(13, intEnd)
