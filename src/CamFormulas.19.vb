@@ -139,11 +139,11 @@ Partial Module CamFormulas
         End If
 
         dblStepInc = mySegment.GetStepInc
-        ' Assigning the Double to an Integer rounds to nearest, and the +0.00001 keeps the last
-        ' step from being lost to floating error. Example: 90° at 1° gives 90, so 91 columns and
-        ' 91 passes. 11° at 3° gives 3.67, rounded to 4, so five columns, but the loop runs 0, 3,
-        ' 6, 9 and fills four.
-        lngCount = (dblTotalRotAngle + 0.00001) / dblStepInc
+        ' Floor drops the fraction before the Double goes to an Integer, and the +0.00001 keeps
+        ' the last step from being lost to floating error. Example: 90° at 1° gives 90, so 91
+        ' columns and 91 passes. 11° at 3° gives 3.67, cut to 3, so four columns, and the loop
+        ' runs 0, 3, 6, 9 and fills four.
+        lngCount = Floor((dblTotalRotAngle + 0.00001) / dblStepInc)
 
         ' Rows run 0 to 13 and columns 0 to lngCount. This loop writes rows 0 to 8, 11 and 12
         ' only.
@@ -367,8 +367,8 @@ Partial Module CamFormulas
                         Case ConfigureCV.MotionType.Harmonic_Cycloidal
                             decel = PI / 2 * (dblAccellOffset * 2) * Sin(PI * fraction) / dblDwellRadiusAdj
                             decel_offset = PI ^ 2 / 2 * (dblAccellOffset * 2) * Cos(PI * fraction) / dblDwellRadiusAdj ^ 2
-                            jerk = (2 * PI) ^ 2 * ((dblDecelOffset * 2) / (dblDecelRotAng * 2 * (PI / 180)) ^ 3) * _
-                                    Cos(2 * PI * fraction) * (mySource.dblCycleTime * (2 * PI)) ^ 3
+                            jerk = -PI ^ 3 / 2 * (dblAccellOffset * 2) * _
+                                    Sin(PI * fraction) / dblDwellRadiusAdj ^ 3
                         Case ConfigureCV.MotionType.Constant_Acceleration
                             decel = 4 * (dblAccellOffset * 2) * (fraction / dblDwellRadiusAdj)
                             decel_offset = 4 * (dblAccellOffset * 2) / dblDwellRadiusAdj
@@ -486,7 +486,7 @@ Partial Module CamFormulas
                                 decel_offset = dblDecelOffset * 2 * (-4.88812 * Sin(2 * PI * 2 * fraction - 2 * PI)) / dblDwellRadiusAdj ^ 2
                                 jerk = dblDecelOffset * 2 * (61.425769 * Cos(2 * PI * 2 * fraction - PI)) / dblDwellRadiusAdj ^ 3
                             ElseIf fraction <= 0.875 Then
-                                decel = dblDecelOffset * 2 * (4.66609 - 4.8812 * fraction) / dblDwellRadiusAdj
+                                decel = dblDecelOffset * 2 * (4.66609 - 4.88812 * fraction) / dblDwellRadiusAdj
                                 decel_offset = dblDecelOffset * 2 * (-4.88812) / dblDwellRadiusAdj ^ 2
                                 jerk = 0
                             Else
