@@ -100,7 +100,7 @@ Partial Module CamFormulas
         dblStepInc = mySegment.GetStepInc
 
         'get the size of the array
-        intSegmentArraySize = (dblRiseAngle + 0.00001) / dblStepInc
+        intSegmentArraySize = Floor((dblRiseAngle + 0.00001) / dblStepInc)
 
         '1 extra col to add the last value as dblstepinc unlikely to total 360
         ReDim SegmentArray(13, intSegmentArraySize)
@@ -131,25 +131,25 @@ Partial Module CamFormulas
                             dblCycloidFirstDerivative = TVlift * ((2 * Math.PI * Sin(2 * Math.PI * dblT)) / (dblAcceleration ^ 2))
                             ' Multiplying by the angular speed cubed, in rad/s, turns per-radian
                             ' jerk into per-second jerk.
-                            dblJerk = ((4 * Math.PI ^ 2 * ((TVlift * 2) / ((TVDwellAngle * (Math.PI / 180)) ^ 3)) * Cos(2 * Math.PI * dblT)) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))) 'projected jerk
+                            dblJerk = ((4 * Math.PI ^ 2 * ((TVlift) / ((TVDwellAngle * (Math.PI / 180)) ^ 3)) * Cos(2 * Math.PI * dblT)) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))) 'projected jerk
 
                         Case ConfigureTV.MotionType.Harmonic
                             dblAdjacent = TVlift / (1 + dblRiseRatio)
                             dblCycloid = ((Math.PI / 2) * TVlift * Sin(Math.PI * dblT)) / dblAcceleration
                             dblVelocityAdjusted = dblAdjacent * (1 - Cos(Math.PI * dblT))
-                            dblCycloidFirstDerivative = (Math.PI ^ 2 / 2 * dblOffset2ndHalf * Cos(Math.PI * dblT)) / dblOmega ^ 2
-                            dblJerk = -(Math.PI ^ 3 / (dblHalfRiseAngle * 2 * (Math.PI / 180)) ^ 3) * dblAdjacent * Sin(Math.PI * dblT) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3)) 'jerk
+                            dblCycloidFirstDerivative = (Math.PI ^ 2 / 2 * TVlift * Cos(Math.PI * dblT)) / dblAcceleration ^ 2
+                            dblJerk = -(Math.PI ^ 3 / (TVDwellAngle * (Math.PI / 180)) ^ 3) * dblAdjacent * Sin(Math.PI * dblT) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3)) 'jerk
 
                         Case ConfigureTV.MotionType.Constant_Acceleration
                             If dblT < 0.5 Then
                                 dblVelocityAdjusted = 2 * (TVlift) * (dblT ^ 2)
                                 dblCycloid = 4 * TVlift * dblT / dblAcceleration
-                                dblCycloidFirstDerivative = 4 * (TVlift) / dblOmega ^ 2
+                                dblCycloidFirstDerivative = 4 * (TVlift) / dblAcceleration ^ 2
                                 dblJerk = 0
                             Else
                                 dblVelocityAdjusted = (TVlift) - (2 * (TVlift) * (1 - dblT) ^ 2)
                                 dblCycloid = 4 * TVlift * ((1 - dblT) / dblAcceleration)
-                                dblCycloidFirstDerivative = -(4 * (TVlift)) / dblOmega ^ 2
+                                dblCycloidFirstDerivative = -(4 * (TVlift)) / dblAcceleration ^ 2
                                 dblJerk = 0
                             End If
 
@@ -159,19 +159,19 @@ Partial Module CamFormulas
                                 dblVelocityAdjusted = (TVlift) * (0.4399 * dblT - 0.03501 * Sin(4 * Math.PI * dblT))
                                 dblCycloid = TVlift * (0.4399 * (1 - Cos(4 * Math.PI * dblT)) / dblAcceleration)
                                 dblCycloidFirstDerivative = TVlift * (5.528 * Sin(4 * Math.PI * dblT) / dblAcceleration ^ 2)
-                                dblJerk = (69.4463577 * TVlift / (dblRiseAngle * (Math.PI / 180)) ^ 3 * Cos(4 * Math.PI * dblT)) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))
+                                dblJerk = (69.4463577 * TVlift / (TVDwellAngle * (Math.PI / 180)) ^ 3 * Cos(4 * Math.PI * dblT)) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))
 
                             ElseIf dblT < 7 / 8 Then
                                 dblVelocityAdjusted = (TVlift) * (0.4399 * dblT - 0.31505 * Cos(4.18879 * dblT - 0.5235987755982988) + 0.28005)
                                 dblCycloid = TVlift * (0.4399 + 1.31967 * Sin(4.1887902047863905 * dblT - 0.5235987755982988)) / dblAcceleration
                                 dblCycloidFirstDerivative = TVlift * (5.528 * Cos(4.1887902047863905 * dblT - 0.5235987755982988)) / dblAcceleration ^ 2
-                                dblJerk = (-23.1553 * (TVlift / (dblRiseAngle * (Math.PI / 180)) ^ 3) * Sin(4.1887902047863905 * dblT - 0.5235987755982988)) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))
+                                dblJerk = (-23.1553 * (TVlift / (TVDwellAngle * (Math.PI / 180)) ^ 3) * Sin(4.1887902047863905 * dblT - 0.5235987755982988)) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))
 
                             Else
                                 dblVelocityAdjusted = (TVlift) * (0.5601 + 0.4399 * dblT - 0.03501 * Sin(2 * Math.PI * (2 * dblT - 1)))
                                 dblCycloid = TVlift * 0.4399 * (1 - Cos(2 * Math.PI * (2 * dblT - 1))) / dblAcceleration
                                 dblCycloidFirstDerivative = TVlift * (5.528 * Sin(2 * Math.PI * (2 * dblT - 1)) / dblAcceleration ^ 2)
-                                dblJerk = (69.4463577 * TVlift / (dblRiseAngle * (Math.PI / 180)) ^ 3 * Cos(2 * Math.PI * (2 * dblT - 1))) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))
+                                dblJerk = (69.4463577 * TVlift / (TVDwellAngle * (Math.PI / 180)) ^ 3 * Cos(2 * Math.PI * (2 * dblT - 1))) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))
 
                             End If
                     End Select
@@ -219,25 +219,25 @@ Partial Module CamFormulas
                             dblVelocityAdjusted = TVlift * (dblT - (Sin(2 * Math.PI * (dblCurrentDegree - TVRiseAngle) / TVDwellAngle) / (2 * Math.PI))) + TVRiseOffset
                             dblCycloid = TVlift * ((1 - Cos(2 * Math.PI * dblT)) / dblAcceleration)
                             dblCycloidFirstDerivative = TVlift * ((2 * Math.PI * Sin(2 * Math.PI * dblT)) / (dblAcceleration ^ 2))
-                            dblJerk = ((4 * Math.PI ^ 2 * ((TVlift * 2) / ((TVDwellAngle * (Math.PI / 180)) ^ 3)) * Cos(2 * Math.PI * dblT)) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))) 'projected jerk
+                            dblJerk = ((4 * Math.PI ^ 2 * ((TVlift) / ((TVDwellAngle * (Math.PI / 180)) ^ 3)) * Cos(2 * Math.PI * dblT)) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))) 'projected jerk
 
                         Case ConfigureTV.MotionType.Harmonic
                             dblAdjacent = TVlift / (1 + dblRiseRatio)
                             dblCycloid = ((Math.PI / 2) * TVlift * Sin(Math.PI * dblT)) / dblAcceleration
                             dblVelocityAdjusted = dblAdjacent * (1 - Cos(Math.PI * dblT)) + TVRiseOffset
-                            dblCycloidFirstDerivative = (Math.PI ^ 2 / 2 * dblOffset2ndHalf * Cos(Math.PI * dblT)) / dblOmega ^ 2
-                            dblJerk = -(Math.PI ^ 3 / (dblHalfRiseAngle * 2 * (Math.PI / 180)) ^ 3) * dblAdjacent * Sin(Math.PI * dblT) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3)) 'jerk
+                            dblCycloidFirstDerivative = (Math.PI ^ 2 / 2 * TVlift * Cos(Math.PI * dblT)) / dblAcceleration ^ 2
+                            dblJerk = -(Math.PI ^ 3 / (TVDwellAngle * (Math.PI / 180)) ^ 3) * dblAdjacent * Sin(Math.PI * dblT) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3)) 'jerk
 
                         Case ConfigureTV.MotionType.Constant_Acceleration
                             If dblT < 0.5 Then
                                 dblVelocityAdjusted = 2 * (TVlift) * (dblT ^ 2) + TVRiseOffset
                                 dblCycloid = 4 * TVlift * dblT / dblAcceleration
-                                dblCycloidFirstDerivative = 4 * (TVlift) / dblOmega ^ 2
+                                dblCycloidFirstDerivative = 4 * (TVlift) / dblAcceleration ^ 2
                                 dblJerk = 0
                             Else
                                 dblVelocityAdjusted = (TVlift) - (2 * (TVlift) * (1 - dblT) ^ 2) + TVRiseOffset
                                 dblCycloid = 4 * TVlift * ((1 - dblT) / dblAcceleration)
-                                dblCycloidFirstDerivative = -(4 * (TVlift)) / dblOmega ^ 2
+                                dblCycloidFirstDerivative = -(4 * (TVlift)) / dblAcceleration ^ 2
                                 dblJerk = 0
                             End If
 
@@ -246,19 +246,19 @@ Partial Module CamFormulas
                                 dblVelocityAdjusted = (TVlift) * (0.4399 * dblT - 0.03501 * Sin(4 * Math.PI * dblT)) + TVRiseOffset
                                 dblCycloid = TVlift * (0.4399 * (1 - Cos(4 * Math.PI * dblT)) / dblAcceleration)
                                 dblCycloidFirstDerivative = TVlift * (5.528 * Sin(4 * Math.PI * dblT) / dblAcceleration ^ 2)
-                                dblJerk = (69.4463577 * TVlift / (dblRiseAngle * (Math.PI / 180)) ^ 3 * Cos(4 * Math.PI * dblT)) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))
+                                dblJerk = (69.4463577 * TVlift / (TVDwellAngle * (Math.PI / 180)) ^ 3 * Cos(4 * Math.PI * dblT)) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))
 
                             ElseIf dblT < 7 / 8 Then
                                 dblVelocityAdjusted = (TVlift) * (0.4399 * dblT - 0.31505 * Cos(4.18879 * dblT - 0.5235987755982988) + 0.28005) + TVRiseOffset
                                 dblCycloid = TVlift * (0.4399 + 1.31967 * Sin(4.1887902047863905 * dblT - 0.5235987755982988)) / dblAcceleration
                                 dblCycloidFirstDerivative = TVlift * (5.528 * Cos(4.1887902047863905 * dblT - 0.5235987755982988)) / dblAcceleration ^ 2
-                                dblJerk = (-23.1553 * (TVlift / (dblRiseAngle * (Math.PI / 180)) ^ 3) * Sin(4.1887902047863905 * dblT - 0.5235987755982988)) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))
+                                dblJerk = (-23.1553 * (TVlift / (TVDwellAngle * (Math.PI / 180)) ^ 3) * Sin(4.1887902047863905 * dblT - 0.5235987755982988)) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))
 
                             Else
                                 dblVelocityAdjusted = (TVlift) * (0.5601 + 0.4399 * dblT - 0.03501 * Sin(2 * Math.PI * (2 * dblT - 1))) + TVRiseOffset
                                 dblCycloid = TVlift * 0.4399 * (1 - Cos(2 * Math.PI * (2 * dblT - 1))) / dblAcceleration
                                 dblCycloidFirstDerivative = TVlift * (5.528 * Sin(2 * Math.PI * (2 * dblT - 1)) / dblAcceleration ^ 2)
-                                dblJerk = (69.4463577 * TVlift / (dblRiseAngle * (Math.PI / 180)) ^ 3 * Cos(2 * Math.PI * (2 * dblT - 1))) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))
+                                dblJerk = (69.4463577 * TVlift / (TVDwellAngle * (Math.PI / 180)) ^ 3 * Cos(2 * Math.PI * (2 * dblT - 1))) * ((((myPath.objBlank.dblRPM / 60) * (2 * Math.PI)) ^ 3))
 
                             End If
                     End Select
