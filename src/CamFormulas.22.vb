@@ -528,14 +528,14 @@ SkipSetFollowerRPM:
                     ElseIf rhoCurrent < (-200 * myPath.Inch) Then
                         SegmentArray(9, I + 1) = (-200 * myPath.Inch)
                     Else
-                        SegmentArray(9, I) = rhoCurrent + myHalfFollower
+                        SegmentArray(9, I + 1) = rhoCurrent + myHalfFollower
                     End If
                 End If
             Next
 
 
-            SegmentArray(9, I) = rhoCurrent + myHalfFollower
             SegmentArray(9, I + 1) = rhoCurrent + myHalfFollower
+            SegmentArray(9, 0) = SegmentArray(9, 1)
         End If
     End Sub
     ''' <summary>
