@@ -21,6 +21,12 @@ Partial Module CamFormulas
         If blnForceRecalculation = False Then
             If intDualPos = 0 Then
                 If mySeg.dblDB0 Is Nothing Then blnForceRecalculation = True
+            ElseIf intDualPos = 1 Then
+                If mySeg.dblDB1 Is Nothing Then blnForceRecalculation = True
+            ElseIf intDualPos = 2 Then
+                If mySeg.dblDB2 Is Nothing Then blnForceRecalculation = True
+            ElseIf intDualPos = 3 Then
+                If mySeg.dblDB3 Is Nothing Then blnForceRecalculation = True
             End If
         End If
 
@@ -271,8 +277,8 @@ Partial Module CamFormulas
                 ' centre line is done.
                 If blnCreatingModel = True Then
                     myRadius = (myBlankCylinder.dblBlankDiameter / 2 + 0.1 * myBlankCylinder.Inch) * sngConvertInchToMM
-                    myUpperPathRadius += 0.1 * myBlankCylinder.Inch
-                    myLowerPathRadius += 0.1 * myBlankCylinder.Inch
+                    myUpperPathRadius = (myPath.dblBlankDiameterUpper(blnCreatingModel) / 2) + 0.1 * myBlankCylinder.Inch
+                    myLowerPathRadius = (myPath.dblBlankDiameterLower(blnCreatingModel) / 2) + 0.1 * myBlankCylinder.Inch
                     myX = 0
                 End If
 
@@ -416,12 +422,12 @@ Partial Module CamFormulas
                                     camFollowerOffsetY = SegmentArray(0, intSegInc) + Math.Cos(sngRadial) * myOffset
                                     myWork(intSegInc, 8) = intSurfaceInOrOutPerimeter * Math.Sin(camFollowerOffsetX / sngUpperPerim * (Math.PI * 2) + myTheta) * (myLowerPathRadius - myX)
                                     myWork(intSegInc, 6) = Math.Cos(camFollowerOffsetX / sngUpperPerim * (Math.PI * 2) + myTheta) * (myLowerPathRadius - myX)
-                                    myWork(intSegInc, 7) = myBlankCylinder(1)
+                                    myWork(intSegInc, 7) = myBlankCylinder(1) * sngConvertInchToMM
                                     myWork(intSegInc, 15) = Math.Sin(sngRadial) * myOffset
                                 Else
                                     myWork(intSegInc, 8) = intSurfaceInOrOutPerimeter * Math.Sin(SegmentArray(1, intSegInc) * (Math.PI / 180) + myTheta) * (myLowerPathRadius - myX)
                                     myWork(intSegInc, 6) = Math.Cos(SegmentArray(1, intSegInc) * (Math.PI / 180) + myTheta) * (myLowerPathRadius - myX)
-                                    myWork(intSegInc, 7) = myBlankCylinder(1)
+                                    myWork(intSegInc, 7) = myBlankCylinder(1) * sngConvertInchToMM
                                     myWork(intSegInc, 15) = 0
                                 End If
                             ElseIf intSegInc = (SegmentArray.Length / 14) - 1 Then
@@ -430,12 +436,12 @@ Partial Module CamFormulas
                                     camFollowerOffsetY = SegmentArray(0, intSegInc) + Math.Cos(sngRadial) * myOffset
                                     myWork(intSegInc, 8) = intSurfaceInOrOutPerimeter * Math.Sin(camFollowerOffsetX / sngUpperPerim * (Math.PI * 2) + myTheta) * (myLowerPathRadius - myX)
                                     myWork(intSegInc, 6) = Math.Cos(camFollowerOffsetX / sngUpperPerim * (Math.PI * 2) + myTheta) * (myLowerPathRadius - myX)
-                                    myWork(intSegInc, 7) = myBlankCylinder(1)
+                                    myWork(intSegInc, 7) = myBlankCylinder(1) * sngConvertInchToMM
                                     myWork(intSegInc, 15) = Math.Sin(sngRadial) * myOffset
                                 Else
                                     myWork(intSegInc, 8) = intSurfaceInOrOutPerimeter * Math.Sin(SegmentArray(1, intSegInc) * (Math.PI / 180) + myTheta) * (myLowerPathRadius - myX)
                                     myWork(intSegInc, 6) = Math.Cos(SegmentArray(1, intSegInc) * (Math.PI / 180) + myTheta) * (myLowerPathRadius - myX)
-                                    myWork(intSegInc, 7) = myBlankCylinder(1)
+                                    myWork(intSegInc, 7) = myBlankCylinder(1) * sngConvertInchToMM
                                     myWork(intSegInc, 15) = 0
                                 End If
                             Else
@@ -443,7 +449,7 @@ Partial Module CamFormulas
                                 camFollowerOffsetY = SegmentArray(0, intSegInc) + Math.Cos(sngRadial) * myOffset
                                 myWork(intSegInc, 8) = intSurfaceInOrOutPerimeter * Math.Sin(camFollowerOffsetX / sngUpperPerim * (Math.PI * 2) + myTheta) * (myLowerPathRadius - myX)
                                 myWork(intSegInc, 6) = Math.Cos(camFollowerOffsetX / sngUpperPerim * (Math.PI * 2) + myTheta) * (myLowerPathRadius - myX)
-                                myWork(intSegInc, 7) = myBlankCylinder(1)
+                                myWork(intSegInc, 7) = myBlankCylinder(1) * sngConvertInchToMM
                                 myWork(intSegInc, 15) = Math.Sin(sngRadial) * myOffset
                             End If
                         ElseIf intDualPos = 3 Then
@@ -1088,19 +1094,19 @@ Partial Module CamFormulas
         dblStartAngle = (mySeg.dblEndAngle - mySeg.dblStartAngle)
         dblRotationAmount = mySeg.GetStepInc
         myStartTruncationangle = mySeg.dblStartTruncationAngle * (1 / dblRotationAmount)
-        myEndTruncationangle = dblStartAngle - (mySeg.dblEndTruncationAngle * (1 / dblRotationAmount))
+        myEndTruncationangle = (dblStartAngle - mySeg.dblEndTruncationAngle) * (1 / dblRotationAmount)
 
         Dim i As Int16
 
         ' Stored as Int32, so a fractional result is rounded the same way, halves to even.
-        intUpperIndex = (myEndTruncationangle - myStartTruncationangle) / dblRotationAmount
+        intUpperIndex = (myEndTruncationangle - myStartTruncationangle)
         ' ReDim gives a new array, so a table cached earlier for this slot is not changed by this
         ' call.
         ReDim dBt(intUpperIndex, 15)
 
         ' The 0.0001 margin keeps the last step from being lost to rounding in the repeated
         ' additions of the step.
-        For dblAngle = myStartTruncationangle To myEndTruncationangle + 0.0001 Step dblRotationAmount
+        For dblAngle = myStartTruncationangle To myEndTruncationangle + 0.0001 Step 1
             For i = 0 To 15
                 ' The source row index is a Double and is rounded to the nearest integer, halves
                 ' to even. A start truncation of 2.5 steps reads row 2 first.
