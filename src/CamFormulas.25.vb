@@ -263,7 +263,7 @@ Partial Module CamFormulas
             dblAngle1 = CalculateLineAngle(dB(X, 3), dB(X, 4), dB(X, 6), dB(X, 7))
             dblAngle1 = dblAngle1 * DEG_TO_RAD
             dblAngle1 += PI / 2
-            dblHyp1 = Sqrt((dB(X, 3) - dB(X, 6)) ^ 2 + (dB(X, 4) + dB(X, 7) ^ 2))
+            dblHyp1 = Sqrt((dB(X, 3) - dB(X, 6)) ^ 2 + (dB(X, 4) - dB(X, 7)) ^ 2)
             ' Sqrt(Radius^2 - (dblHyp1 / 2)^2) is the distance from the centre to a chord of
             ' length dblHyp1. It is NaN when dblHyp1 is longer than the diameter.
             dblNormalX = dblNormalY - Sqrt(Radius ^ 2 - (dblHyp1 / 2) ^ 2)
@@ -513,7 +513,7 @@ Public MustInherit Class CamName
                 If intLastSlash > intLastPeriod Then intLastPeriod = 0
                 ' "C:\cams\part.ctxcom" gives path "C:\cams" and name "part", with the extension
                 ' dropped. The path is set first because setting strName refreshes the part lists.
-                If Right(value, 7) = ".ctxcom" Then
+                If Right(value, 7) = ".ctxcom" And intLastSlash > 0 Then
                     strPath = Left(value, intLastSlash - 1)
                     strName = Mid(value, intLastSlash + 1, value.Length - intLastSlash - 7)
                 ElseIf intLastSlash > 2 Then
