@@ -172,7 +172,7 @@ Partial Module CamFormulas
             ' The 0.00001 keeps a span that is an exact multiple of the step from losing its last
             ' column. The ReDim gives columns 0 to intArraySize, which matches the loop including
             ' the end point. For example, 90 degrees at 0.5 gives 181 columns.
-            Dim intArraySize As Integer = CInt((Thetam + 0.00001) / dblSegmentStepInc)
+            Dim intArraySize As Integer = CInt(Math.Floor((Thetam + 0.00001) / dblSegmentStepInc))
             ReDim SegmentArray(13, intArraySize)
             For Theta_temp = 0 To Thetam + 0.00001 Step dblSegmentStepInc
 				Dim aDwell_End As Short
@@ -355,7 +355,7 @@ Partial Module CamFormulas
 
             'size the array
                 Dim dblSegmentStepInc As Double = mySegment.GetStepInc
-            Dim intArraySize As Integer = CInt((Thetam + 0.00001) / dblSegmentStepInc)
+            Dim intArraySize As Integer = CInt(Math.Floor((Thetam + 0.00001) / dblSegmentStepInc))
                 ReDim SegmentArray(13, intArraySize)
                 For Theta_temp = 0 To Thetam + 0.00001 Step dblSegmentStepInc
 
