@@ -170,7 +170,7 @@ Partial Module CamFormulas
                 End Try
 
                 Try
-                    d3fdx3 = alphaV_rad / dblSegmentAngleChange ^ 3 * (840 * alphaV_rad * AlphaRad - 5040 * alphaV_rad * AlphaRad ^ 2 + (8400 * alphaV_rad * AlphaRad ^ 3 - 4200 * alphaV_rad * AlphaRad ^ 4)) / myBlank.dblCycleTime ^ 3 * (360.0 * 360.0 * 360.0)
+                    d3fdx3 = alphaV_rad / dblSegmentAngleChange ^ 3 * (840 * AlphaRad - 5040 * AlphaRad ^ 2 + (8400 * AlphaRad ^ 3 - 4200 * AlphaRad ^ 4)) / myBlank.dblCycleTime ^ 3 * (360.0 * 360.0 * 360.0)
                 Catch ex As Exception
                 End Try
 
