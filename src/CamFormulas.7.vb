@@ -156,7 +156,7 @@ Partial Module CamFormulas
         ' There is one row per step plus the start row, so a 90 degree dwell with a 0.5 step gives
         ' intRows 180 and rows 0 to 180. The 0.00001 keeps the quotient from landing just under a
         ' whole number.
-        Dim intRows As Integer = CInt((dblSegmentDwellAngle + 0.00001) / intStepInc)
+        Dim intRows As Integer = CInt(Floor((dblSegmentDwellAngle + 0.00001) / intStepInc))
         ' ReDim discards whatever array the caller passed in. The table has 14 columns, 0 to 13.
         ReDim SegmentArray(13, intRows)
         '------------------------------------------------------------------------
