@@ -322,7 +322,7 @@ Partial Module CamFormulas
                                 End If
                         End Select
                     Else 'there is no deceleration at the end of the segment
-                        dbldblVardbldisplacementaSR = 0
+                        dbldblVardbldisplacementaSR = dblEndArmAngle
 
                     End If
                 End If
@@ -356,12 +356,12 @@ Partial Module CamFormulas
                         Case ConfigureCV.MotionType.Harmonic_Cycloidal
                             dblVelocity = PI / 2 * (dblAccelerationDisplacement * 2 / 360 * (2 * PI)) * Sin(PI * dblCurrentRadians) / dblPhaseTime
                             dblAcceleration = 4.934802200544679 * (dblAccelerationDisplacement * 2 / 360 * (2 * PI)) * Cos(PI * dblCurrentRadians) / dblPhaseTime ^ 2
-                            dblJerk = 39.47841760435743 * (dblDecelerationDisplacement * 2 / 360 * (2 * PI) / (dblDecelerationAngle * 2 * (PI / 180)) ^ 3) * Cos(2 * PI * dblCurrentRadians) * (objBlank.dblCycleTime * (2 * PI)) ^ 3
+                            dblJerk = 39.47841760435743 * (dblAccelerationDisplacement * 2 / 360 * (2 * PI) / (dblAccelerationAngle * 2 * (PI / 180)) ^ 3) * Cos(2 * PI * dblCurrentRadians) * (objBlank.dblCycleTime * (2 * PI)) ^ 3
                         Case ConfigureCV.MotionType.Constant_Acceleration
                             ' Grows linearly with the fraction and reaches 2h / T at fraction 0.5,
                             ' the same hand-off velocity as the cycloidal case.
                             dblVelocity = 4 * (dblAccelerationDisplacement * 2 / 360 * (2 * PI)) * (dblCurrentRadians / dblPhaseTime)
-                            dblAcceleration = 4 * (dblAccelerationDisplacement * 2) / 360 * (2 * PI) / dblPhaseTime
+                            dblAcceleration = 4 * (dblAccelerationDisplacement * 2) / 360 * (2 * PI) / dblPhaseTime ^ 2
                             dblJerk = 0
 
                         Case ConfigureCV.MotionType.Modified_Sine
@@ -403,10 +403,10 @@ Partial Module CamFormulas
                 End If
             End If
 
-            ' Velocity is not reassigned in the constant section, so each point keeps the velocity
-            ' left by the previous pass, normally the last acceleration point. With no
-            ' acceleration ramp that value is 0 from the first point.
+            ' In the constant section velocity is the constant rise over the constant section's
+            ' share of the segment time, so it does not depend on the acceleration ramp.
             If intj > dblAccelerationAngle And intj <= dblaSASegmentAngles - dblDecelerationAngle Then
+                dblVelocity = dblConstantVelocityDisplacement / 360 * (2 * PI) / (dblConstantVelocityAngle / dblaSASegmentAngles * dblSegmentTime)
                 dblAcceleration = 0
                 dblJerk = 0
             End If
@@ -439,7 +439,7 @@ Partial Module CamFormulas
                             dblJerk = 39.47841760435743 * (dblDecelerationDisplacement * 2 / 360 * (2 * PI) / (dblDecelerationAngle * 2 * (PI / 180)) ^ 3) * Cos(2 * PI * dblCurrentRadians) * (objBlank.dblCycleTime * (2 * PI)) ^ 3
                         Case ConfigureCV.MotionType.Constant_Acceleration
                             dblVelocity = 4 * (dblDecelerationDisplacement * 2 / 360 * (2 * PI)) * ((1 - dblCurrentRadians) / dblPhaseTime)
-                            dblAcceleration = -(4 * (dblDecelerationDisplacement * 2 / 360 * (2 * PI))) / dblPhaseTime
+                            dblAcceleration = -(4 * (dblDecelerationDisplacement * 2 / 360 * (2 * PI))) / dblPhaseTime ^ 2
                             dblJerk = 0
 
                         Case ConfigureCV.MotionType.Modified_Sine
@@ -465,7 +465,7 @@ Partial Module CamFormulas
                                 dblAcceleration = dblEndArmAngle / 360 * (2 * PI) * (-4.88812 * Sin(4 * PI * dblCurrentRadians - 2 * PI)) / dblSegmentTime ^ 2
                                 dblJerk = dblEndArmAngle * (61.425769 * Cos(4 * PI * dblCurrentRadians - PI)) / dblSegmentTime ^ 3
                             ElseIf dblCurrentRadians <= 0.875 Then
-                                dblVelocity = dblEndArmAngle / 360 * (2 * PI) * (4.66609 - 4.8812 * dblCurrentRadians) / dblSegmentTime
+                                dblVelocity = dblEndArmAngle / 360 * (2 * PI) * (4.66609 - 4.88812 * dblCurrentRadians) / dblSegmentTime
                                 dblAcceleration = dblEndArmAngle / 360 * (2 * PI) * -4.88812 / dblSegmentTime ^ 2
                                 dblJerk = 0
                             Else
