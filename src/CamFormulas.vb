@@ -351,6 +351,8 @@ Partial Module CamFormulas
             intIndex += 1
         Next
 
+        mySegment.dblSegArray = SegmentArray
+
 
     End Sub
     Public Sub Get_SA_Cycloidal(ByVal myPath As CamPath, ByVal mySegment As CamPathSegment, ByRef SegmentArray(,) As Double, ByVal myPrecision As enmPrecision, ByVal intDualPos As Short, ByVal blnForceRecalculation As Boolean, ByVal blnForFab As Boolean)
@@ -459,9 +461,9 @@ Partial Module CamFormulas
 
             Case PathSurface.Cylinder.ToString
                 If blnForFab = True Then
-                    ' Fabrication here uses the blank radius plus 0.1 inch in the blank's units;
+                    ' Fabrication here uses the blank radius plus 0.1 inch in the path's units;
                     ' otherwise the path bottom is used.
-                    myDegPerSecondSQ = PI * (dblBlankRadius + (0.1 * objBlank.Inch)) * (objBlank.dblRPM / 60)
+                    myDegPerSecondSQ = PI * (dblBlankRadius + (0.1 * myPath.Inch)) * (objBlank.dblRPM / 60)
                 Else
                     myDegPerSecondSQ = PI * (dblBlankRadius - dblPathDepth) * (objBlank.dblRPM / 60)
                 End If
