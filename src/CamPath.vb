@@ -208,7 +208,7 @@ Public Class CamPath
       m_enmPathType = value
       If value = PathType.Inside_Surface_Only.ToString Then
         ' if this is an inside-surface only cam then set  the blank height to the pathdepth
-        Dim objCylinder As CamBlankCylinder = objBlank
+        Dim objCylinder As CamBlankCylinder = TryCast(objBlank, CamBlankCylinder)
         If objCylinder IsNot Nothing Then
           objCylinder.dblBlankHeight = (dblPathDepth / Inch) * objCylinder.Inch
         End If
@@ -665,8 +665,8 @@ Description("Set to 0.0 to have BraleNex to automatically calculate.")>
       Dim blnGoodInput As Boolean
       ExtractLinearValue(value, dblValue, 4, LengthUnits, blnGoodInput)
       If blnGoodInput Then
-        ' Only positive values are stored.
-        If dblValue > 0 Then
+        ' Zero and positive values are stored. Zero requests automatic calculation.
+        If dblValue >= 0 Then
           If dblConjugateFollowerCenterDistance <> dblValue Then
             IsDirty = True
           End If
@@ -797,21 +797,9 @@ Description("Set to 0.0 to have BraleNex to automatically calculate.")>
       Return m_strName
     End Get
     Set(value As String)
-      Dim strOldName As String = strName
       m_strName = value
-      ' Skipped on the first naming. Afterwards, paths on cube or cylinder blanks whose blank name
-      ' equals the old name are pointed to the new one.
-      If strOldName IsNot Nothing Then
-        For Each objComponent In colComponents
-          If TypeOf objComponent Is CamBlankCube Or TypeOf objComponent Is CamBlankCylinder Then
-            For Each objPath As CamPath In objComponent.colPaths
-              If objPath.Cam_Blank_Name = strOldName Then
-                objPath.Cam_Blank_Name = value
-              End If
-            Next
-          End If
-        Next
-      End If
+      ' A path's name is no blank name, so renaming a path leaves every path's Cam_Blank_Name as
+      ' it is. CamName.strName points the paths to a renamed blank.
       frmBraleNex.UpdateActivePartLists(False)
     End Set
   End Property
@@ -1211,9 +1199,9 @@ Or Path_Surface = PathSurface.Lower.ToString Or Path_Surface = PathSurface.Upper
     Set(value As Double)
       m_dblPathDepth = value
       If Path_Type = PathType.Inside_Surface_Only.ToString Then
-        Dim objCylinder As CamBlankCylinder = objBlank
+        Dim objCylinder As CamBlankCylinder = TryCast(objBlank, CamBlankCylinder)
         ' The blank height follows the depth only while this is the blank's only path.
-        If objCylinder.colPaths.Count = 1 Then
+        If objCylinder IsNot Nothing AndAlso objCylinder.colPaths.Count = 1 Then
           objCylinder.dblBlankHeight = (value / Inch) * objCylinder.Inch
         End If
       End If
@@ -1478,7 +1466,7 @@ Or Path_Surface = PathSurface.Lower.ToString Or Path_Surface = PathSurface.Upper
         If Path_Surface = PathSurface.Top.ToString Then
           Return 0.0
         ElseIf Path_Surface = PathSurface.Bottom.ToString Then
-          Return objCam.dblBlankHeight
+          Return (objCam.dblBlankHeight / objCam.Inch) * Inch
         Else
           Return 0.0
         End If
