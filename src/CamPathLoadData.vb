@@ -133,7 +133,9 @@ Imports System.ComponentModel
         End Get
         Set(value As String)
             Dim dblTemp As Double, bTestOK As Boolean
-            Call ExtractLinearValue(value, dblTemp, 4, LengthUnits, bTestOK)
+            ' The spring-rate unit that the getter shows is taken off, so the value parses as shown.
+            If LCase(Right(value, Len(SpringUnits))) = SpringUnits Then value = Left(value, Len(value) - Len(SpringUnits))
+            Call ExtractLinearValue(value, dblTemp, 4, SpringUnits, bTestOK)
             If bTestOK Then m_dblSpringRating = dblTemp
         End Set
     End Property
