@@ -134,12 +134,19 @@ Public Class CamPathSegment
             Else
                 ' when the angles are not in even multiples of precision angles
                 ' Divides each angle into equal arcs based on the resulting precision
-                AngleInc = Angle2 / CInt(Angle2) / (10 / Me.enmPrecision)
+                If CInt(Angle2) = 0 Then
+                    AngleInc = Me.enmPrecision / 10
+                Else
+                    AngleInc = Angle2 / CInt(Angle2) / (10 / Me.enmPrecision)
+                End If
                 ' Example with Degree_Two on a 91 degree span: 91 * 0.5 = 45.5 is not whole,
                 ' so the first step is 91 / 91 / 0.5 = 2. CInt(91 / 2) rounds 45.5 to the even
                 ' 46, and the final step is 91 / 46, about 1.978. A 90 degree span takes the
                 ' first branch and returns 2.
                 AngleIntPart = CInt(Angle2 / AngleInc)
+                If AngleIntPart = 0 Then
+                    AngleIntPart = 1
+                End If
                 ' This Int value represents the number of arcs in the new segment.
                 AngleInc = Angle2 / AngleIntPart
                 ' the span of the segment is divided by the total arcs
