@@ -281,10 +281,10 @@ Public Class ConfigureTV
             Dim dblTemp As Double, blnOK As Boolean
             ExtractLinearValue(tv, dblTemp, 4, m_tvLengthUnits, blnOK)
             If blnOK Then
-                ' Only a velocity with the same sign as the segment displacement, or zero, is
-                ' stored. The grid is refreshed and Apply runs either way. With a zero segment
-                ' displacement only zero is accepted.
-                If Math.Sign(dblTemp) = Math.Sign(m_dblSegmentDisplacement) Or dblTemp = 0 Then
+                ' Only a velocity with the same sign as the segment displacement (the total arm
+                ' displacement for arm motion), or zero, is stored. The grid is refreshed and
+                ' Apply runs either way. With a zero displacement only zero is accepted.
+                If Math.Sign(dblTemp) = Math.Sign(If(IsTranslating, m_dblSegmentDisplacement, m_dblTotalArmDisplacement)) Or dblTemp = 0 Then
                     dblVelocityTV = dblTemp
                 End If
                 frmTerminalVelocity.grdData.Refresh()
@@ -425,7 +425,7 @@ Public Class ConfigureTV
 
         End Get
         Set(ByVal value As Double)
-            m_dblTV_DisplacementCoef = value / m_dblSegmentDisplacement
+            m_dblTV_DisplacementCoef = value / If(IsTranslating, m_dblSegmentDisplacement, m_dblTotalArmDisplacement)
         End Set
     End Property
 
