@@ -192,9 +192,9 @@ Public Class Configure_n
 
     <Browsable(False)> Public Property dblStartTruncationCoef() As Double
         Get
-            ' Tests the stored m_intFullMotion, not the Full_Motion override. Any stored mode
-            ' other than Full_Motion gives 0.
-            If m_intFullMotion = FullMotion.Full_Motion Then
+            ' Tests the Full_Motion override, so the combined laws keep their truncation. Any
+            ' other mode gives 0.
+            If Full_Motion = FullMotion.Full_Motion Then
                 Return m_dblStartTruncationCoef
             Else
                 Return 0
@@ -230,7 +230,7 @@ Public Class Configure_n
     End Property
     <Browsable(False)> Public Property dblEndTruncationCoef() As Double
         Get
-            If m_intFullMotion = FullMotion.Full_Motion Then
+            If Full_Motion = FullMotion.Full_Motion Then
                 Return m_dblEndTruncationCoef
             Else
                 Return 0
@@ -264,7 +264,7 @@ Public Class Configure_n
                 Case SegmentType.Cycloidal_Harmonic, SegmentType.Harmonic_Cycloidal
                     ' 6*RPM/dblBeta is 1/t in seconds, because the cam turns 6*RPM degrees per
                     ' second.
-                    result = PI * (dblN + 1) ^ 2 * dblH / (PI + 4 * dblN) * (6 * RPM / dblBeta)
+                    result = 2 * PI * (dblN + 1) * dblH / (PI + 4 * dblN) * (6 * RPM / dblBeta)
                 Case Else
 
             End Select
@@ -280,7 +280,7 @@ Public Class Configure_n
 
 
             Dim dblTimeCycle As Double = (dblBeta / 360) * (60 / RPM)
-            Dim A01 As Single = dblTimeCycle / (1 + dblN) 'Time for Acceleration phase in sec.
+            Dim A01 As Single = If(Full_Motion = FullMotion.Acceleration_Only, dblTimeCycle, dblTimeCycle / (1 + dblN)) 'Time for Acceleration phase in sec.
 
             Select Case mySegmentType
                 Case SegmentType.Cycloidal
@@ -309,9 +309,9 @@ Public Class Configure_n
 
             Dim dblTimeCycle As Double = (dblBeta / 360) * (60 / RPM)
             Dim A01 As Single = dblTimeCycle / (1 + dblN) 'Time for Acceleration phase in sec.
-            ' Deceleration time is t*n/(1+n). With t 0.25 s and n 3, A01 is 0.0625 s and A02 is
+            ' In full motion deceleration time is t*n/(1+n). With t 0.25 s and n 3, A01 is 0.0625 s and A02 is
             ' 0.1875 s.
-            Dim A02 As Single = dblTimeCycle - A01 'Time for Deceleration phase in sec.
+            Dim A02 As Single = If(Full_Motion = FullMotion.Deceleration_Only, dblTimeCycle, dblTimeCycle - A01) 'Time for Deceleration phase in sec.
             Select Case mySegmentType
                 Case SegmentType.Cycloidal
                     result = -(dblH2 * 2) * (2 * PI * Sin(PI / 2) / (A02 * 2) ^ 2)
