@@ -142,6 +142,8 @@ Module Default1
                 MyWriter = My.Computer.FileSystem.OpenTextFileWriter(myFile, False)
                 MyWriter.Write(strOutput)
             Catch Ex As Exception
+                MessageBox.Show(Ex.Message, "EvroRixSE", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If MyWriter IsNot Nothing Then MyWriter.Close()
                 Exit Sub
             End Try
             MyWriter.Close()
@@ -317,7 +319,12 @@ myError:
                 ' Only the last two characters, the unit, are dropped before the number is read.
                 ExtractedValue = ciVal(Left(StringInOut, Len(StringInOut) - 2))
             Else
+                Pass = False
+                Exit Sub
             End If
+        Else
+            Pass = False
+            Exit Sub
         End If
 
         If Right(StringInOut, 2) = "lb" Then
@@ -325,12 +332,12 @@ myError:
                 StringInOut = Format(ExtractedValue, strMask) & "lb"
                 Pass = True
             Else
-                StringInOut = Format(ExtractedValue * kg, strMask) & "kg"
+                StringInOut = Format(ExtractedValue / kg, strMask) & "kg"
                 Pass = True
             End If
         Else
             If myUnits = ciUnits.Inches Then
-                StringInOut = Format(ExtractedValue / kg, strMask) & "lb"
+                StringInOut = Format(ExtractedValue * kg, strMask) & "lb"
                 Pass = True
             Else
                 StringInOut = Format(ExtractedValue, strMask) & "kg"
@@ -362,10 +369,10 @@ myError:
         If Right(StringInOut, 2) = "lb" Then StringInOut &= "/in"
         If Right(StringInOut, 3) = "lb/" Then StringInOut &= "in"
         If Right(StringInOut, 4) = "lb/i" Then StringInOut &= "n"
-        If Right(StringInOut, 1) = "k" Then StringInOut = UCase(StringInOut) & "g/mm"
-        If Right(StringInOut, 2) = "kg" Then StringInOut = UCase(StringInOut) & "/mm"
-        If Right(StringInOut, 3) = "kg/" Then StringInOut = UCase(StringInOut) & "mm"
-        If Right(StringInOut, 3) = "kg/m" Then StringInOut = UCase(StringInOut) & "m"
+        If Right(StringInOut, 1) = "k" Then StringInOut &= "g/mm"
+        If Right(StringInOut, 2) = "kg" Then StringInOut &= "/mm"
+        If Right(StringInOut, 3) = "kg/" Then StringInOut &= "mm"
+        If Right(StringInOut, 4) = "kg/m" Then StringInOut &= "m"
 
         If Right(StringInOut, 5) = "lb/in" Or Right(StringInOut, 5) = "kg/mm" Then
         Else
@@ -374,7 +381,7 @@ myError:
 
         If Left(StringInOut, 2) = "-," Then StringInOut = "-0," & Right(StringInOut, Len(StringInOut) - 2)
         If Len(StringInOut) > 2 Then
-            If IsNumeric(Left(StringInOut, Len(StringInOut) - 2)) Then
+            If IsNumeric(Left(StringInOut, Len(StringInOut) - 5)) Then
                 blnError = False
                 On Error GoTo myError
                 strTest = ciVal("1000,00")
@@ -397,21 +404,26 @@ myError:
                         Next
                     End If
                 End If
-                ExtractedValue = ciVal(Left(StringInOut, Len(StringInOut) - 2))
+                ExtractedValue = ciVal(Left(StringInOut, Len(StringInOut) - 5))
             Else
+                Pass = False
+                Exit Sub
             End If
+        Else
+            Pass = False
+            Exit Sub
         End If
         If Right(StringInOut, 5) = "lb/in" Then
             If myUnits = ciUnits.Inches Then
                 StringInOut = Format(ExtractedValue, strMask) & "lb/in"
                 Pass = True
             Else
-                StringInOut = Format(ExtractedValue * kgmm, strMask) & "kg/mm"
+                StringInOut = Format(ExtractedValue / kgmm, strMask) & "kg/mm"
                 Pass = True
             End If
         Else
             If myUnits = ciUnits.Inches Then
-                StringInOut = Format(ExtractedValue / kgmm, strMask) & "lb/in"
+                StringInOut = Format(ExtractedValue * kgmm, strMask) & "lb/in"
                 Pass = True
             Else
                 StringInOut = Format(ExtractedValue, strMask) & "kg/mm"
@@ -445,19 +457,19 @@ myError:
         If Right(StringInOut, 3) = "in/" Then StringInOut &= "sec"
         If Right(StringInOut, 4) = "in/s" Then StringInOut &= "ec"
         If Right(StringInOut, 5) = "in/se" Then StringInOut &= "c"
-        If Right(StringInOut, 1) = "m" Then StringInOut = UCase(StringInOut) & "m/sec"
+        If Right(StringInOut, 1) = "m" Then StringInOut &= "m/sec"
         If Right(StringInOut, 2) = "mm" Then StringInOut &= "/sec"
         If Right(StringInOut, 3) = "mm/" Then StringInOut &= "sec"
         If Right(StringInOut, 4) = "mm/s" Then StringInOut &= "ec"
         If Right(StringInOut, 5) = "mm/se" Then StringInOut &= "c"
-        If Right(StringInOut, 5) = "mm/sec" Or Right(StringInOut, 5) = "in/sec" Then
+        If Right(StringInOut, 6) = "mm/sec" Or Right(StringInOut, 6) = "in/sec" Then
         Else
             StringInOut = StringInOut & Velocity_Units
         End If
 
         If Left(StringInOut, 2) = "-," Then StringInOut = "-0," & Right(StringInOut, Len(StringInOut) - 2)
         If Len(StringInOut) > 2 Then
-            If IsNumeric(Left(StringInOut, Len(StringInOut) - 2)) Then
+            If IsNumeric(Left(StringInOut, Len(StringInOut) - 6)) Then
                 blnError = False
                 On Error GoTo myError
                 strTest = ciVal("1000,00")
@@ -480,11 +492,16 @@ myError:
                         Next
                     End If
                 End If
-                ExtractedValue = ciVal(Left(StringInOut, Len(StringInOut) - 2))
+                ExtractedValue = ciVal(Left(StringInOut, Len(StringInOut) - 6))
             Else
+                Pass = False
+                Exit Sub
             End If
+        Else
+            Pass = False
+            Exit Sub
         End If
-        If Right(StringInOut, 5) = "in/sec" Then
+        If Right(StringInOut, 6) = "in/sec" Then
             If myUnits = ciUnits.Inches Then
                 StringInOut = Format(ExtractedValue, strMask) & "in/sec"
                 Pass = True
