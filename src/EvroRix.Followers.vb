@@ -354,11 +354,11 @@ Imports VB = Microsoft.VisualBasic
                         Case "7.00"
                             Return 3.75 * Inch
                         Case "8.00"
-                            Return 4.25 * 0
+                            Return 4.25 * Inch
                         Case "9.00"
-                            Return 4.75 * 0
+                            Return 4.75 * Inch
                         Case "10.00"
-                            Return 5.25 * 0
+                            Return 5.25 * Inch
 
                         Case "13mm" ' millimeter  13
                             Return 0.19685039370078741 * Inch
