@@ -188,13 +188,13 @@ Module Formulas
         If x2 - x1 <> 0 Then
             A1 = (Y2 - y1) / (x2 - x1)
         Else
-            IntersectionY = y1
+            IntersectionX = x1
             If x4 - x3 <> 0 Then
                 A2 = (y4 - Y3) / (x4 - x3)
             Else
                 Exit Sub
             End If
-            IntersectionX = (C2 - C1) / A2
+            IntersectionY = Y3 + A2 * (x1 - x3)
             Exit Sub
         End If
 
@@ -205,18 +205,18 @@ Module Formulas
         If x4 - x3 <> 0 Then
             A2 = (y4 - Y3) / (x4 - x3)
         Else
-            IntersectionY = (B2 - B1) / (1 / A1)
+            IntersectionY = A1 * x3 + C1
             C2 = Y3 - A2 * x3
-            IntersectionX = (C2 - C1) / A1
+            IntersectionX = x3
             Exit Sub
         End If
 
         B2 = x3 - Y3 / A2
         C2 = Y3 - A2 * x3
 
-        ' Equal slopes make both denominators zero.
-        IntersectionY = (B2 - B1) / (1 / A1 - 1 / A2)
+        ' Equal slopes make the denominator zero.
         IntersectionX = (C2 - C1) / (A1 - A2)
+        IntersectionY = A1 * IntersectionX + C1
     End Sub
 
     ''' <summary>
@@ -632,7 +632,7 @@ Module Formulas
         If (tx < 0.0 And ty > 0.0) Then dblBangle = 360.0 ' IV 4th quadrant solved
 
         If (ty = 0.0 And tx < 0.0) Then
-            Return 180.0
+            Return 270.0
         Else
             If (ty = 0.0 And tx >= 0.0) Then
                 Return 90.0
@@ -696,6 +696,7 @@ Module Formulas
 
     Public Sub Pause(sngTime As Integer)
 
+        RemoveHandler frmBraleNex.Timer1.Tick, AddressOf TimerEventProcessor
         AddHandler frmBraleNex.Timer1.Tick, New EventHandler(AddressOf TimerEventProcessor)
         ' A Windows Forms timer rejects an interval below 1 millisecond.
         frmBraleNex.Timer1.Interval = sngTime
@@ -769,7 +770,7 @@ Module Formulas
         ' Law of sines with A in radians. ArcSin returns 0 when sin(A)*b/a exceeds 1.
         dblangleB = Formulas.ArcSin(Math.Sin(A) / _a * _b)
 
-        dblAngC = Math.PI - (A - dblangleB)
+        dblAngC = Math.PI - (A + dblangleB)
 
 
         ObliqueTriangleSolvec = _a / Math.Sin(A) * Math.Sin(dblAngC)
