@@ -56,10 +56,11 @@ Partial Module FormulasFabrication
                     ' With zero or fewer passes nothing is written for this depth, so the division
                     ' by intNumberofPassesFinishing is never reached with zero.
                     For intPasses = 1 To .intNumberofPassesFinishing
-                        ' Pass 1 of every depth cut writes no retract or reposition, so the cutter
-                        ' goes down to the new depth from wherever the previous pass ended. Later
-                        ' passes retract, return X and rapid down first.
-                        If intPasses = 1 Then
+                        ' Pass 1 of a depth cut writes no retract or reposition, except after a
+                        ' both-surfaces depth cut, so the cutter goes down to the new depth from
+                        ' wherever the previous pass ended. Later passes retract, return X and
+                        ' rapid down first.
+                        If intPasses = 1 And (intCutCounter = 1 Or .a_Surfaces_to_Cut <> enmCutSurface.Center_Upper_and_Lower_Surfaces) Then
                         Else
 
                             stmWriter.WriteLine(.strNCCommentStart & "STARTING PASS NUMBER " & intPasses.ToString & .strNCCommentEnd & .strNCEOB)
@@ -74,9 +75,9 @@ Partial Module FormulasFabrication
 
                             stmWriter.WriteLine(.strNCCommentStart & "MOVE THE CUTTER TO THE PATH CENTER OF THE LOWER SURFACE" & .strNCCommentEnd & .strNCEOB)
 
-                            ' Every later pass restarts from the upper path center, whichever
-                            ' surfaces are being cut.
-                            stmWriter.WriteLine(.strLinePreString & .getNCCoordinates(" " & myFab.cncX) & Format(myCenterXupper, "#0.0000") & .strNCEOB)
+                            ' A lower-surface-only pass restarts from the lower path center; every
+                            ' other pass restarts from the upper path center.
+                            stmWriter.WriteLine(.strLinePreString & .getNCCoordinates(" " & myFab.cncX) & Format(IIf(.a_Surfaces_to_Cut = enmCutSurface.Lower_or_Inner_Surface_Only, myCenterXlower, myCenterXupper), "#0.0000") & .strNCEOB)
                             stmWriter.WriteLine(.strNCCommentStart & "RAPID LOWER THE " & .cncZ & " AXIS" & .strNCCommentEnd & .strNCEOB)
                             If .i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves Then
                                 stmWriter.WriteLine(.strLinePreString & .getNCCoordinates(" " & .cncZ & .signZ & Format((objBlank.dblBlankDiameter / 2) + .dblRapidToAboveStockFinishing, "#0.0000")) & .strNCEOB)
@@ -170,7 +171,7 @@ Partial Module FormulasFabrication
                                 Else
                                     stmWriter.Write(.strLinePreString & "G02 ")
                                 End If
-                                stmWriter.WriteLine(.strLinePreString & .cncX & Format(myCenterXupper - saddAX, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(-saddAX / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000") & .strNCEOB)
+                                stmWriter.WriteLine(.strLinePreString & .cncX & Format(myCenterXupper, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(-saddAX / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000") & .strNCEOB)
 
                                 ' Retract between the upper and lower surfaces, so the move to the
                                 ' lower center is made above the stock.
@@ -195,8 +196,8 @@ Partial Module FormulasFabrication
                                 ' are finished at one Z per pass.
                                 stmWriter.WriteLine(.strLinePreString & "G01 " & .cncZ & .signZ & Format(sngMaterialStock, "#0.0000") & " F" & Format(.dblFeedRateZ, "#0.00") & .strNCEOB)
                                 ' From here to the end of the pass the feed is
-                                ' dblFeedRateRoughing, written without a format.
-                                stmWriter.WriteLine(" F" & .dblFeedRateRoughing.ToString & .strNCEOB)
+                                ' dblFeedRateFinishing.
+                                stmWriter.WriteLine(" F" & Format(.dblFeedRateFinishing, "#0.00") & .strNCEOB)
 
                                 stmWriter.WriteLine(.strNCCommentStart & "ARC THE CUTTER TO THE LOWER SURFACE" & .strNCCommentEnd & .strNCEOB)
                                 If myClimb = enmMillDirection.Climb_Mill Then
@@ -204,7 +205,7 @@ Partial Module FormulasFabrication
                                 Else
                                     stmWriter.Write(.strLinePreString & "G02 ")
                                 End If
-                                stmWriter.WriteLine(myFab.strLinePreString & .cncX & Format(myCenterXlower - saddAX, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(-saddAX / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000"))
+                                stmWriter.WriteLine(myFab.strLinePreString & .cncX & Format(myCenterXlower - saddAX, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(-saddAX / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000") & .strNCEOB)
 
                                 stmWriter.WriteLine(.strNCJump & .strFinishCutLowerSurface(intPasses.ToString) & .strNCEOB)
                                 stmWriter.WriteLine(.strNCCommentStart & "ARC THE CUTTER OUT OF THE LOWER CUT BACK TO 0,0,0" & .strNCCommentEnd & .strNCEOB)
@@ -227,8 +228,7 @@ Partial Module FormulasFabrication
     ''' reached from myCenterX.
     ''' </summary>
     Public Sub BarrelCutsFinishSwingingArm(ByVal stmWriter As IO.StreamWriter, ByVal myFab As Fabrication, ByVal myPath As CamPath, ByVal iBarrelDirection As Short, ByVal myCenterX As Double, ByVal myCenterY As Double, ByVal myMoveDistanceY As Double, ByVal sngCutterDiameter As Single, ByVal myClimb As enmMillDirection)
-        ' Zero is taken as -1. The direction is used only to sign Y in the exit arc of the
-        ' lower-surface-only case.
+        ' Zero is taken as -1. The direction is not used further in this routine.
         If iBarrelDirection = 0 Then iBarrelDirection = -1
         Dim intPasses As Single
         Dim intCutCounter As Long
@@ -290,7 +290,7 @@ Partial Module FormulasFabrication
                                 Else
                                     stmWriter.Write(.strLinePreString & "G02 ")
                                 End If
-                                stmWriter.WriteLine(.strLinePreString & .cncX & Format(myCenterX, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(saddA / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000") & .strNCEOB)
+                                stmWriter.WriteLine(.strLinePreString & .cncX & Format(myCenterX, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(-saddA / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000") & .strNCEOB)
 
                             Case enmCutSurface.Lower_or_Inner_Surface_Only
                                 stmWriter.WriteLine(.strNCCommentStart & "ARC THE CUTTER FROM 0,0 TO THE LOWER SURFACE" & .strNCCommentEnd & .strNCEOB)
@@ -308,7 +308,7 @@ Partial Module FormulasFabrication
                                 Else
                                     stmWriter.Write(.strLinePreString & "G02 ")
                                 End If
-                                stmWriter.WriteLine(.strLinePreString & .cncX & Format(myCenterX, "#0.0000") & " " & .cncY & Format(myCenterY * iBarrelDirection, "#0.0000") & " " & .cncI & Format(-saddA / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000") & .strNCEOB)
+                                stmWriter.WriteLine(.strLinePreString & .cncX & Format(myCenterX, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(saddA / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000") & .strNCEOB)
 
                             Case enmCutSurface.Center_Upper_and_Lower_Surfaces
                                 stmWriter.WriteLine(.strNCCommentStart & "ARC THE CUTTER TO THE UPPER SURFACE" & .strNCCommentEnd & .strNCEOB)
