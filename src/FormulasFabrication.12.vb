@@ -227,12 +227,12 @@ Partial Module FormulasFabrication
 
                     'Lower to the cut depth
                     stmWriter.WriteLine(myFabrication.strNCCommentStart & "Lower the " & myFabrication.cncZ & " axis" & myFabrication.strNCCommentEnd & myFabrication.strNCEOB)
-                    ' After this plunge the cutting feed is set from dblFeedRateFinishing, whereas
-                    ' the outer case uses dblFeedRateRoughing.
+                    ' After this plunge the cutting feed is set from dblFeedRateRoughing, as in
+                    ' the outer case.
                     stmWriter.WriteLine(myFabrication.strLinePreString & "G01 " & myFabrication.cncZ & myFabrication.signZ & Format(sngDepth, "#0.0000") & " F" & Format(myFabrication.dblFeedRateZ, "#0.00") & myFabrication.strNCEOB)
 
                     'Set the feed rate
-                    stmWriter.WriteLine(myFabrication.strLinePreString & " F" & Format(myFabrication.dblFeedRateFinishing, "#0.00") & myFabrication.strNCEOB)
+                    stmWriter.WriteLine(myFabrication.strLinePreString & " F" & Format(myFabrication.dblFeedRateRoughing, "#0.00") & myFabrication.strNCEOB)
 
                     If Math.Abs(myPath.dblTranslatingOffset) < 0.0001 Then
                         stmWriter.WriteLine(myFabrication.strNCCommentStart & " ARC THE CUTTER TO CENTER OF INNER PATH" & myFabrication.strNCCommentEnd & myFabrication.strNCEOB)
@@ -272,15 +272,18 @@ Partial Module FormulasFabrication
                                 stmWriter.Write(myFabrication.strLinePreString & "G03 ")
                             End If
                         End If
-                        stmWriter.WriteLine(myFabrication.cncX & Format(sngInnerX_End, "#0.0000") & " " & myFabrication.cncY & Format(sngInnerY_End, "#0.0000") & " " & myFabrication.cncI & Format((-sngRadiusOuter / 2), "#0.0000") & " " & myFabrication.cncJ & Format(0, "#0.0000") & myFabrication.strNCEOB)
+                        stmWriter.WriteLine(myFabrication.cncX & Format(sngInnerX_Start, "#0.0000") & " " & myFabrication.cncY & Format(sngInnerY_Start, "#0.0000") & " " & myFabrication.cncI & Format((-sngRadiusOuter / 2), "#0.0000") & " " & myFabrication.cncJ & Format(0, "#0.0000") & myFabrication.strNCEOB)
 
                     Else
                         'Cut around the inner perimeter
                         stmWriter.WriteLine(myFabrication.strNCJump & myFabrication.strRoughCutInnerSurface("") & myFabrication.strNCEOB)
 
                         stmWriter.WriteLine(myFabrication.strNCCommentStart & " MOVE THE CUTTER OUT OF THE INNER SURFACE TO CENTER OF PATH" & myFabrication.strNCCommentEnd & myFabrication.strNCEOB)
-                        stmWriter.WriteLine(myFabrication.cncX & Format(sngInnerX_End, "#0.0000") & " " & myFabrication.cncY & Format(sngInnerY_End, "#0.0000") & " " & myFabrication.strNCEOB)
+                        stmWriter.WriteLine(myFabrication.cncX & Format(sngInnerX_Start, "#0.0000") & " " & myFabrication.cncY & Format(sngInnerY_Start, "#0.0000") & " " & myFabrication.strNCEOB)
                     End If
+
+                    'Retract the tool to the start_z position
+                    stmWriter.WriteLine(myFabrication.strLinePreString & myFabrication(" " & myFabrication.cncZ & "0.0") & myFabrication.strNCEOB)
 
                 ' This runs the outer sequence, retracts to Z0.0 and then runs the inner sequence,
                 ' so each pass cuts both surfaces at the same depth.
@@ -367,12 +370,12 @@ Partial Module FormulasFabrication
 
                     'Lower to the cut depth
                     stmWriter.WriteLine(myFabrication.strNCCommentStart & "Lower the " & myFabrication.cncZ & " axis" & myFabrication.strNCCommentEnd & myFabrication.strNCEOB)
-                    ' In this combined branch the inner cut then runs at dblFeedRateZ, the same
-                    ' feed as the plunge.
+                    ' In this combined branch the inner cut then runs at dblFeedRateRoughing, the
+                    ' same feed as the outer cut.
                     stmWriter.WriteLine(myFabrication.strLinePreString & "G01 " & myFabrication.cncZ & myFabrication.signZ & Format(sngDepth, "#0.0000") & " F" & Format(myFabrication.dblFeedRateZ, "#0.00") & myFabrication.strNCEOB)
 
                     'Set the feed rate
-                    stmWriter.WriteLine(myFabrication.strLinePreString & " F" & Format(myFabrication.dblFeedRateZ, "#0.00") & myFabrication.strNCEOB)
+                    stmWriter.WriteLine(myFabrication.strLinePreString & " F" & Format(myFabrication.dblFeedRateRoughing, "#0.00") & myFabrication.strNCEOB)
 
                     If Math.Abs(myPath.dblTranslatingOffset) < 0.0001 Then
                         stmWriter.WriteLine(myFabrication.strNCCommentStart & " ARC THE CUTTER TO CENTER OF INNER PATH" & myFabrication.strNCCommentEnd & myFabrication.strNCEOB)
@@ -412,15 +415,18 @@ Partial Module FormulasFabrication
                                 stmWriter.Write(myFabrication.strLinePreString & "G03 ")
                             End If
                         End If
-                        stmWriter.WriteLine(myFabrication.cncX & Format(sngInnerX_End, "#0.0000") & " " & myFabrication.cncY & Format(sngInnerY_End, "#0.0000") & " " & myFabrication.cncI & Format((-sngRadiusOuter / 2), "#0.0000") & " " & myFabrication.cncJ & Format(0, "#0.0000") & myFabrication.strNCEOB)
+                        stmWriter.WriteLine(myFabrication.cncX & Format(sngInnerX_Start, "#0.0000") & " " & myFabrication.cncY & Format(sngInnerY_Start, "#0.0000") & " " & myFabrication.cncI & Format((-sngRadiusOuter / 2), "#0.0000") & " " & myFabrication.cncJ & Format(0, "#0.0000") & myFabrication.strNCEOB)
 
                     Else
                         'Cut around the inner perimeter
                         stmWriter.WriteLine(myFabrication.strNCJump & myFabrication.strRoughCutInnerSurface("") & myFabrication.strNCEOB)
 
                         stmWriter.WriteLine(myFabrication.strNCCommentStart & " MOVE THE CUTTER OUT OF THE INNER SURFACE TO CENTER OF PATH" & myFabrication.strNCCommentEnd & myFabrication.strNCEOB)
-                        stmWriter.WriteLine(myFabrication.cncX & Format(sngInnerX_End, "#0.0000") & " " & myFabrication.cncY & Format(sngInnerY_End, "#0.0000") & " F" & myFabrication.dblFeedRateRoughing.ToString & myFabrication.strNCEOB)
+                        stmWriter.WriteLine(myFabrication.cncX & Format(sngInnerX_Start, "#0.0000") & " " & myFabrication.cncY & Format(sngInnerY_Start, "#0.0000") & " F" & myFabrication.dblFeedRateRoughing.ToString & myFabrication.strNCEOB)
                     End If
+
+                    'Retract the tool to the start_z position
+                    stmWriter.WriteLine(myFabrication.strLinePreString & myFabrication(" " & myFabrication.cncZ & "0.0") & myFabrication.strNCEOB)
 
             End Select
         Next
