@@ -121,11 +121,6 @@ Partial Module FormulasFabrication
 
                         stmWriter.WriteLine(.strNCCommentStart & "MOVE THE CUTTER TO THE CENTER OF THE START OF PATH" & .strNCCommentEnd & .strNCEOB)
 
-                        ' When not two-pass, the centre cut jump is written here on every depth
-                        ' pass, before the XY move and Z feed below.
-                        If blnTwoPass = False Then
-                            stmWriter.WriteLine(.strNCJump & .strRoughCutCenter("") & .strNCEOB)
-                        End If
 
                         ' A positive intClimb starts at the path start. Zero or negative starts at
                         ' the path end, so the surface is traversed the other way.
@@ -158,6 +153,12 @@ Partial Module FormulasFabrication
                         stmWriter.WriteLine(.strLinePreString & "G01 " & .cncZ & .signZ & Format(sngZ, "#0.0000") _
                             & " F" & Format(.dblFeedRateZ, "#0.00") & .strNCEOB)
                         stmWriter.WriteLine(.strLinePreString & " F" & .dblFeedRateRoughing.ToString & .strNCEOB)
+
+                        ' When not two-pass, the centre cut jump is written here on every depth
+                        ' pass, after the Z feed and before the entry to the outer surface.
+                        If blnTwoPass = False Then
+                            stmWriter.WriteLine(.strNCJump & .strRoughCutCenter("") & .strNCEOB)
+                        End If
 
                         If Math.Abs(myPath.dblTranslatingOffset) < 0.0001 Then
                             stmWriter.WriteLine(.strNCCommentStart & " ARC THE CUTTER TO THE OUTER SURFACE" & .strNCCommentEnd & .strNCEOB)
@@ -214,10 +215,10 @@ Partial Module FormulasFabrication
                                     stmWriter.Write(.strLinePreString & "G02 ")
                                 End If
                             Else
-                                sngX = CSng(dbStartCenter(0, 0))
-                                sngY = CSng(dbStartCenter(0, 2))
-                                sngXOut = CSng(dbStartCenter(0, 3))
-                                sngYOut = CSng(dbStartCenter(0, 5))
+                                sngX = CSng(dbStartCenter(0, 3))
+                                sngY = CSng(dbStartCenter(0, 5))
+                                sngXOut = CSng(dbStartCenter(0, 0))
+                                sngYOut = CSng(dbStartCenter(0, 2))
 
                                 sngRadOuterX = (sngXOut - sngX) / 2
                                 sngRadOuterY = (sngYOut - sngY) / 2
@@ -235,6 +236,8 @@ Partial Module FormulasFabrication
                                                  Format(sngRadOuterY, "#0.0000") & .strNCEOB)
                         Else
                             stmWriter.WriteLine(.strNCCommentStart & " MOVE THE CUTTER OUT OF THE OUTER SURFACE TO 0,0,0" & .strNCCommentEnd & .strNCEOB)
+                            sngXOut = CSng(If(intClimb > 0, dbEndCenter(intMaxDimY, 0), dbStartCenter(0, 0)))
+                            sngYOut = CSng(If(intClimb > 0, dbEndCenter(intMaxDimY, 2), dbStartCenter(0, 2)))
 
                             stmWriter.WriteLine(.cncX & Format(sngXOut, "#0.0000") & " " & .cncY &
                                                 Format(sngYOut, "#0.0000") & .strNCEOB)
@@ -338,6 +341,8 @@ Partial Module FormulasFabrication
 
                         Else
                             stmWriter.WriteLine(.strNCCommentStart & " MOVE THE CUTTER OUT OF THE OUTER SURFACE TO 0,0" & .strNCCommentEnd & .strNCEOB)
+                            sngXOut = CSng(If(intClimb > 0, dbStartCenter(0, 0), dbEndCenter(intMaxDimY, 0)))
+                            sngYOut = CSng(If(intClimb > 0, dbStartCenter(0, 2), dbEndCenter(intMaxDimY, 2)))
                             stmWriter.WriteLine(myFab.strLinePreString & .cncX & Format(sngXOut, "#0.0000") & " " & .cncY &
                                                 Format(sngYOut, "#0.0000") & .strNCEOB)
                         End If
