@@ -263,14 +263,15 @@ Partial Module FormulasFabrication
                                         stmWriter.Write(.strLinePreString & "G03 ")
                                     End If
                                 End If
-                                stmWriter.WriteLine(.cncX & Format(iOuterTopPlugLayer, "#0.0000") & " " & .cncY & Format(jOuterTopPlugLayer, "#0.0000") & " " & .cncI & Format(-dblCutterCompPathWidth / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000") & .strNCEOB)
+                                stmWriter.WriteLine(.cncX & Format(xOuterTopPlugLayer, "#0.0000") & " " & .cncY & Format(yOuterTopPlugLayer, "#0.0000") & " " & .cncI & Format(-dblCutterCompPathWidth / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000") & .strNCEOB)
                             Else
                                 stmWriter.WriteLine(.strNCJump & .strFinishCutInnerSurface(intPasses.ToString) & .strNCEOB)
 
                                 stmWriter.WriteLine(.strNCCommentStart & " MOVE THE CUTTER OUT OF THE INNER SURFACE TO CENTER OF PATH" & .strNCCommentEnd & .strNCEOB)
-                                stmWriter.WriteLine(.cncX & Format(iOuterTopPlugLayer, "#0.0000") & " " & .cncY & Format(jOuterTopPlugLayer, "#0.0000") & " " & .strNCEOB)
+                                stmWriter.WriteLine(.cncX & Format(xOuterTopPlugLayer, "#0.0000") & " " & .cncY & Format(yOuterTopPlugLayer, "#0.0000") & " " & .strNCEOB)
 
                             End If
+                            stmWriter.WriteLine(.strLinePreString & .strAxisCodes(" " & .cncZ & "0.0") & .strNCEOB)
 
                         ' The outer sequence runs first and retracts to Z0.0 before the cutter
                         ' moves to the inner start, so both surfaces get the same depth and pass
@@ -373,13 +374,14 @@ Partial Module FormulasFabrication
                                         stmWriter.Write(.strLinePreString & "G03 ")
                                     End If
                                 End If
-                                stmWriter.WriteLine(.cncX & Format(iOuterTopPlugLayer, "#0.0000") & " " & .cncY & Format(jOuterTopPlugLayer, "#0.0000") & " " & .cncI & Format(-dblCutterCompPathWidth / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000") & .strNCEOB)
+                                stmWriter.WriteLine(.cncX & Format(xOuterTopPlugLayer, "#0.0000") & " " & .cncY & Format(yOuterTopPlugLayer, "#0.0000") & " " & .cncI & Format(-dblCutterCompPathWidth / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000") & .strNCEOB)
                             Else
                                 stmWriter.WriteLine(.strNCJump & .strFinishCutInnerSurface(intPasses.ToString) & .strNCEOB)
 
                                 stmWriter.WriteLine(.strNCCommentStart & " MOVE THE CUTTER OUT OF THE INNER SURFACE TO CENTER OF PATH" & .strNCCommentEnd & .strNCEOB)
-                                stmWriter.WriteLine(.cncX & Format(iOuterTopPlugLayer, "#0.0000") & " " & .cncY & Format(jOuterTopPlugLayer, "#0.0000") & " F" & Format(.dblFeedRateFinishing, "#0.00") & .strNCEOB)
+                                stmWriter.WriteLine(.cncX & Format(xOuterTopPlugLayer, "#0.0000") & " " & .cncY & Format(yOuterTopPlugLayer, "#0.0000") & " F" & Format(.dblFeedRateFinishing, "#0.00") & .strNCEOB)
                             End If
+                            stmWriter.WriteLine(.strLinePreString & .strAxisCodes(" " & .cncZ & "0.0") & .strNCEOB)
 
                     End Select
                 Next
