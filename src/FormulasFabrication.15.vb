@@ -126,8 +126,8 @@ Partial Module FormulasFabrication
                                     ' calls the same one. The surface subprograms are named with
                                     ' the pass number.
                                     stmWriter.WriteLine(.strNCJump & .strFinishCutCenter("") & .strNCEOB)
-                                    ' Only centre-only writes Z back to 0.0 after its cut. The
-                                    ' surface cases leave Z where their exit move ends.
+                                    ' Z goes back to 0.0 after the cut, as in the surface cases
+                                    ' below, before the cutter moves to the next start.
                                     stmWriter.WriteLine(.strLinePreString & .Item(" " & .cncZ & "0.0") & .strNCEOB)
                                 Else
                                     secondToolXPosition = tempdb(intLoopLength, 0)
@@ -170,7 +170,7 @@ Partial Module FormulasFabrication
                                 End If
                                 stmWriter.WriteLine(.strNCCommentStart & " Lower the " & .cncZ & " axis" & .strNCCommentEnd & .strNCEOB)
                                 stmWriter.WriteLine(.strLinePreString & "G01 " & .cncZ & .signZ & Format(dblCurrentDepth, "#0.0000") & " F" & Format(.dblFeedRateZ, "#0.00") & .strNCEOB)
-                                stmWriter.WriteLine(.strLinePreString & " F" & .dblFeedRateRoughing.ToString & .strNCEOB)
+                                stmWriter.WriteLine(.strLinePreString & " F" & Format(.dblFeedRateFinishing, "#0.00") & .strNCEOB)
                                 ' A translating offset below 0.0001 counts as zero, and the cutter
                                 ' arcs onto the surface. Otherwise it moves straight to the same
                                 ' end point with no I/J.
@@ -241,9 +241,16 @@ Partial Module FormulasFabrication
                                         .cncI & Format(dblCenterX, "#0.0000") & " " & .cncJ & Format(dblCenterY, "#0.0000") & .strNCEOB)
                                 Else
                                     stmWriter.WriteLine(.strNCCommentStart & "MOVE THE CUTTER OUT OF THE OUTER SURFACE TO 0,0,0" & .strNCCommentEnd & .strNCEOB)
+                                    If intClimb > 0 Then
+                                        dblEndX = tempdb(intLoopLength, 0)
+                                        dblEndY = tempdb(intLoopLength, 2)
+                                    Else
+                                        dblEndX = db(0, 0)
+                                        dblEndY = db(0, 2)
+                                    End If
                                     stmWriter.WriteLine(.cncX & Format(dblEndX, "#0.0000") & " " & .cncY & Format(dblEndY, "#0.0000") & .strNCEOB)
                                 End If
-
+                                stmWriter.WriteLine(.strLinePreString & .Item(" " & .cncZ & "0.0") & .strNCEOB)
                             End With
                         Case enmCutSurface.Lower_or_Inner_Surface_Only
                             With myFab
@@ -271,7 +278,7 @@ Partial Module FormulasFabrication
                                 End If
                                 stmWriter.WriteLine(.strNCCommentStart & " Lower the " & .cncZ & " axis" & .strNCCommentEnd & .strNCEOB)
                                 stmWriter.WriteLine(.strLinePreString & "G01 " & .cncZ & .signZ & Format(dblCurrentDepth, "#0.0000") & " F" & Format(.dblFeedRateZ, "#0.00") & .strNCEOB)
-                                stmWriter.WriteLine(.strLinePreString & " F" & .dblFeedRateRoughing.ToString & .strNCEOB)
+                                stmWriter.WriteLine(.strLinePreString & " F" & Format(.dblFeedRateFinishing, "#0.00") & .strNCEOB)
                                 If Math.Abs(mypath.dblTranslatingOffset) < 0.0001 Then
                                     dblCenterX = (dblEndX - secondToolXPosition) / 2
                                     dblCenterY = (dblEndY - secondToolYPosition) / 2
@@ -327,9 +334,16 @@ Partial Module FormulasFabrication
                                       .cncI & Format(dblCenterX, "#0.0000") & " " & .cncJ & Format(dblCenterY, "#0.0000") & .strNCEOB)
                                 Else
                                     stmWriter.WriteLine(.strNCCommentStart & " MOVE THE CUTTER OUT OF THE OUTER SURFACE TO 0,0" & .strNCCommentEnd & .strNCEOB)
+                                    If intClimb > 0 Then
+                                        dblEndX = db(0, 0)
+                                        dblEndY = db(0, 2)
+                                    Else
+                                        dblEndX = tempdb(intLoopLength, 0)
+                                        dblEndY = tempdb(intLoopLength, 2)
+                                    End If
                                     stmWriter.WriteLine(.cncX & Format(dblEndX, "#0.0000") & " " & .cncY & Format(dblEndY, "#0.0000") & .strNCEOB)
                                 End If
-
+                                stmWriter.WriteLine(.strLinePreString & .Item(" " & .cncZ & "0.0") & .strNCEOB)
                             End With
                         ' All three surfaces in one pass. Arc to the outer surface at the start
                         ' end, run the outer subprogram, cross to the inner surface at the far
@@ -358,7 +372,7 @@ Partial Module FormulasFabrication
                                 End If
                                 stmWriter.WriteLine(.strNCCommentStart & " Lower the " & .cncZ & " axis" & .strNCCommentEnd & .strNCEOB)
                                 stmWriter.WriteLine(.strLinePreString & "G01 " & .cncZ & .signZ & Format(dblCurrentDepth, "#0.0000") & " F" & Format(.dblFeedRateZ, "#0.00") & .strNCEOB)
-                                stmWriter.WriteLine(.strLinePreString & " F" & .dblFeedRateRoughing.ToString & .strNCEOB)
+                                stmWriter.WriteLine(.strLinePreString & " F" & Format(.dblFeedRateFinishing, "#0.00") & .strNCEOB)
                                 If Math.Abs(mypath.dblTranslatingOffset) < 0.0001 Then
                                     stmWriter.WriteLine(.strNCCommentStart & " ARC THE CUTTER TO THE OUTER SURFACE" & .strNCCommentEnd & .strNCEOB)
                                     If intClimb > 0 Then
@@ -420,6 +434,13 @@ Partial Module FormulasFabrication
                                      .cncI & Format(dblCenterX, "#0.0000") & " " & .cncJ & Format(dblCenterY, "#0.0000") & .strNCEOB)
                                 Else
                                     stmWriter.WriteLine(.strNCCommentStart & " MOVE THE CUTTER FROM THE OUTER SURFACE TO THE INNER SURFACE" & .strNCCommentEnd & .strNCEOB)
+                                    If intClimb > 0 Then
+                                        dblEndX = tempdb(intLoopLength, 6)
+                                        dblEndY = tempdb(intLoopLength, 8)
+                                    Else
+                                        dblEndX = db(0, 6)
+                                        dblEndY = db(0, 8)
+                                    End If
                                     stmWriter.WriteLine(.cncX & Format(dblEndX, "#0.0000") & " " & .cncY & Format(dblEndY, "#0.0000") & .strNCEOB)
                                 End If
 
@@ -455,9 +476,17 @@ Partial Module FormulasFabrication
 
                                 Else
                                     stmWriter.WriteLine(.strNCCommentStart & " MOVE THE CUTTER OUT OF THE LAST CUT BACK TO 0,0,0" & .strNCCommentEnd & .strNCEOB)
+                                    If intClimb > 0 Then
+                                        dblEndX = db(0, 0)
+                                        dblEndY = db(0, 2)
+                                    Else
+                                        dblEndX = tempdb(intLoopLength, 0)
+                                        dblEndY = tempdb(intLoopLength, 2)
+                                    End If
                                     stmWriter.WriteLine(.cncX & Format(dblEndX, "#0.0000") & " " & .cncY & Format(dblEndY, "#0.0000") & .strNCEOB)
 
                                 End If
+                                stmWriter.WriteLine(.strLinePreString & .Item(" " & .cncZ & "0.0") & .strNCEOB)
                             End With
                     End Select
 
