@@ -62,9 +62,10 @@ Partial Module FormulasFabrication
         ' and Y.
         If intDualSurface = 0 Then
             ' Set pulse for CH1
-            dualXcolumn = 1
-            ' Column 15 is the Dual Rev column in the table above.
-            dualYcolumn = 15
+            ' Columns 0 and 2 are the X and Y of the path centre, as Process_G_Code_Disk reads
+            ' them for the centre.
+            dualXcolumn = 0
+            dualYcolumn = 2
         ElseIf intDualSurface = 2 Then
             ' must be Outside
             ' Set pulse for CH2
