@@ -343,8 +343,8 @@ Partial Module FormulasFabrication
                         stmWriter.WriteLine(.strNCSubHead & .strRoughCutOuterSurface("") & .strNCSubTail & .strNCEOB)
 
                         Process_G_Code_Disk(stmWriter, myFab, myPath, CutSurface.Outside, sngRoughCutOuterOffset, .d_Mill_Direction, db)
+                        stmWriter.WriteLine(.strNCRET & .strNCEOB)
                     End If
-                    stmWriter.WriteLine(.strNCRET & .strNCEOB)
                     If .a_Surfaces_to_Cut = enmCutSurface.Lower_or_Inner_Surface_Only Or _
                             .a_Surfaces_to_Cut = enmCutSurface.Center_Upper_and_Lower_Surfaces Then
                         stmWriter.WriteLine(.strNCSubHead & .strRoughCutInnerSurface("") & .strNCSubTail & .strNCEOB)
