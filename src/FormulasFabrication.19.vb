@@ -113,8 +113,8 @@ Partial Module FormulasFabrication
 
                                 If intDirection = -1 Then
                                     stmWriter.WriteLine(.strNCCommentStart & "MOVE THE CUTTER TO THE CENTER" & .strNCCommentEnd & .strNCEOB)
-                                    stmWriter.WriteLine(Format$(-(myBlankWidth + dblCutterDiameter / 2 + myPath.objFabrication.dblRapidToAboveStockRoughing), "#0.0000"))
-                                    stmWriter.WriteLine(Format$(myStartRadius, "#0.0000"))
+                                    stmWriter.WriteLine(myFab.strLinePreString & myFab.cncX & Format$(-(myBlankWidth + dblCutterDiameter / 2 + myPath.objFabrication.dblRapidToAboveStockRoughing), "#0.0000"))
+                                    stmWriter.WriteLine(myFab.strLinePreString & myFab.cncY & Format$(myStartRadius, "#0.0000"))
                                 Else
                                     stmWriter.WriteLine(.strNCCommentStart & "MOVE THE CUTTER TO THE CENTER" & .strNCCommentEnd & .strNCEOB)
                                     stmWriter.WriteLine(myFab.strLinePreString & myFab.cncX & Format$(-intDirection * (dblCutterDiameter / 2 + myPath.objFabrication.dblRapidToAboveStockRoughing), "#0.0000"))
@@ -159,10 +159,10 @@ Partial Module FormulasFabrication
 
                     End If
                     ' Each step goes a further pathDepth / intDepthCutsRoughing deeper, and the
-                    ' last step reaches the full path depth. With a tool zero of 1.0, a blank of
-                    ' 2.0, a path depth of 0.5 and 4 steps, the depths are -0.875, -0.75, -0.625
-                    ' and -0.5.
-                    dblCurrentCutDepth = (myPath.objFabrication.dblToolZeroAboveStockRoughing - myBlankWidth + (myPath.dblPathDepth * longCount) / .intDepthCutsRoughing)
+                    ' last step reaches the full path depth. With a tool zero of 1.0, a path
+                    ' depth of 0.5 and 4 steps, the depths are 1.125, 1.25, 1.375
+                    ' and 1.5.
+                    dblCurrentCutDepth = (myPath.objFabrication.dblToolZeroAboveStockRoughing + (myPath.dblPathDepth * longCount) / .intDepthCutsRoughing)
                     stmWriter.WriteLine(.strNCCommentStart & "Lower the " & .cncZ & " axis" & .strNCCommentEnd & .strNCEOB)
                     stmWriter.WriteLine("G01 " & .cncZ & .signZ & Format$(dblCurrentCutDepth, "#0.0000") & " F" & Format$(.dblFeedRateZ, "#0.00") & .strNCEOB)
 
@@ -194,9 +194,9 @@ Partial Module FormulasFabrication
                             'Go to the last surface
                             stmWriter.WriteLine(.strNCCommentStart & "MOVE THE CUTTER PAST THE WIDTH OF THE CAM." & .strNCCommentEnd & .strNCEOB)
                             ' The cutter crosses to the far side of the blank before the second
-                            ' surface. This X is the blank width plus the clearance, scaled by
-                            ' intDirection.
-                            stmWriter.WriteLine(myFab.strLinePreString & myFab.cncX & Format$(intDirection * (myBlankWidth + myPath.objFabrication.dblRapidToAboveStockRoughing), "#0.0000"))
+                            ' surface. This X is the blank width plus the cutter radius and the
+                            ' clearance, scaled by intDirection.
+                            stmWriter.WriteLine(myFab.strLinePreString & myFab.cncX & Format$(intDirection * (myBlankWidth + dblCutterDiameter / 2 + myPath.objFabrication.dblRapidToAboveStockRoughing), "#0.0000"))
                             ' With intClimb 1 and intDirection 1 this works out to the end radius
                             ' plus the radial depth. An end of 4.0 and a depth of 0.25 give
                             ' 4.2500.
