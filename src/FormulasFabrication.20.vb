@@ -35,11 +35,11 @@ Partial Module FormulasFabrication
             ' Each pass of this outer loop is one depth step. The inner loop below makes the
             ' finishing passes at that depth.
             For intSurfaceCounter = 1 To .intDepthCutsFinishing
-                ' Splits the path depth into equal steps measured from tool zero minus blank
-                ' thickness. With tool zero 1.0, thickness 0.5, depth 0.3 and 3 cuts, the steps
-                ' are Z 0.6, 0.7 and 0.8. The last step always reaches the full path depth. If the
-                ' cut count is zero the loop does not run, so no division by zero occurs.
-                sngZ = CSng(myPath.objFabrication.dblToolZeroAboveStockFinishing - myblankthickness + (myPath.dblPathDepth * intSurfaceCounter / .intDepthCutsFinishing))
+                ' Splits the path depth into equal steps measured from tool zero. With tool zero
+                ' 1.0, depth 0.3 and 3 cuts, the steps are Z 1.1, 1.2 and 1.3. The last step
+                ' always reaches the full path depth. If the cut count is zero the loop does not
+                ' run, so no division by zero occurs.
+                sngZ = CSng(myPath.objFabrication.dblToolZeroAboveStockFinishing + (myPath.dblPathDepth * intSurfaceCounter / .intDepthCutsFinishing))
                 stmWriter.WriteLine(.strNCCommentStart & "Lower the " & .cncZ & " axis" & .strNCCommentEnd & .strNCEOB)
                 stmWriter.WriteLine("G01 " & .cncZ & .signZ & Format(sngZ, "#0.0000") & " F" & Format(.dblFeedRateZ, "#0.00") & .strNCEOB)
                 stmWriter.WriteLine(" F" & Format(.dblFeedRateFinishing, "#0.00") & .strNCEOB)
@@ -77,7 +77,7 @@ Partial Module FormulasFabrication
                                 stmWriter.WriteLine(.strNCCommentStart & "MOVE THE CUTTER TO THE FIRST SURFACE" & .strNCCommentEnd & .strNCEOB)
                                 ' X and Y are written on one line here, while the other cases
                                 ' write them as separate lines.
-                                stmWriter.WriteLine(myFab.strLinePreString & myFab.cncX & Format(-((myblankwidth) + myPath.objFabrication.dblRapidToAboveStockFinishing), "#0.0000") & "Y" & Format(myEndRadius - (sngW * intClimb) * -intDirection, "#0.0000"))
+                                stmWriter.WriteLine(myFab.strLinePreString & myFab.cncX & Format(-((myblankwidth) + myPath.objFabrication.dblRapidToAboveStockFinishing), "#0.0000") & myFab.cncY & Format(myEndRadius - (sngW * intClimb) * -intDirection, "#0.0000"))
                             Else
                                 stmWriter.WriteLine(.strNCCommentStart & "MOVE THE CUTTER TO THE FIRST SURFACE" & .strNCCommentEnd & .strNCEOB)
                                 stmWriter.WriteLine(myFab.strLinePreString & myFab.cncX & Format(-intDirection * ((.dblToolDiameterFinishing / 2) + myPath.objFabrication.dblRapidToAboveStockFinishing), "#0.0000"))
@@ -128,7 +128,7 @@ Partial Module FormulasFabrication
                 End If
 
 
-                sngZ = CSng(myPath.objFabrication.dblToolZeroAboveStockFinishing - myblankthickness + (myPath.dblPathDepth * intSurfaceCounter / .intDepthCutsFinishing))
+                sngZ = CSng(myPath.objFabrication.dblToolZeroAboveStockFinishing + (myPath.dblPathDepth * intSurfaceCounter / .intDepthCutsFinishing))
                 For c = 1 To .intNumberofPassesFinishing
                     ' Stock left for this pass shrinks evenly to zero. With 0.030 stock and 3
                     ' passes, c = 1, 2, 3 gives 0.020, 0.010 and 0.000, so the last pass always
@@ -153,11 +153,11 @@ Partial Module FormulasFabrication
                             stmWriter.WriteLine(.strNCJump & .strFinishCutSecondSurface(c.ToString) & .strNCEOB)
                         Case enmCutSurface.Center_Upper_and_Lower_Surfaces
                             stmWriter.WriteLine(.strNCJump & .strFinishCutFirstSurface(c.ToString) & .strNCEOB)
-                            ' For both surfaces, the cutter crosses past the blank width to the
-                            ' far side. It is placed at the end radius before the second surface
-                            ' is cut, then is pulled back clear on the start side.
+                            ' For both surfaces, the cutter crosses past the blank width plus its
+                            ' radius to the far side. It is placed at the end radius before the
+                            ' second surface is cut, then is pulled back clear on the start side.
                             stmWriter.WriteLine(.strNCCommentStart & "MOVE THE CUTTER PAST THE WIDTH OF THE CAM." & .strNCCommentEnd & .strNCEOB)
-                            stmWriter.WriteLine(myFab.strLinePreString & myFab.cncX & Format(intDirection * ((myblankwidth) + myPath.objFabrication.dblRapidToAboveStockFinishing), "#0.0000"))
+                            stmWriter.WriteLine(myFab.strLinePreString & myFab.cncX & Format(intDirection * ((myblankwidth) + (.dblToolDiameterFinishing / 2) + myPath.objFabrication.dblRapidToAboveStockFinishing), "#0.0000"))
                             stmWriter.WriteLine(myFab.strLinePreString & myFab.cncY & Format(myEndRadius - (sngW * intClimb) * -intDirection, "#0.0000"))
                             stmWriter.WriteLine(.strNCJump & .strFinishCutSecondSurface(c.ToString) & .strNCEOB)
                             stmWriter.WriteLine(.strNCCommentStart & "MOVE THE CUTTER OUT OF THE LAST CUT." & .strNCCommentEnd & .strNCEOB)
