@@ -132,7 +132,7 @@ Partial Module FormulasFabrication
                 For intIndex = 0 To ((db.Length / 16) - 1) Step 1
                     'first time through set the last values to the start values ... x value based on last cnc_x value and y value based on start, middle, or end...
                     If intIndex = 0 Then
-                        Last_P = -dblInverseTime(1, 1)
+                        Last_P = dblInverseTime(1, 1)
                         If mySurface = CutSurface.Center Then
                             Last_A = db(1, 1)
                         ElseIf mySurface = CutSurface.Lower Then
@@ -150,7 +150,11 @@ Partial Module FormulasFabrication
 
                     If mySurface = CutSurface.Center Then
                         dblA_Index = db(intIndex, 1)
-                        cY = myPath.dblTranslatingOffset
+                        If myPath.Follower_Type = FollowerType.Translating Then
+                            cY = myPath.dblTranslatingOffset
+                        Else
+                            cY = db(intIndex, 12)
+                        End If
                     ElseIf mySurface = CutSurface.Lower Then
                         dblA_Index = db(intIndex, 7) - sngDblOffsetDepthScaler
                         Select Case cblank_cylinder.Direction_Rotation
