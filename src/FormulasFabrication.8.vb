@@ -511,7 +511,7 @@ Partial Module FormulasFabrication
                     ' on the first pass, at the Z feed. There is no retract between passes in this
                     ' branch.
                     stmWriter.WriteLine(.strLinePreString & "G01 " & .cncZ & .signZ & Format(sngY, "#0.0000") & " F" & Format(.dblFeedRateZ, "#0.00").ToString & .strNCEOB)
-                    stmWriter.WriteLine(.strLinePreString & " F" & Format(.dblFeedRateZ, "#0.00").ToString & .strNCEOB)
+                    stmWriter.WriteLine(.strLinePreString & " F" & Format(.dblFeedRateRoughing, "#0.00").ToString & .strNCEOB)
                     ' The cutter stays at the depth of the plunge above through every surface of
                     ' this pass.
                     Select Case CType(.a_Surfaces_to_Cut, enmCutSurface)
@@ -613,9 +613,9 @@ Partial Module FormulasFabrication
                                 End If
                             Else
                                 If myPath.Path_Surface = PathSurface.Top.ToString Then
-                                    stmWriter.Write("G03 ")     'Arc Counter clockwise
+                                    stmWriter.Write(.strLinePreString & "G03 ")     'Arc Counter clockwise
                                 Else
-                                    stmWriter.Write("G02 ")     'Arc Clockwise
+                                    stmWriter.Write(.strLinePreString & "G02 ")     'Arc Clockwise
                                 End If
                                 If myBlank.Direction_Rotation = DirectionRotational.ClockWise Then
                                     sngFromX = CSng(dblBufferArray(0, 1))
