@@ -101,7 +101,7 @@ Partial Module FormulasFabrication
                                 stmWriter.Write(.strLinePreString & .strArcOut & " ")
                             End If
 
-                            stmWriter.WriteLine(.cncX & Format(myCenterX, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(sngCutterOffset / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000"))
+                            stmWriter.WriteLine(.cncX & Format(myCenterX, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(-sngCutterOffset / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000"))
 
                         Case enmCutSurface.Lower_or_Inner_Surface_Only
 
@@ -129,8 +129,7 @@ Partial Module FormulasFabrication
                                 stmWriter.Write(.strLinePreString & .strArcOut & " ")
                             End If
 
-                            '-----1/22/03 changed all icode to negatives to match ncg5 new icodes
-                            stmWriter.WriteLine(.cncX & Format(myCenterX - sngCutterOffset, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(-sngCutterOffset / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000"))
+                            stmWriter.WriteLine(.cncX & Format(myCenterX, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(sngCutterOffset / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000"))
 
                         Case enmCutSurface.Center_Upper_and_Lower_Surfaces
 
@@ -227,12 +226,12 @@ Partial Module FormulasFabrication
             If .b_Cuts = enmCuts.Rough_Cut_Only Or .b_Cuts = enmCuts.Finish_and_Rough_Cuts Then
 
                 ' Pass 1 writes no X move, so the arcs below expect the cutter to already sit at
-                ' myCenterXupper when this is called.
+                ' myCenterXupper (myCenterXlower for a lower-only cut) when this is called.
                 For stepcounter = 1 To .intDepthCutsRoughing
 
                     ' A pass that cuts both walls ends at myCenterXlower. Every later pass
-                    ' therefore retracts, rapids back to myCenterXupper and rapids down again
-                    ' before plunging.
+                    ' therefore retracts, rapids back to its path center (myCenterXlower for a
+                    ' lower-only pass, else myCenterXupper) and rapids down again before plunging.
                     If stepcounter > 1 Then
 
                         stmWriter.WriteLine(.strNCCommentStart & "STARTING PASS NUMBER " & stepcounter.ToString & .strNCCommentEnd & .strNCEOB)
@@ -246,8 +245,7 @@ Partial Module FormulasFabrication
                         End If
 
                         stmWriter.WriteLine(.strNCCommentStart & "MOVE THE CUTTER TO THE PATH CENTER OF THE LOWER SURFACE" & .strNCCommentEnd & .strNCEOB)
-                        ' The X target is myCenterXupper, whatever the comment line above it says.
-                        stmWriter.WriteLine(.strLinePreString & .strRapid & " " & myFab.cncX & Format(myCenterXupper, "#0.0000") & .strNCEOB)
+                        stmWriter.WriteLine(.strLinePreString & .strRapid & " " & myFab.cncX & Format(IIf(.a_Surfaces_to_Cut = enmCutSurface.Lower_or_Inner_Surface_Only, myCenterXlower, myCenterXupper), "#0.0000") & .strNCEOB)
 
                         stmWriter.WriteLine(.strNCCommentStart & "RAPID LOWER THE " & .cncZ & " AXIS" & .strNCCommentEnd & .strNCEOB)
 
@@ -334,7 +332,7 @@ Partial Module FormulasFabrication
                                 stmWriter.Write(.strLinePreString & .strArcOut & " ")
                             End If
 
-                            stmWriter.WriteLine(.cncX & Format(myCenterXupper - sngCutterOffset, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(sngCutterOffset / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000"))
+                            stmWriter.WriteLine(.cncX & Format(myCenterXlower, "#0.0000") & " " & .cncY & Format(myCenterY, "#0.0000") & " " & .cncI & Format(sngCutterOffset / 2, "#0.0000") & " " & .cncJ & Format(0, "#0.0000"))
 
                         Case enmCutSurface.Center_Upper_and_Lower_Surfaces
 
