@@ -736,6 +736,7 @@ L31:
                 .sngY = .sngY * myFactor
                 .sngZ = .sngZ * myFactor
                 .dblKeyDepthE = .dblKeyDepthE * myFactor
+                .dblKeyWidthD = .dblKeyWidthD * myFactor
                 myObj.dblBore = myObj.dblBore * myFactor
                 myObj.dblBoreChamfer = myObj.dblBoreChamfer * myFactor
                 myObj.dblHubDiameterSide(1) = myObj.dblHubDiameterSide(1) * myFactor

@@ -9,6 +9,7 @@
     Inherits CamName
     ''' <summary>
     ''' Slots 1 and 2 hold the hub diameter of the first and second side. Slot 3 holds dblKeyDepthE.
+    ''' Slot 4 holds dblKeyWidthD.
     ''' </summary>
     Private m_dblHubDiameterSide(4) As Double
     ''' <summary>
@@ -705,10 +706,16 @@
     <System.ComponentModel.Browsable(False)>
     Public Property dblKeyWidthD As Double
         Get
-            Return m_dblHubDiameterSide(2)
+            If UBound(m_dblHubDiameterSide) < 4 Then
+                ReDim Preserve m_dblHubDiameterSide(4)
+            End If
+            Return m_dblHubDiameterSide(4)
         End Get
         Set(ByVal Value As Double)
-            m_dblHubDiameterSide(2) = Value
+            If UBound(m_dblHubDiameterSide) < 4 Then
+                ReDim Preserve m_dblHubDiameterSide(4)
+            End If
+            m_dblHubDiameterSide(4) = Value
         End Set
     End Property
 
@@ -932,22 +939,22 @@
                     ' top to bottom and the first match wins, so each "Is <" limit only covers
                     ' widths that no earlier case took.
                     Select Case Math.Round(dblKeyWidth, 5)
-                        Case 0.09375 * Inch : dblReturnValue = 0.19
+                        Case Math.Round(0.09375 * Inch, 5) : dblReturnValue = 0.19
                         ' A zero width also lands here and gets a 0.19 inch screw, not zero.
                         Case Is < 0.125 * Inch : dblReturnValue = 0.19
                         ' In a comma list, "Is < a, b" matches widths below a or exactly b.
                         ' Example with Inch = 1: width 0.19 gives 0.25. Width 0.25 is not below
                         ' 0.25, so it reaches the next row and gives 0.375.
-                        Case Is < 0.1875 * Inch, 0.19 * Inch : dblReturnValue = 0.25
+                        Case Is < 0.1875 * Inch, Math.Round(0.19 * Inch, 5) : dblReturnValue = 0.25
                         Case Is < 0.25 * Inch : dblReturnValue = 0.3125
-                        Case Is < 0.3125 * Inch, 0.375 * Inch : dblReturnValue = 0.375
-                        Case Is < 0.5 * Inch, 0.625 * Inch : dblReturnValue = 0.5
+                        Case Is < 0.3125 * Inch, Math.Round(0.375 * Inch, 5) : dblReturnValue = 0.375
+                        Case Is < 0.5 * Inch, Math.Round(0.625 * Inch, 5) : dblReturnValue = 0.5
                         Case Is < 0.75 * Inch : dblReturnValue = 0.625
-                        Case Is < 0.875 * Inch, 1.0 * Inch : dblReturnValue = 0.75
+                        Case Is < 0.875 * Inch, Math.Round(1.0 * Inch, 5) : dblReturnValue = 0.75
                         Case Is < 1.25 * Inch : dblReturnValue = 0.875
                         ' Only 1.75 and 2 are listed at or above 1.5. Any other width from 1.5 up
                         ' matches no case and the size stays 0.
-                        Case Is < 1.5 * Inch, 1.75 * Inch, 2 * Inch : dblReturnValue = 1.0
+                        Case Is < 1.5 * Inch, Math.Round(1.75 * Inch, 5), Math.Round(2 * Inch, 5) : dblReturnValue = 1.0
                     End Select
 
                 Case BraleNex.HubBore.BoreKeyway.British_Metric_Keyway, BraleNex.HubBore.BoreKeyway.DIN_6885_Keyway
@@ -1926,7 +1933,7 @@
                         LINE = colReturn.Item(colReturn.Count)
                         LINE.Ys = -nTempValue2
                         LINE.Xs = dblBushingBore + Math.Abs(dblOffFaceValue)
-                        LINE.Ye = -(nTempValue2 + dblOffFaceValue) 'Use BoreChamfer For this Direction 
+                        LINE.Ye = -(nTempValue2 + dblOffFaceValue * nTempValue1) 'Use BoreChamfer For this Direction 
                         LINE.Xe = dblBushingBore
                         LINE.DimensionType(0) = EntitiesCI.DimensionOrient.FreeLengthVertical
                         LINE.DimensionName(0) = "Chamfer1X"
@@ -1942,15 +1949,15 @@
                     'Draw TaperLine from X1 Y1 To X2 Y2
                     colReturn.Add(New LineCI)
                     LINE = colReturn.Item(colReturn.Count)
-                    LINE.Ys = -(nTempValue2 + dblOffFaceValue)
+                    LINE.Ys = -(nTempValue2 + dblOffFaceValue * nTempValue1)
                     LINE.Xs = dblBushingBore 'X1
-                    LINE.Ye = -(nTempValue3 - dblOffFaceValue)
+                    LINE.Ye = -(nTempValue3 - dblOffFaceValue * nTempValue1)
                     LINE.Xe = dblConicalX 'X2
 
                     If dblOffFaceValue <> 0 Then 'Draw Stap Line for Chamfer
                         colReturn.Add(New LineCI)
                         LINE = colReturn.Item(colReturn.Count)
-                        LINE.Ys = -(nTempValue3 - dblOffFaceValue)
+                        LINE.Ys = -(nTempValue3 - dblOffFaceValue * nTempValue1)
                         LINE.Xs = dblConicalX
                         LINE.Ye = -nTempValue3
                         LINE.Xe = dblConicalX + Math.Abs(dblOffFaceValue)
