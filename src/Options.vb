@@ -412,7 +412,10 @@ Public Property Oscillating_Cam_Output() As OscillatingCamOutput
             m_SmoothingMode = value
             ' The Smoothing value converts straight to SmoothingMode, which relies on the matching
             ' numbers in the Smoothing enum.
-            frmBraleNex.picScreen.CreateGraphics.SmoothingMode = value
+            Using g As Graphics = frmBraleNex.picScreen.CreateGraphics
+                g.SmoothingMode = CType(value, SmoothingMode)
+            End Using
+            frmBraleNex.picScreen.Invalidate()
         End Set
     End Property
 
