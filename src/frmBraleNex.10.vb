@@ -185,8 +185,9 @@ Partial Public Class frmBraleNex
             If PSD.ShowDialog = Windows.Forms.DialogResult.OK Then
                 pd = New Drawing.Printing.PrintDocument
                 pd.PrinterSettings = PSD.PrinterSettings
-                ' Only the printer settings chosen in the dialog are applied to the document that
-                ' prints.
+                pd.DefaultPageSettings = PSD.PageSettings
+                ' The printer and page settings chosen in the dialog are applied to the document
+                ' that prints.
                 pd.Print()
                 pd.Dispose()
             End If
@@ -205,7 +206,7 @@ Partial Public Class frmBraleNex
                     ' segment is refused with a message.
                     If objActivePath.colSegments.Count > 1 Then
                         If Me.SegmentGrid.CurrentCell.RowIndex > 0 Then
-                            If Me.SegmentGrid.CurrentCell.RowIndex <= objActivePath.colSegments.Count Then
+                            If Me.SegmentGrid.CurrentCell.RowIndex < objActivePath.colSegments.Count Then
                                 ' Grid rows are zero-based while colSegments is a one-based
                                 ' Collection, so grid row r is segment r + 1. Row 0 is never
                                 ' offered for removal.
