@@ -568,7 +568,7 @@ Partial Public Class frmBraleNex
                     ' .DXF extension.
                     Process.Start(SaveFileDialog1.FileName)
                 Catch ex As Exception
-                    MessageBox.Show(ex.Message, "EvroRixSE", MessageBoxButtons.YesNo)
+                    MessageBox.Show(ex.Message, "EvroRixSE", MessageBoxButtons.OK)
                     Exit Sub
                 End Try
             End If
