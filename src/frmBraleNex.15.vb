@@ -13,7 +13,7 @@ Partial Public Class frmBraleNex
         Else
             intDimensions = 0
         End If
-        If Not TypeOf (objActiveComponent) Is CamBlankCube And Not TypeOf (objActiveComponent) Is CamBlankCylinder Then
+        If Not TypeOf (objActiveComponent) Is CamBlankCylinder Then
             MessageBox.Show("A cam is not active.", "EvroRixSE", MessageBoxButtons.OK)
             Exit Sub
         End If
@@ -269,7 +269,7 @@ Partial Public Class frmBraleNex
                     Try
                         System.Diagnostics.Process.Start(SaveFileDialog1.FileName)
                     Catch ex As Exception
-                        MessageBox.Show(ex.Message, "EvroRixSE", MessageBoxButtons.YesNo)
+                        MessageBox.Show(ex.Message, "EvroRixSE", MessageBoxButtons.OK)
                     End Try
 
                 End If
