@@ -181,13 +181,14 @@ Partial Public Class frmBraleNex
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
 
             If colComponents.Count > 0 Then
-                ' Both No and Cancel leave the existing components in place and abandon the open.
+                ' No keeps the existing components and opens the file beside them; Cancel abandons the open.
                 lngResult = MessageBox.Show("BraleNex has active components.  Would you like to remove these components before opening the file?", "EvroRixSE - Open Component", MessageBoxButtons.YesNoCancel)
                 If lngResult = DialogResult.Yes Then
                     For Each objReference In colComponents
                         colComponents.Remove(1)
                     Next
-                Else
+                ElseIf lngResult = DialogResult.Cancel Then
+                    blnRedraw = True
                     Exit Sub
                 End If
             End If
@@ -218,11 +219,12 @@ Partial Public Class frmBraleNex
         strPartNumber = Mid(myFileName, lngPosition + 1, myFileName.Length - lngPosition - 4)
 
 
-        ' If the file cannot be opened, the conversion ends here with no message.
+        ' If the file cannot be opened, the conversion ends here after a message.
         Try
             myReader = My.Computer.FileSystem.OpenTextFileReader(myFileName)
         Catch ex As Exception
             If myReader IsNot Nothing Then myReader.Close()
+            MessageBox.Show("The file could not be opened: " & ex.Message, "Open EvroRix File")
             Exit Sub
         End Try
 
@@ -244,7 +246,7 @@ Partial Public Class frmBraleNex
 
         ' The cam-type marker is looked for only on the second line. If it is not there, nothing
         ' is converted.
-        If InStr(myData(1), "optCamType") <> 0 Then
+        If myData.Length > 1 AndAlso InStr(myData(1), "optCamType") <> 0 Then
             ' InStr returns a position, so any nonzero result counts as True. The test passes if
             ' "1" or "2" appears anywhere in that line.
             If InStr(myData(1), "1") Or InStr(myData(1), "2") Then
