@@ -176,6 +176,7 @@ Partial Public Class frmBraleNex
                             intCalcStart = 3
                             intCustomCalcStep = 1
                         Else
+                            intCalcStart = 0
                             intCustomCalcStep = 0
                         End If
 
