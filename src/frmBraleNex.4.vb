@@ -147,6 +147,7 @@ Partial Public Class frmBraleNex
         Dim teachPos As Object
         Dim dblAngle As Double
         myCodes = New System.Drawing.Pen(System.Drawing.Color.Black, 1)
+        Try
 
         If colComponents Is Nothing Then Exit Sub
         If colComponents.Count = 0 Then
@@ -178,6 +179,7 @@ Partial Public Class frmBraleNex
         teachPos = objActiveComponent
         Dim theGraphics As System.Drawing.Graphics
         theGraphics = picScreen.CreateGraphics
+        Try
         If blnRMouseDown Then
             ' The refresh wipes the previous reversible line, so only the current measuring line
             ' remains.
@@ -373,6 +375,12 @@ Partial Public Class frmBraleNex
             theGraphics.Dispose()
             ToolTip1.SetToolTip(picScreen, "")
         End If
+        Finally
+            theGraphics.Dispose()
+        End Try
+        Finally
+            myCodes.Dispose()
+        End Try
     End Sub
 
     Private Sub picScreen_MouseWheel(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picScreen.MouseWheel
