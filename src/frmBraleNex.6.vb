@@ -54,7 +54,7 @@ Partial Public Class frmBraleNex
                     For Each obj In colComponents
                         colComponents.Remove(1)
                     Next
-                Else
+                ElseIf strAnswer = Windows.Forms.DialogResult.Cancel Then
                     Exit Sub 'DO NOT CONTINUE TO OPEN FILE
                 End If
             Else
