@@ -342,7 +342,7 @@ Partial Public Class frmBraleNex
                     If objActivePath.colSegments.Count <= 1 Then
                         MessageBox.Show("The last remaining segment cannot be removed.", "EvroRixSE", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Else
-                        If SegmentGrid.CurrentCell.RowIndex > -1 Then
+                        If SegmentGrid.CurrentCell.RowIndex > -1 And SegmentGrid.CurrentCell.RowIndex < objActivePath.colSegments.Count Then
                             ' The current row maps to the 1-based collection index.
                             Dim ObjSegment As CamPathSegment = objActivePath.colSegments.Item(SegmentGrid.CurrentCell.RowIndex + 1)
                             Dim strPrompt As String = "Would you like to remove the segment named " + ObjSegment.Name + "?"
@@ -466,8 +466,11 @@ Partial Public Class frmBraleNex
             Else
                 ' FileMode.Create overwrites an existing file.
                 fleStream = New System.IO.FileStream(objBlank.strFullPathName + ".ctxcom", System.IO.FileMode.Create)
-                objBinary.Serialize(fleStream, objBlank)
-                fleStream.Close()
+                Try
+                    objBinary.Serialize(fleStream, objBlank)
+                Finally
+                    fleStream.Close()
+                End Try
                 ' The dirty flag is cleared only after Serialize and Close return. An exception
                 ' leaves it set and skips the title update.
                 objBlank.isdirty = False
