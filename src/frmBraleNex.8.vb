@@ -139,6 +139,7 @@ Partial Public Class frmBraleNex
 
         Dim picGraphics As Graphics = _
             picScreen.CreateGraphics
+        If m_Image IsNot Nothing Then m_Image.Dispose()
         m_Image = New Bitmap(picScreen.Width, _
             picScreen.Height, picGraphics)
 
@@ -151,6 +152,8 @@ Partial Public Class frmBraleNex
 
         picGraphics.ReleaseHdc(dc1)
         g.ReleaseHdc(dc2)
+        g.Dispose()
+        picGraphics.Dispose()
 
     End Sub
 
@@ -173,6 +176,8 @@ Partial Public Class frmBraleNex
 
         formGraphics.ReleaseHdc(dc1)
         g.ReleaseHdc(dc2)
+        g.Dispose()
+        formGraphics.Dispose()
 
     End Sub
 
@@ -183,6 +188,7 @@ Partial Public Class frmBraleNex
 
         Dim picGraphics As Graphics = _
             picScreen.CreateGraphics
+        If m_Image IsNot Nothing Then m_Image.Dispose()
         m_Image = New Bitmap(picScreen.Width, _
             picScreen.Height, picGraphics)
 
@@ -196,6 +202,8 @@ Partial Public Class frmBraleNex
 
         picGraphics.ReleaseHdc(dc1)
         g.ReleaseHdc(dc2)
+        g.Dispose()
+        picGraphics.Dispose()
 
     End Sub
 
@@ -258,12 +266,14 @@ Partial Public Class frmBraleNex
 
     Private Sub mnuSegmentGridCopy_Click(sender As System.Object, e As System.EventArgs) Handles mnuSegmentGridCopy.Click
         Dim sSelected As String
+        If SegmentGrid.CurrentCell Is Nothing OrElse SegmentGrid.CurrentCell.Value Is Nothing Then Exit Sub
         sSelected = SegmentGrid.CurrentCell.Value.ToString
         Clipboard.SetDataObject(sSelected)
     End Sub
 
 
     Private Sub mnuSegmentGridPaste_Click(sender As System.Object, e As System.EventArgs) Handles mnuSegmentGridPaste.Click
+        If SegmentGrid.CurrentCell Is Nothing Then Exit Sub
         SegmentGrid.CurrentCell.Value = Clipboard.GetText
     End Sub
 
@@ -465,13 +475,13 @@ Partial Public Class frmBraleNex
                 Windows.Forms.DialogResult.OK Then
             objAssyCI.strFullName = OpenFileDialog1.FileName
             OpenAssembly(objAssyCI.strFullName)
+            objOptions.AddRecentFile(objAssyCI.strFullName)
         Else
             blnRedraw = True              ' Turn back on the Redraw Flag
             Me.Cursor = System.Windows.Forms.Cursors.Arrow
         End If
 
         ' Update some states & Menu Stuff
-        objOptions.AddRecentFile(objAssyCI.strFullName)
 
         blnRecalculate = True
 
@@ -610,9 +620,12 @@ Partial Public Class frmBraleNex
                                                   FileMode.Create)
 
             ' Serialize the object(s) into the file
-            soapFormatter.Serialize(fsComponentFile,
-                                    objActiveComponent)
-            fsComponentFile.Close()
+            Try
+                soapFormatter.Serialize(fsComponentFile,
+                                        objActiveComponent)
+            Finally
+                fsComponentFile.Close()
+            End Try
             objActiveComponent.isdirty = False
 
             ' Reload grid window, to account for a new filename, etc.
