@@ -69,8 +69,11 @@ Partial Public Class frmBraleNex
                 Else
                     fs = New FileStream(objComponent.strPath & "\" & objComponent.strName & ".ctxcom", FileMode.Create)
                 End If
-                binFormatter.Serialize(fs, objComponent)
-                fs.Close()
+                Try
+                    binFormatter.Serialize(fs, objComponent)
+                Finally
+                    fs.Close()
+                End Try
                 objComponent.isdirty = False
             End If
         Next
@@ -80,8 +83,11 @@ Partial Public Class frmBraleNex
         If Formulas.DetermineIfDirectoryExists(objAssyCI.strAssyPath) Then
             ' FileMode.Create overwrites any existing assembly file.
             fs = New FileStream(objAssyCI.strFullName, FileMode.Create)
-            binFormatter.Serialize(fs, objAssyCI)
-            fs.Close()
+            Try
+                binFormatter.Serialize(fs, objAssyCI)
+            Finally
+                fs.Close()
+            End Try
             ' IsDirty stays True when the assembly could not be written.
             objAssyCI.IsDirty = False
         Else
@@ -148,8 +154,11 @@ Partial Public Class frmBraleNex
                     Exit Sub
                 End If
                 fs = New FileStream(objComponent.strPath & "\" & objComponent.strName & ".ctxcom", FileMode.Create)
-                binFormatter.Serialize(fs, objComponent)
-                fs.Close()
+                Try
+                    binFormatter.Serialize(fs, objComponent)
+                Finally
+                    fs.Close()
+                End Try
                 objComponent.isdirty = False
             Next
 
@@ -157,8 +166,11 @@ Partial Public Class frmBraleNex
 
             'Save the assembly file too.
             fs = New FileStream(objAssyCI.strFullName, FileMode.Create)
-            binFormatter.Serialize(fs, objAssyCI)
-            fs.Close()
+            Try
+                binFormatter.Serialize(fs, objAssyCI)
+            Finally
+                fs.Close()
+            End Try
         Else
             MessageBox.Show("File not saved.", "EvroRixSE")
             Exit Sub
@@ -282,7 +294,7 @@ Partial Public Class frmBraleNex
             ' π.
             objFollower.sngDriveAngle = (objCTX.sngDriveAngle * objFollower.dblRPM) / objCTX.dblRPM
             If objFollower.sngDriveAngle > 2 * (Math.PI) Then
-                objFollower.sngDriveAngle -= 2 * (Math.PI)
+                objFollower.sngDriveAngle = objFollower.sngDriveAngle Mod (2 * (Math.PI))
             End If
         Next
         If picScreen IsNot Nothing Then
