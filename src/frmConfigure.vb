@@ -11,6 +11,9 @@ Public Class frmConfigure
     ''' </summary>
     <NonSerialized()> Private m_objConfigure As New Configure_n
     <NonSerialized()> Private dblHold_n As Double = 1.0#
+    <NonSerialized()> Private dblHoldEndTrunc As Double
+    <NonSerialized()> Private dblHoldStartTrunc As Double
+    <NonSerialized()> Private intHoldFullMotion As Integer
     <NonSerialized()> Private m_Image As Bitmap
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
@@ -30,9 +33,14 @@ Public Class frmConfigure
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         objActiveSegment.dblN = dblHold_n
+        objActiveSegment.dblEndTruncationCoef = dblHoldEndTrunc
+        objActiveSegment.dblStartTruncationCoef = dblHoldStartTrunc
+        objActiveSegment.intFullMotion = intHoldFullMotion
         If (frmChart.Visible = True) Then
             frmChart.RefreshPics()
         End If
+        blnRecalculate = True
+        frmBraleNex.picScreen.Refresh()
         Me.DialogResult = DialogResult.Cancel
         Me.Close()
     End Sub
@@ -52,9 +60,12 @@ Public Class frmConfigure
             .dblBeta = objActiveSegment.dblEndAngle - objActiveSegment.dblStartAngle
             .dblH = objActiveSegment.dblEndOffset - objActiveSegment.dblStartOffset
             .dblN = objActiveSegment.dblN
-            ' Cancel restores only dblN from this saved value, so truncation coefficients and full
-            ' motion already written by Apply stay changed.
+            ' Cancel restores dblN, the truncation coefficients and full motion from these saved
+            ' values, undoing anything written by Apply.
             dblHold_n = objActiveSegment.dblN
+            dblHoldEndTrunc = objActiveSegment.dblEndTruncationCoef
+            dblHoldStartTrunc = objActiveSegment.dblStartTruncationCoef
+            intHoldFullMotion = objActiveSegment.intFullMotion
             .mySegmentType = objActiveSegment.enmMotionType
             .RPM = objActiveComponent.dblrpm
             .dblEndTruncationCoef = objActiveSegment.dblEndTruncationCoef
@@ -93,6 +104,9 @@ Public Class frmConfigure
         Dim myGraphics As Graphics = Me.CreateGraphics()
         ' The bitmap uses Width and Height, the full form size with its border, not the client
         ' area.
+        If (m_Image IsNot Nothing) Then
+            m_Image.Dispose()
+        End If
         m_Image = New Bitmap(Me.Width, Me.Height, myGraphics)
         Dim memoryGraphics As Graphics = Graphics.FromImage(m_Image)
         Dim dc1 As IntPtr = myGraphics.GetHdc
@@ -101,6 +115,8 @@ Public Class frmConfigure
         ' Each HDC must be released before its Graphics is used again.
         myGraphics.ReleaseHdc(dc1)
         memoryGraphics.ReleaseHdc(dc2)
+        memoryGraphics.Dispose()
+        myGraphics.Dispose()
     End Sub
 
     Private WithEvents pd As System.Drawing.Printing.PrintDocument
@@ -138,6 +154,7 @@ Public Class frmConfigure
             If (psd.ShowDialog() = DialogResult.OK) Then
                 pd = New System.Drawing.Printing.PrintDocument
                 pd.PrinterSettings = psd.PrinterSettings
+                pd.DefaultPageSettings = psd.PageSettings
                 ' Print raises pd_PrintPage for the page before it returns.
                 pd.Print()
                 pd.Dispose()
