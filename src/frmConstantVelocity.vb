@@ -307,7 +307,7 @@ Public Class frmConstantVelocity
                 End If
                 '' '''''''''''''''''''''''' For Rotary and Oscillating
             Else
-                If vScreenTemp <= VX + intPtsInDwell + Start_Angle And vScreenTemp >= VX - intPtsInDwell + Start_Angle Then
+                If vScreenTemp <= VX / objThisSegment.sngPrecisionFactor + intPtsInDwell + Start_Angle And vScreenTemp >= VX / objThisSegment.sngPrecisionFactor - intPtsInDwell + Start_Angle Then
                     '' Compute the shortest Arm angle here. Then insert that angle into the ArmAngleByOffset
                     If myChart = 0 Then
                         ' For rotary and oscillating followers the displacement readout is the arm
@@ -678,6 +678,7 @@ Public Class frmConstantVelocity
                 ' page.
                 pd = New System.Drawing.Printing.PrintDocument
                 pd.PrinterSettings = PrintSettingsDialog.PrinterSettings
+                pd.DefaultPageSettings = PrintSettingsDialog.PageSettings
                 pd.Print()
                 pd.Dispose()
             End If
@@ -697,6 +698,7 @@ Public Class frmConstantVelocity
         ' //' Let Windows Redraw the screen
         Pause(500)
         Dim g1 As Graphics = Me.CreateGraphics
+        If m_Image IsNot Nothing Then m_Image.Dispose()
         m_Image = New Bitmap(Me.Width, Me.Height, g1)
         Dim g2 As Graphics = Graphics.FromImage(m_Image)
         Dim dc1 As IntPtr = g1.GetHdc
@@ -704,6 +706,8 @@ Public Class frmConstantVelocity
         GDI32.BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, -8, -28, 13369376)
         g1.ReleaseHdc(dc1)
         g2.ReleaseHdc(dc2)
+        g1.Dispose()
+        g2.Dispose()
     End Sub
 
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles pd.PrintPage
@@ -715,7 +719,7 @@ Public Class frmConstantVelocity
         CaptureForm1()
         ' The image also goes to the clipboard, and Save.bmp in the user's application data folder
         ' is overwritten each time.
-        Clipboard.SetDataObject(m_Image)
+        Clipboard.SetDataObject(m_Image, True)
         myFile = System.IO.Path.Combine(Application.UserAppDataPath, "Save.bmp")
         m_Image.Save(myFile, Imaging.ImageFormat.Bmp)
         MessageBox.Show("The image was saved to " & myFile, "EvroRixSE - Capture to clipboard")
@@ -723,13 +727,13 @@ Public Class frmConstantVelocity
 
     Private Sub mnuFileCaptureThisWindowToTheClipboard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileCaptureThisWindowToTheClipboard.Click
         CaptureForm1()
-        Clipboard.SetDataObject(m_Image)
+        Clipboard.SetDataObject(m_Image, True)
         MessageBox.Show("The image was saved to the clipboard.", "EvroRixSE - Capture to clipboard")
     End Sub
 
     Private Sub mnuFileCaptureThisWindowAndOpenInABitMapEditor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileCaptureThisWindowAndOpenInABitMapEditor.Click
         CaptureForm1()
-        Clipboard.SetDataObject(m_Image)
+        Clipboard.SetDataObject(m_Image, True)
         Dim myFile As String
         myFile = System.IO.Path.Combine(Application.UserAppDataPath, "Save1.bmp")
         m_Image.Save(myFile, Imaging.ImageFormat.Bmp)
