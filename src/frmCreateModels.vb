@@ -57,7 +57,7 @@ Public Class frmCreateModels
                     If blnFileExists Then
                         If strExistingFiles = "" Then
                             strExistingFiles = "The following existing component(s) will be overwritten:" & vbNewLine _
-                                & objComponent.strPath & "\" & objComponent.strname & strPartExtension
+                                & strPath & objComponent.strname & strPartExtension
                         Else
                             strExistingFiles = strExistingFiles & vbNewLine & strPath _
                             & objComponent.strname & strPartExtension
@@ -89,6 +89,7 @@ Public Class frmCreateModels
                             Else
                                 strPath = m_strCadFileLocation + "\"
                             End If
+                            blnFileExists = DetermineIfFileExists(strPath & objComponent.strname & strPartExtension)
                             If blnFileExists Then
                                 If strExistingFiles = "" Then
                                     strExistingFiles = "The following existing component(s) will be used:" & vbNewLine & strPath _
@@ -120,7 +121,7 @@ Public Class frmCreateModels
                             If blnFileExists Then
                                 If strExistingFiles = "" Then
                                     strExistingFiles = "The following component(s) will be overwritten:" & vbNewLine _
-                                        & objComponent.strPath & "\" & objComponent.strname & strPartExtension
+                                        & strPath & objComponent.strname & strPartExtension
                                 Else
                                     strExistingFiles = strExistingFiles & vbNewLine & strPath _
                                     & objComponent.strname & strPartExtension
