@@ -10,7 +10,7 @@ Public Class frmUserPoints
     Private Sub OK_Button_Click(sender As System.Object, e As System.EventArgs) Handles OK_Button.Click
         'If the cboConvert isn't clicked or anything it won't convert to the final system verions of the 
         'user points so call this here to make sure.
-        Me.ConvertText2Array()
+        If Not Me.ConvertText2Array() Then Return
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
@@ -67,13 +67,13 @@ Public Class frmUserPoints
         Next
 
         'Load the current data points into the form.
-        For i As Double = 0 To dblAngle / dblInc
+        For i As Double = 0 To Math.Round(dblAngle / dblInc)
             ' Each line is "angle   offset"; ConvertText2Array drops everything up to the first
             ' separator, so only the offset is read back.
             txtUserPoints.Text = txtUserPoints.Text & (objActiveSegment.dblStartAngle + i * dblInc).ToString & "   " & objActiveSegment.dblUserPoints(i).ToString
             ' No line break after the last point, so the text has exactly the required number of
             ' lines for the count check.
-            If Not (i = dblAngle / dblInc) Then txtUserPoints.Text = txtUserPoints.Text & ControlChars.CrLf
+            If Not (i = Math.Round(dblAngle / dblInc)) Then txtUserPoints.Text = txtUserPoints.Text & ControlChars.CrLf
         Next
 
         TextBox1.Clear()
@@ -138,16 +138,16 @@ Public Class frmUserPoints
                 dblInc = 2
         End Select
 
-        ' ReDim without Preserve zeroes every point, so a wrong line count or an unparsed line
-        ' leaves zeros in the segment.
-        ReDim objActiveSegment.dblUserPoints((dblAngle / dblInc))
-
         ' Rounded because beta / step in floating point may not be a whole number, e.g. 0.3 / 0.1
         ' gives 2.9999999999999996.
         If intLines <> Math.Round((dblAngle / dblInc) + 1, 2) Then
             MessageBox.Show("Incorrect number of lines. " & ((dblAngle / dblResolution) + 1).ToString & _
                             " required, " & intLines.ToString & " provided", "EvroRixSE", MessageBoxButtons.OK)
         Else
+            ' ReDim without Preserve zeroes every point, so an unparsed line leaves zeros in the
+            ' segment.
+            ReDim objActiveSegment.dblUserPoints((dblAngle / dblInc))
+            ConvertText2Array = True
             For intLine = 0 To intLines - 1
                 strLine = txtUserPoints.Lines.GetValue(intLine)
                 ' InStr returns a position, so any nonzero result counts as found. Comma takes
@@ -303,6 +303,11 @@ Public Class frmUserPoints
 
         'Get the calculated angle resolution for the current codes settings.
         dblAngle = objActiveSegment.dblEndAngle - objActiveSegment.dblStartAngle
+        'Cannot convert an odd dblAngle evenly
+        If cboConvert.SelectedIndex = 4 AndAlso objActiveSegment.enmPrecision <> enmPrecision.Degree_Two AndAlso Math.Round(dblAngle / 2, 3) <> Math.Round(dblAngle / 2, 0) Then
+            MessageBox.Show("Invalid convert, cannot convert " & dblAngle.ToString & " evenly.", "EvroRixSE", MessageBoxButtons.OK)
+            Return
+        End If
         Select Case objActiveSegment.enmPrecision
             Case enmPrecision.Degree_0neTenth
                 Select Case cboConvert.SelectedIndex
