@@ -103,6 +103,28 @@ Public Class DocumentTests
     End Sub
 
     <Fact>
+    Public Sub OpenAndConvertAnsweredNoKeepTheCamsAndAddTheFile()
+        Cam("keep1")
+        frm.mnuFileSaveComponent.PerformClick()
+        Cam("keep2")
+        Give(F("keep1.ctxcom"), DialogResult.No)
+        frm.mnuFileOpenComponents.PerformClick()
+        Assert.Equal({"keep1", "keep2", "keep1"}, Names())
+        File.WriteAllLines(F("keep3.ctt"), {"EvroRix", "optCamType=1", "txtStartAngle=0", "txtEndAngle=360", "cboMotion=Cycloidal"})
+        Give(F("keep3.ctt"), DialogResult.No)
+        frm.mnuFileConvertEvroRixFiles.PerformClick()
+        Assert.Equal({"keep1", "keep2", "keep1", "keep3"}, Names())
+    End Sub
+
+    <Fact>
+    Public Sub ConvertEvroRixFileOfAnEmptyFileAddsNothing()
+        File.WriteAllText(F("empty.ctt"), "")
+        Give(F("empty.ctt"))
+        frm.mnuFileConvertEvroRixFiles.PerformClick()
+        Assert.Empty(colComponents)
+    End Sub
+
+    <Fact>
     Public Sub AddExistingCamAddsTheFileToTheAssembly()
         Cam("add1")
         frm.mnuFileSaveComponent.PerformClick()
@@ -454,7 +476,7 @@ Public Class DocumentTests
 
     <Fact>
     Public Sub LegacyFilesConvertOnlyCylindricalAndRibbonCams()
-        Dim lines = {"EvroRix", "optCamType=2", "txtStartAngle=0", "txtEndAngle=360", "cboMotion=Dwell"}
+        Dim lines = {"EvroRix", "optCamType=2", "txtStartAngle=0", "txtEndAngle=360", "cboMotion=Cycloidal"}
         Assert.Equal("Top", frm.OpenEvroRixCyl(lines, "ribbon", "Top").colPaths(1).Path_Surface)
         Assert.Null(frm.OpenEvroRixCyl({"EvroRix", "optCamType=1"}, "empty", "Cylinder"))
         File.WriteAllLines(F("disk.ctt"), {"EvroRix", "optCamType=3", "txtStartAngle=0"})

@@ -75,6 +75,18 @@ Public Class DrawTests
     End Sub
 
     <Fact>
+    Public Sub SinglePathDrawsTheSameAfterADualPath()
+        Dim frm = Fresh(True)
+        Dim cyl As CamBlankCylinder = Default1.colComponents(1)
+        frm.mnuInsertPathCylinderSurface.PerformClick()
+        Dim one As CamPath = cyl.colPaths(1), dual As CamPath = cyl.colPaths(2)
+        dual.dblDualFollowerSeparation = 0.5
+        Dim singleLast As Integer = Ink(Shot(frm))
+        cyl.colPaths.Remove(1) : cyl.colPaths.Add(one)
+        Assert.Equal(singleLast, Ink(Shot(frm)))
+    End Sub
+
+    <Fact>
     Public Sub ViewMenuRedrawDriveZeroReadoutGridAndToolbars()
         Dim frm = Fresh(True)
         Dim cam As CamBlankCylinder = Default1.colComponents(1)
