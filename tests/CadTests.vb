@@ -215,6 +215,24 @@ Public Class CadTests
     End Sub
 
     <Fact>
+    Public Sub KeyseatWidthLeavesTheTopHubAndABottomBushingBoreIsTheSameOnEveryAxis()
+        Dim cam = NewCylinderCam()
+        cam.dblHubDiameterSide(2) = 3 * cam.Inch
+        cam.dblHubProjectionSide(2) = 1 * cam.Inch
+        ComponentModel.TypeDescriptor.GetProperties(cam)("Keyseat_Width").SetValue(cam, "0.25")
+        Assert.Equal(1.5 * cam.Inch, cam.PartCAD.HubRevolve2.SketchCI.Entities.Cast(Of Object).Max(Function(e) Math.Abs(CDbl(e.Xe))), 6)
+        ' The Z sketch is the Y sketch with the axial positions negated, chamfers included.
+        cam.Mounting_Bushing_Side = HubBore.BushingSide.Bushing_on_Bottom_Side
+        Dim onY As Collection = cam.PartCAD.TaperBoreRevolve.SketchCI.Entities
+        cam.Axis = enmAxis.Z
+        Dim onZ As Collection = cam.PartCAD.TaperBoreRevolve.SketchCI.Entities
+        Assert.Equal(onY.Count, onZ.Count)
+        For i = 1 To onY.Count
+            Assert.Equal({-onY(i).Ys, -onY(i).Ye}, {onZ(i).Ys, onZ(i).Ye})
+        Next
+    End Sub
+
+    <Fact>
     Public Sub HubEntitiesOnlyWhereAHubIsSet()
         Dim cam = NewCylinderCam()
         cam.dblHubDiameterSide(2) = 0

@@ -94,6 +94,15 @@ Public Class SegmentTests
     End Sub
 
     <Fact>
+    Public Sub ASegmentShorterThanHalfADegreeIsSampledToItsEnd()
+        Dim frm As frmBraleNex = NewSegment(SegmentType.Cycloidal)
+        frm.SegmentGrid(1, 0).Value = "0.3"
+        Dim a(,) As Double = Table()
+        Assert.True(a.GetUpperBound(1) >= 1)
+        Assert.Equal(5, a(0, a.GetUpperBound(1)), 6)
+    End Sub
+
+    <Fact>
     Public Sub HubBushingStyleShapesTheBoreDrawnAndExported()
         Dim frm As frmBraleNex = NewSegment(SegmentType.Cycloidal)
         Dim cyl As CamBlankCylinder = objActivePath.objBlank
