@@ -178,6 +178,52 @@ Public Class FabricationTests
         Assert.Equal(-0.75, Y(ncDual, "O2401") - Y(nc, "O2401"), 3)
     End Sub
 
+    ''' <summary>Cylinder roughing cuts at the roughing feed after each plunge; an oscillating follower's centre cut is one
+    ''' toolpath, walked forward or back by the milling direction.</summary>
+    <Fact>
+    Public Sub CylinderRoughingFeedAndOscillatingCentreCutEitherWay()
+        Dim frm = NewPath(PathSurface.Cylinder)
+        Dim nc = ProcessNCFile(frm, "feed")
+        Assert.Equal(" F10.00", nc(Array.IndexOf(nc, "* Lower the Z axis into material") + 2))
+        objActivePath.Follower_Type = FollowerType.Oscillating
+        Dim Centre = Function(climb As enmMillDirection)
+                         objActivePath.objFabrication.d_Mill_Direction = climb
+                         Return ProcessNCFile(frm, "centre" & climb).SkipWhile(Function(l) l <> "O1100").Skip(1).TakeWhile(Function(l) l <> "M99") _
+                             .Select(Function(l) l.Substring(0, l.IndexOf(" A"))).ToArray
+                     End Function
+        Assert.Equal(Centre(enmMillDirection.Climb_Mill).Reverse, Centre(enmMillDirection.Conventional_Mill))
+    End Sub
+
+    ''' <summary>Passes arc into each wall and back out on true circles, an oscillating follower's on a cylinder as a dual disk
+    ''' path's: every arc of the main program starts and ends at two points of its circle, a wall's subprogram leaving the
+    ''' cutter where it began.</summary>
+    <Theory>
+    <InlineData(PathSurface.Cylinder, 0.0, enmCutSurface.Upper_or_Outer_Surface_Only, enmMillDirection.Climb_Mill)>
+    <InlineData(PathSurface.Cylinder, 0.0, enmCutSurface.Lower_or_Inner_Surface_Only, enmMillDirection.Climb_Mill)>
+    <InlineData(PathSurface.Cylinder, 1.5, enmCutSurface.Center_Upper_and_Lower_Surfaces, enmMillDirection.Conventional_Mill)>
+    <InlineData(PathSurface.Cylinder, 1.5, enmCutSurface.Lower_or_Inner_Surface_Only, enmMillDirection.Climb_Mill)>
+    <InlineData(PathSurface.Top, 1.5, enmCutSurface.Center_Upper_and_Lower_Surfaces, enmMillDirection.Climb_Mill)>
+    <InlineData(PathSurface.Top, 1.5, enmCutSurface.Lower_or_Inner_Surface_Only, enmMillDirection.Climb_Mill)>
+    Public Sub WallPassesArcInAndOutOnTheirCircles(surface As PathSurface, dblDualSeparation As Double, surfaces As enmCutSurface, climb As enmMillDirection)
+        Dim frm = NewPath(surface, dblDualSeparation)
+        If surface = PathSurface.Cylinder Then objActivePath.Follower_Type = FollowerType.Oscillating
+        With objActivePath.objFabrication
+            .a_Surfaces_to_Cut = surfaces : .d_Mill_Direction = climb
+            .intDepthCutsRoughing = 2 : .intDepthCutsFinishing = 2 : .intNumberofPassesFinishing = 2
+        End With
+        Dim W = Function(l As String, c As String) Val(Regex.Match(l, c & "(-?[\d.]+)").Groups(1).Value)
+        Dim x, y As Double
+        For Each l In ProcessNCFile(frm, "arcs" & surface & dblDualSeparation & surfaces).TakeWhile(Function(s) Not s.StartsWith("M30")).Where(Function(s) s.StartsWith("G"))
+            If Regex.IsMatch(l, "^G0[23] ") Then
+                Dim cx = x + W(l, "I"), cy = y + W(l, "J")
+                Dim r = Math.Sqrt((W(l, "X") - cx) ^ 2 + (W(l, "Y") - cy) ^ 2) - Math.Sqrt((x - cx) ^ 2 + (y - cy) ^ 2)
+                Assert.True(Math.Abs(r) < 0.001 AndAlso (W(l, "X") <> x OrElse W(l, "Y") <> y), l)
+            End If
+            If l.Contains("X") Then x = W(l, "X")
+            If l.Contains("Y") Then y = W(l, "Y")
+        Next
+    End Sub
+
     ''' <summary>Each controller's program start, main program end, last line, comments, subprogram label, call and return.</summary>
     <Theory>
     <InlineData(enmMachineController.Generic_G_Code, "%", "M30 (End of Program)", "M99", "* MACHINE CONTROLLER: Generic_G_Code", "O1100", "M98 P1100")>
