@@ -223,6 +223,30 @@ Public Class SegmentRuleTests
         Assert.Equal(Color.Yellow, back)
     End Sub
 
+    <Theory>
+    <InlineData(SegmentType.Polynomial_4567)>
+    <InlineData(SegmentType.Polynomial_8th_Power_fall)>
+    Public Sub JerkIsTheRateOfChangeOfAcceleration(ByVal t As SegmentType)
+        NewSegment(t)
+        Dim a(,) As Double = Table()
+        ' A quarter of the way in, the jerk column matches the acceleration column's change per second.
+        Dim i As Integer = a.GetUpperBound(1) \ 4
+        Dim dt As Double = (a(1, i + 1) - a(1, i)) / 360 * objActivePath.objBlank.dblCycleTime
+        Assert.InRange(a(11, i) / ((a(5, i + 1) - a(5, i - 1)) / (2 * dt)), 0.99, 1.01)
+    End Sub
+
+    <Fact>
+    Public Sub HarmonicAccelerationOnlySegmentEndsOnItsRise()
+        Dim frm As frmBraleNex = NewSegment(SegmentType.Harmonic)
+        frm.SegmentGrid(8, 0).Value = "0.2 Degree"
+        Edit(frm, Sub(d) Grid(Of Configure_n)(d).Motion = FullMotion.Acceleration_Only)
+        Dim a(,) As Double = Table()
+        Dim n As Integer = a.GetUpperBound(1)
+        ' The last step lands on the end angle, and the table ends on the full rise with a finite velocity and acceleration.
+        Assert.Equal(5, a(0, n), 6)
+        Assert.False(Double.IsNaN(a(4, n)) Or Double.IsNaN(a(5, n)))
+    End Sub
+
     <Fact>
     Public Sub BushingTablesGiveEachStyleItsTaperAndFlange()
         Dim b As New Bushing
