@@ -224,6 +224,59 @@ Public Class FabricationTests
         Next
     End Sub
 
+    ''' <summary>A linear path's roughing and finishing depth steps go down from the tool zero to the tool zero plus the path depth.</summary>
+    <Fact>
+    Public Sub LinearPathDepthStepsGoDownFromTheToolZeroToThePathDepth()
+        Dim frm = NewPath(PathSurface.Upper)
+        Dim fab = objActivePath.objFabrication
+        fab.intDepthCutsFinishing = 2
+        For Each cuts In {enmCuts.Rough_Cut_Only, enmCuts.Finish_and_Rough_Cuts}
+            fab.b_Cuts = cuts
+            Dim nc = ProcessNCFile(frm, "depths" & cuts)
+            Dim depths = nc.Where(Function(l) l.StartsWith("G01 " & fab.cncZ & "-")).Select(Function(l) Val(l.Substring(6))).ToArray
+            Dim dblBottom = fab.dblToolZeroAboveStockRoughing + objActivePath.dblPathDepth
+            Assert.All(depths, Sub(d) Assert.InRange(d, fab.dblToolZeroAboveStockRoughing, dblBottom + 0.0001))
+            Assert.Equal(dblBottom, depths.Max, 3)
+        Next
+    End Sub
+
+    ''' <summary>The centre subprogram of a dual translating disk path runs along the path centre line, as a single path's does.</summary>
+    <Fact>
+    Public Sub DualDiskPathCutsItsCentreAlongThePathCentreLine()
+        Dim frm = NewPath(PathSurface.Top)
+        objActivePath.objFabrication.a_Surfaces_to_Cut = enmCutSurface.Center_only
+        objActivePath.objFabrication.b_Cuts = enmCuts.Rough_Cut_Only
+        Dim nc = ProcessNCFile(frm, "centre")
+        objActivePath.dblDualFollowerSeparation = 1.5
+        Dim ncDual = ProcessNCFile(frm, "centredual")
+        Dim Centre = Function(lines As String()) lines.SkipWhile(Function(l) l <> "O1100").TakeWhile(Function(l) l <> "M99").ToArray
+        Assert.NotEmpty(Centre(nc))
+        Assert.Equal(Centre(nc), Centre(ncDual))
+    End Sub
+
+    ''' <summary>Disk finishing, single and dual path: the passes run at the finishing feed, and the cutter comes up out of the cut
+    ''' before it rapids to the start of the next pass.</summary>
+    <Theory>
+    <InlineData(0.0)>
+    <InlineData(1.5)>
+    Public Sub DiskFinishPassesRunAtTheFinishFeedAndComeUpBeforeTheNextStart(dblDualSeparation As Double)
+        Dim frm = NewPath(PathSurface.Top, dblDualSeparation)
+        Dim fab = objActivePath.objFabrication
+        fab.b_Cuts = enmCuts.Finish_Cut_Only
+        For Each surfaces In {enmCutSurface.Upper_or_Outer_Surface_Only, enmCutSurface.Lower_or_Inner_Surface_Only, enmCutSurface.Center_Upper_and_Lower_Surfaces}
+            fab.a_Surfaces_to_Cut = surfaces
+            Dim nc = ProcessNCFile(frm, "finish" & dblDualSeparation & surfaces)
+            Dim main = nc.Take(Array.FindIndex(nc, Function(l) l.StartsWith(fab.strNCEndOfProg))).ToArray
+            Assert.All(main.Where(Function(l) l.StartsWith(" F")), Sub(l) Assert.Equal(" F" & Format(fab.dblFeedRateFinishing, "#0.00"), l))
+            Dim blnUp = True
+            For Each l In main
+                If l.StartsWith(fab.strNCJump) Then blnUp = False
+                If l = fab(" " & fab.cncZ & "0.0") Then blnUp = True
+                If l.StartsWith(fab(" " & fab.cncX)) Then Assert.True(blnUp, surfaces.ToString & ": " & l)
+            Next
+        Next
+    End Sub
+
     ''' <summary>Each controller's program start, main program end, last line, comments, subprogram label, call and return.</summary>
     <Theory>
     <InlineData(enmMachineController.Generic_G_Code, "%", "M30 (End of Program)", "M99", "* MACHINE CONTROLLER: Generic_G_Code", "O1100", "M98 P1100")>
