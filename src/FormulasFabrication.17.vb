@@ -395,9 +395,8 @@ Partial Module FormulasFabrication
                Process_G_Code_Disk_DualFollower_Translating(stmWriter, myFab, myPath, CutSurface.Outside,
                                                             sngSingleOffset, .d_Mill_Direction, 2, db)
 
+               stmWriter.WriteLine(.strNCRET + .strNCEOB)
             End If
-
-            stmWriter.WriteLine(.strNCRET + .strNCEOB)
 
             If .a_Surfaces_to_Cut = enmCutSurface.Lower_or_Inner_Surface_Only Or .a_Surfaces_to_Cut = enmCutSurface.Center_Upper_and_Lower_Surfaces Then
 
