@@ -525,7 +525,7 @@ Partial Public Class frmBraleNex
                         ' shown.
                         System.Diagnostics.Process.Start(SaveFileDialog1.FileName)
                     Catch ex As Exception
-                        MessageBox.Show(ex.Message, "EvroRixSE", MessageBoxButtons.YesNo)
+                        MessageBox.Show(ex.Message, "EvroRixSE", MessageBoxButtons.OK)
                     End Try
                 End If
             End If
