@@ -173,6 +173,25 @@ Public Class CadTests
     End Sub
 
     <Fact>
+    Public Sub EditReloadReadsTheSpringRateAndTheCVVelocityBack()
+        Dim cam = NewCylinderCam(), frm = TestStart.MainWindow()
+        cam.colPaths(1).Spring_Rating = "12"
+        Dim seg As CamPathSegment = cam.colPaths(1).colSegments(1)
+        seg.enmMotionType = SegmentType.Constant_Velocity
+        seg.CV.dblVelocityCV = 16
+        Answering(Sub() Create.CreatCADPart(3))
+        ' With no cam open, Reload builds the cam from the part's properties.
+        colComponents.Clear()
+        frm.mnuFileNew.PerformClick()
+        frm.mnuCADEditModels.PerformClick()
+        Dim edit = BraleNex.My.MyProject.Forms.frmCadEditModels
+        Answering(Sub() edit.btnReload.PerformClick())
+        edit.Close()
+        Assert.Equal(12, objActiveComponent.colPaths(1).dblSpringRating)
+        Assert.Equal(16, objActiveComponent.colPaths(1).colSegments(1).CV.dblVelocityCV)
+    End Sub
+
+    <Fact>
     Public Sub InsertSegmentListWritesOneRowPerSegmentIntoTheDrawing()
         NewCylinderCam()
         CAD().Documents.Add("SolidEdge.DraftDocument")

@@ -103,6 +103,45 @@ Public Class SegmentTests
     End Sub
 
     <Fact>
+    Public Sub ConfigureShowsThePeaksOfTheChosenMotionAndCancelUndoesApply()
+        Dim frm As frmBraleNex = NewSegment(SegmentType.Cycloidal_Harmonic)
+        Dim seg As CamPathSegment = objActivePath.colSegments(1)
+        Dim vel As String = Nothing, acc As String = Nothing, applied As Integer
+        ' 3 in over 0.25 s with n = 2: the combined law peaks at 2 PI (n + 1) h / ((PI + 4n) t).
+        Edit(frm, Sub(d)
+                      Grid(Of Configure_n)(d).n = "2"
+                      vel = Grid(Of Configure_n)(d).Max_Velocity
+                  End Sub, False)
+        Assert.Equal(Format(2 * Math.PI * 3 * 3 / ((Math.PI + 8) * 0.25), "#0.00") & "in/sec", vel)
+        ' Acceleration only: the whole 0.25 s accelerates, a cycloidal peak of PI h / t^2.
+        frm.SegmentGrid(6, 0).Value = SegmentType.Cycloidal.ToString
+        Edit(frm, Sub(d)
+                      Grid(Of Configure_n)(d).Motion = FullMotion.Acceleration_Only
+                      acc = Grid(Of Configure_n)(d).Max_Positive_Acceleration
+                      CType(d.Controls.Find("btnApply", True)(0), Button).PerformClick()
+                      applied = seg.intFullMotion
+                  End Sub, False)
+        Assert.Equal(Format(Math.PI * 3 / 0.25 ^ 2, "#0.00") & "in/sec^2", acc)
+        Assert.Equal({FullMotion.Acceleration_Only, FullMotion.Full_Motion}, {CType(applied, FullMotion), CType(seg.intFullMotion, FullMotion)})
+    End Sub
+
+    <Fact>
+    Public Sub UserPointsOKKeepsEveryPointOfAFractionalBeta()
+        Dim frm As frmBraleNex = NewSegment(SegmentType.User_Points)
+        Dim seg As CamPathSegment = objActivePath.colSegments(1)
+        frm.SegmentGrid(8, 0).Value = "0.1 Degree"
+        frm.SegmentGrid(1, 0).Value = "2.3"
+        ' 2.3 deg at 0.1 deg is 23 steps, though 2.3 / 0.1 is just below 23: 24 points rising from 2 to 5.
+        ReDim seg.dblUserPoints(23)
+        For i As Integer = 0 To 23
+            seg.dblUserPoints(i) = Math.Round(2 + 3 * i / 23, 4)
+        Next
+        Dim before() As Double = CType(seg.dblUserPoints.Clone(), Double())
+        Edit(frm, Sub(d) Exit Sub)
+        Assert.Equal(before, seg.dblUserPoints)
+    End Sub
+
+    <Fact>
     Public Sub HubBushingStyleShapesTheBoreDrawnAndExported()
         Dim frm As frmBraleNex = NewSegment(SegmentType.Cycloidal)
         Dim cyl As CamBlankCylinder = objActivePath.objBlank
