@@ -949,6 +949,7 @@ Public Class frmChart
         Dim g As Graphics = Me.CreateGraphics()
         Dim LeftOffset As Integer = -3
         Dim TopOffset As Integer = -21   'Title bar offset
+        If m_Image IsNot Nothing Then m_Image.Dispose()
         m_Image = New Bitmap(Me.Width, Me.Height, g)
         Dim gr2 As Graphics = Graphics.FromImage(m_Image)
         Dim dc1 As IntPtr = g.GetHdc
@@ -956,6 +957,8 @@ Public Class frmChart
         GDI32.BitBlt(dc2, 0, 0, Me.Width, Me.Height, dc1, LeftOffset, TopOffset, 13369376)
         g.ReleaseHdc(dc1)
         gr2.ReleaseHdc(dc2)
+        g.Dispose()
+        gr2.Dispose()
     End Sub
     Private Sub mnuToolsPrintTheChart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsPrintTheChart.Click
         ' Captures before the page setup dialog opens, so the dialog is not in the image.
@@ -983,10 +986,11 @@ Public Class frmChart
         End With
         Try
             If (dlg.ShowDialog = DialogResult.OK) Then
-                ' Assigning the WithEvents field is what makes pd_PrintPage run. Only the printer
-                ' settings from the dialog are passed on.
+                ' Assigning the WithEvents field is what makes pd_PrintPage run. The printer and
+                ' page settings from the dialog are passed on.
                 pd = New Printing.PrintDocument()
                 pd.PrinterSettings = dlg.PrinterSettings
+                pd.DefaultPageSettings = dlg.PageSettings
                 pd.Print()
                 pd.Dispose()
             End If
@@ -1001,7 +1005,7 @@ Public Class frmChart
     ''' </summary>
     Private Sub mnuToolsCaptureTheChartWindowToAFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsCaptureTheChartWindowToAFile.Click
         CaptureForm1()
-        Clipboard.SetDataObject(m_Image)
+        Clipboard.SetDataObject(m_Image, True)
         Dim strFile As String
 
         ' Uses a fixed name, so each capture overwrites the previous file.
@@ -1014,13 +1018,13 @@ Public Class frmChart
     Private Sub mnuToolsCaptureTheChartWindowToTheClipBoard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsCaptureTheChartWindowToTheClipBoard.Click
         'save to the clipboard
         CaptureForm1()
-        Clipboard.SetDataObject(m_Image)
+        Clipboard.SetDataObject(m_Image, True)
         MessageBox.Show("The image was saved to the clipboard.", "EvroRixSE - Capture to clipboard")
     End Sub
 
     Private Sub mnuToolsCaptureTheChartWindowAndOpenInBitMapEditor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsCaptureTheChartWindowAndOpenInBitMapEditor.Click
         CaptureForm1()
-        Clipboard.SetDataObject(m_Image)
+        Clipboard.SetDataObject(m_Image, True)
 
         Dim strFile As String = System.IO.Path.Combine(Application.UserAppDataPath, "Save1.bmp")
         m_Image.Save(strFile, Imaging.ImageFormat.Bmp)
