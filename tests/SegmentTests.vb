@@ -210,6 +210,24 @@ Public Class SegmentRuleTests
     End Sub
 
     <Fact>
+    Public Sub OscillatingConstantVelocityTurnsTheArmAtItsSpeedAndEndsAtTheFullRise()
+        NewSegment(SegmentType.Constant_Velocity)
+        objActivePath.Follower_Type = FollowerType.Oscillating
+        Dim seg As CamPathSegment = objActivePath.colSegments(1)
+        Dim dblArm As Double = seg.dblEndArmAngle(objActivePath) - seg(objActivePath)
+        ' No ramps: the arm turns at its mean speed (rad/s) over the 90 deg (0.25 s) segment.
+        Dim a(,) As Double = Table()
+        Dim n As Integer = a.GetUpperBound(1)
+        Assert.Equal(dblArm * Math.PI / 180 / (90 / 360 * objActivePath.objBlank.dblCycleTime), a(4, n \ 2), 6)
+        ' An acceleration ramp and no deceleration ramp: the path still ends at the end offset.
+        seg.CV.dblAccelerationAngle = 20
+        seg.CV.dblAccelerationDisplacement = dblArm / 8
+        a = Table()
+        Assert.Equal(2, a(0, 0), 6)
+        Assert.Equal(5, a(0, n), 6)
+    End Sub
+
+    <Fact>
     Public Sub SymmetryDecidesTheRampsAndAnUnreachableVelocityIsRefused()
         Dim seg As CamPathSegment = SetCV(Sub(c) c.b_Velocity_of_CV = "16")
         Assert.Equal(seg.CV.dblAccelerationAngle, seg.CV.dblDecelerationAngle, 9)
