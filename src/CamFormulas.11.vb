@@ -337,8 +337,8 @@ Partial Module CamFormulas
             Select Case myPath.Path_Surface
                 Case PathSurface.Cylinder.ToString  'cylindrical
                     If blnForFab Then
-                        ' For fabrication the diameter grows by 0.1 times the blank's Inch factor.
-                        psngBlankRadius = Math.PI * (dblBlankDiameter + (0.1 * o.Inch)) * (o.dblRPM / 60)
+                        ' For fabrication the diameter grows by 0.1 times the path's Inch factor.
+                        psngBlankRadius = Math.PI * (dblBlankDiameter + (0.1 * myPath.Inch)) * (o.dblRPM / 60)
                     Else
                         psngBlankRadius = (Math.PI * (dblBlankDiameter - dblPathDepth)) * (o.dblRPM / 60)
                     End If
