@@ -287,9 +287,7 @@ Public Class SegmentRuleTests
         NewSegment(t)
         Dim a(,) As Double = Table()
         ' A quarter of the way in, the jerk column matches the acceleration column's change per second.
-        Dim i As Integer = a.GetUpperBound(1) \ 4
-        Dim dt As Double = (a(1, i + 1) - a(1, i)) / 360 * objActivePath.objBlank.dblCycleTime
-        Assert.InRange(a(11, i) / ((a(5, i + 1) - a(5, i - 1)) / (2 * dt)), 0.99, 1.01)
+        Assert.InRange(JerkRatio(a, a.GetUpperBound(1) \ 4), 0.99, 1.01)
     End Sub
 
     <Fact>
@@ -302,6 +300,45 @@ Public Class SegmentRuleTests
         ' The last step lands on the end angle, and the table ends on the full rise with a finite velocity and acceleration.
         Assert.Equal(5, a(0, n), 6)
         Assert.False(Double.IsNaN(a(4, n)) Or Double.IsNaN(a(5, n)))
+    End Sub
+
+    ''' <summary>Jerk (row 11) over the rate of change of acceleration (row 5) at column i, by central difference in the table's own time.</summary>
+    Private Shared Function JerkRatio(ByVal a As Double(,), ByVal i As Integer) As Double
+        Dim dt As Double = (a(1, i + 1) - a(1, i - 1)) / 360 * objActivePath.objBlank.dblCycleTime
+        Return a(11, i) / ((a(5, i + 1) - a(5, i - 1)) / dt)
+    End Function
+
+    <Fact>
+    Public Sub JerkIsTheRateOfChangeOfAccelerationInTerminalAndConstantVelocityLaws()
+        ' Cycloidal terminal velocity, in the law after the 10 in/s stretch.
+        Dim frm As frmBraleNex = NewSegment(SegmentType.Terminal_Velocity)
+        Edit(frm, Sub(d) Grid(Of ConfigureTV)(d).d_Velocity_of_TV = "10")
+        Dim a(,) As Double = Table()
+        Assert.InRange(JerkRatio(a, a.GetUpperBound(1) - 5), 0.99, 1.01)
+        ' Harmonic-cycloidal constant velocity, halfway through the harmonic acceleration ramp.
+        Dim seg As CamPathSegment = SetCV(Sub(c)
+                                              c.a_Accel_Decel_Type = ConfigureCV.MotionType.Harmonic_Cycloidal
+                                              c.b_Velocity_of_CV = "16"
+                                          End Sub)
+        Assert.InRange(JerkRatio(Table(), CInt(seg.CV.dblAccelerationAngle) \ 2), 0.99, 1.01)
+    End Sub
+
+    <Fact>
+    Public Sub TruncatedSegmentAtTwoDegreeStepsKeepsThePointsBetweenItsCuts()
+        Dim frm As frmBraleNex = NewSegment(SegmentType.Cycloidal)
+        objActivePath.Path_Segments_Continuous = False
+        frm.SegmentGrid(8, 0).Value = "2.0 Degrees"
+        Edit(frm, Sub(d)
+                      Grid(Of Configure_n)(d).Start_Truncation_by_Angle = "10"
+                      Grid(Of Configure_n)(d).End_Truncation_by_Angle = "10"
+                  End Sub)
+        Dim seg As CamPathSegment = objActivePath.colSegments(1)
+        Dim a(,) As Double = Table(), dBt(,) As Double = Nothing
+        Assert.Equal(45, a.GetUpperBound(1))
+        CamFormulas.CalcOffsets(objActivePath.objBlank, objActivePath, seg, a, dBt, 0, objActivePath.dblOffset, True)
+        ' 10 deg off each end of 0-90 deg at 2 deg steps keeps points 5 to 40 (10 to 80 deg).
+        Assert.Equal(35, dBt.GetUpperBound(0))
+        Assert.Equal({a(0, 5), a(0, 40)}, {dBt(0, 1), dBt(35, 1)})
     End Sub
 
     <Fact>
