@@ -476,7 +476,7 @@ Public Class DocumentTests
 
     <Fact>
     Public Sub LegacyFilesConvertOnlyCylindricalAndRibbonCams()
-        Dim lines = {"EvroRix", "optCamType=2", "txtStartAngle=0", "txtEndAngle=360", "cboMotion=Cycloidal"}
+        Dim lines = {"EvroRix", "optCamType=2", "txtStartAngle=0", "txtEndAngle=360", "cboMotion=Dwell"}
         Assert.Equal("Top", frm.OpenEvroRixCyl(lines, "ribbon", "Top").colPaths(1).Path_Surface)
         Assert.Null(frm.OpenEvroRixCyl({"EvroRix", "optCamType=1"}, "empty", "Cylinder"))
         File.WriteAllLines(F("disk.ctt"), {"EvroRix", "optCamType=3", "txtStartAngle=0"})
