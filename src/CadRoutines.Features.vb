@@ -61,34 +61,20 @@ Partial Module CadRoutines
                     End Try
                 End If
             Else
-                ' This branch runs when the lookup above gave no base model. It picks the side
-                ' from the depths. The other branch picks the side in the same way.
-                If objBaseModel Is Nothing Then
-                    Dim objDoc As SolidEdgePart.PartDocument = objPart
-                    ' Two slots are declared, but only element 0 is set, and the count passed is
-                    ' 1.
-                    Dim aryProfiles(1) As Object
-                    aryProfiles(0) = objSketch
-                    If dblDepth1 = 0 And dblDepth2 = 0 Then
-                        objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igSymmetric, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
-                    ElseIf dblDepth1 <> 0 And dblDepth2 <> 0 Then
-                        objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igSymmetric, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
-                    ElseIf dblDepth1 <> 0 Then
-                        objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igRight, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
-                    ElseIf dblDepth2 <> 0 Then
-                        objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igLeft, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
-                    End If
-                Else
-                    Dim objDoc As SolidEdgePart.PartDocument = objPart
-                    Dim aryProfiles(1) As Object
-                    aryProfiles(0) = objSketch
-                    If dblDepth1 <> 0 And dblDepth2 = 0 Then
-                        objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igRight, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
-                    ElseIf dblDepth2 <> 0 And dblDepth1 = 0 Then
-                        objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igLeft, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
-                    Else
-                        objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igSymmetric, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
-                    End If
+                ' A protrusion picks the side from the depths, with or without a base model.
+                Dim objDoc As SolidEdgePart.PartDocument = objPart
+                ' Two slots are declared, but only element 0 is set, and the count passed is
+                ' 1.
+                Dim aryProfiles(1) As Object
+                aryProfiles(0) = objSketch
+                If dblDepth1 = 0 And dblDepth2 = 0 Then
+                    objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igSymmetric, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
+                ElseIf dblDepth1 <> 0 And dblDepth2 <> 0 Then
+                    objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igSymmetric, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
+                ElseIf dblDepth1 <> 0 Then
+                    objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igRight, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
+                ElseIf dblDepth2 <> 0 Then
+                    objExtrude = objDoc.Models.AddFiniteExtrudedProtrusion(1, aryProfiles, SolidEdgePart.FeaturePropertyConstants.igLeft, (dblDepth1 + dblDepth2) * mUnits + 0.000001)
                 End If
             End If
 
