@@ -277,8 +277,6 @@ Partial Module CamFormulas
                 ' centre line is done.
                 If blnCreatingModel = True Then
                     myRadius = (myBlankCylinder.dblBlankDiameter / 2 + 0.1 * myBlankCylinder.Inch) * sngConvertInchToMM
-                    myUpperPathRadius = (myPath.dblBlankDiameterUpper(blnCreatingModel) / 2) + 0.1 * myBlankCylinder.Inch
-                    myLowerPathRadius = (myPath.dblBlankDiameterLower(blnCreatingModel) / 2) + 0.1 * myBlankCylinder.Inch
                     myX = 0
                 End If
 
