@@ -219,8 +219,6 @@ Partial Public Class frmBraleNex
             strIn = " Length:" & Format(hyp * robot.INCH, robot.strDecimals) & robot.LengthUnits & " Angle:" & Format(dblAngle, "0.000")
             ToolStripStatusLabel1.Text = strCartesianCoordinates & "   " & strIn
             ControlPaint.DrawReversibleLine(m_pntMouseDown, MousePosition, Color.Green)
-            theGraphics.Dispose()
-            myCodes.Dispose()
 
         ElseIf colComponents.Count = 0 Then
             Exit Sub
@@ -372,7 +370,6 @@ Partial Public Class frmBraleNex
                 End If
             End If
 
-            theGraphics.Dispose()
             ToolTip1.SetToolTip(picScreen, "")
         End If
         Finally
