@@ -12,7 +12,7 @@ Partial Public Class frmBraleNex
 
         'Purpose:   Read a evrorix file into memory
 
-        Dim formatter As SoapFormatter = New SoapFormatter(Nothing, New Runtime.Serialization.StreamingContext(Runtime.Serialization.StreamingContextStates.File))
+        Dim formatter As SoapFormatter = New SoapFormatter(Nothing, New Runtime.Serialization.StreamingContext(Runtime.Serialization.StreamingContextStates.File)) With {.Binder = New CamFileBinder}
         Dim objReadDevice As Object
         Dim obj As Object = Nothing
 

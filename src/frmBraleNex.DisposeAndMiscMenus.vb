@@ -97,7 +97,7 @@ Partial Public Class frmBraleNex
         OpenFileDialog1.Title = "Add Path"
 
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            objSFI = New System.Runtime.Serialization.Formatters.Soap.SoapFormatter(Nothing, New System.Runtime.Serialization.StreamingContext(System.Runtime.Serialization.StreamingContextStates.File))
+            objSFI = New System.Runtime.Serialization.Formatters.Soap.SoapFormatter(Nothing, New System.Runtime.Serialization.StreamingContext(System.Runtime.Serialization.StreamingContextStates.File)) With {.Binder = New CamFileBinder}
             objStream = Nothing
 
             Dim objStreamIn1 As New System.IO.FileStream(OpenFileDialog1.FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)

@@ -441,7 +441,7 @@ Partial Public Class frmBraleNex
     End Sub
 
     Public Sub OpenAssembly(ByVal strPath As String)
-        Dim objStreamB As SoapFormatter = New SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
+        Dim objStreamB As SoapFormatter = New SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File)) With {.Binder = New CamFileBinder}
         Dim VarStream As FileStream = New FileStream(strPath, FileMode.Open, FileAccess.Read)
         Dim X As Integer
         Dim objData As Object

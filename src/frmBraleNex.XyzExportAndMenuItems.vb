@@ -371,7 +371,7 @@ Partial Public Class frmBraleNex
             Handles mnuFabricationOpenSavedFabrication.Click
         Dim objFabrication As Fabrication
         Dim objSelectedObject As Object = grdData.SelectedObject
-        Dim myFormatter As New System.Runtime.Serialization.Formatters.Soap.SoapFormatter
+        Dim myFormatter As New System.Runtime.Serialization.Formatters.Soap.SoapFormatter With {.Binder = New CamFileBinder}
 
         If TypeOf (objSelectedObject) Is Fabrication = False Then _
             MessageBox.Show(
