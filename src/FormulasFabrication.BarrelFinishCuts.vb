@@ -265,10 +265,11 @@ Partial Module FormulasFabrication
 
                                 'Now cut the lower surface from 0,0,0
                                 stmWriter.WriteLine(.strNCCommentStart & "RAISE THE CUTTER TO MOVE TO THE LOWER SURFACE" & .strNCCommentEnd & .strNCEOB)
-                                ' Z goes to 0.0 before the rapid X move below, so the cutter
-                                ' leaves the groove before traversing. This Z word is written
-                                ' without signZ.
-                                stmWriter.WriteLine("G00 " & .cncZ & "0.0" & .strNCEOB)
+                                ' Z goes to 0.0, the tool zero, or above the blank when Z is
+                                ' measured from the rotary axis, before the rapid X move below,
+                                ' so the cutter leaves the groove before traversing. This Z word
+                                ' is written without signZ.
+                                stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockFinishing, "#0.0000"), "0.0") & .strNCEOB)
 
                                 '****************************************************************
                                 'Start at the innermost radius on a "BOTTOM" path face
@@ -378,13 +379,13 @@ Partial Module FormulasFabrication
                                 sngXOffset = CSng(-(sngX2 - sngX1) / 2)
                                 sngYOffset = CSng((sngY2 - sngY1) / 2)
 
-                                stmWriter.WriteLine(myFab.cncX & Format(sngX2, "#0.0000") & " " & myFab.cncY & Format(sngY2, "#0.0000") & " " & myFab.cncI & Format(sngXOffset, "#0.0000") & " " & myFab.cncJ & Format(sngYOffset, "#0.0000") & .strNCEOB)
+                                stmWriter.WriteLine(myFab.cncX & Format(sngX1, "#0.0000") & " " & myFab.cncY & Format(sngY2, "#0.0000") & " " & myFab.cncI & Format(sngXOffset, "#0.0000") & " " & myFab.cncJ & Format(sngYOffset, "#0.0000") & .strNCEOB)
 
                                 stmWriter.WriteLine(.strNCCommentStart & "RAISE THE CUTTER" & .strNCCommentEnd & .strNCEOB)
                                 ' Only this case raises the cutter at the end of each offset pass,
-                                ' so the next pass's G01 at the top of the loop feeds down from Z
-                                ' 0.0. The other cases stay at depth between passes.
-                                stmWriter.WriteLine("G00 " & .cncZ & "0.0" & .strNCEOB)
+                                ' so the next pass's G01 at the top of the loop feeds down from
+                                ' there. The other cases stay at depth between passes.
+                                stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockFinishing, "#0.0000"), "0.0") & .strNCEOB)
 
                             Case enmCutSurface.Upper_or_Outer_Surface_Only
 

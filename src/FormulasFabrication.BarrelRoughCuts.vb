@@ -105,8 +105,8 @@ Partial Module FormulasFabrication
                             stmWriter.WriteLine(.strNCCommentStart & " CUT THE CENTER OF THE PATH" & .strNCCommentEnd & .strNCEOB)
                             stmWriter.WriteLine(.strNCJump & .strRoughCutCenter() & .strNCEOB)
                             ' For centre-only cuts in the dual follower branch, each pass ends
-                            ' with a rapid retract to Z0.
-                            stmWriter.WriteLine("G00 " & .cncZ & "0.0" & .strNCEOB)
+                            ' with a rapid retract to Z0, or above the blank from the rotary axis.
+                            stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockRoughing, "#0.0000"), "0.0") & .strNCEOB)
                         Case enmCutSurface.Center_Upper_and_Lower_Surfaces 'Center, Upper and Lower Contour
                             'Lower the Z axis to the new depth
                             stmWriter.WriteLine(.strNCCommentStart & "Lower the " & .cncZ & " axis" & .strNCCommentEnd & .strNCEOB)
@@ -207,8 +207,8 @@ Partial Module FormulasFabrication
                             stmWriter.WriteLine(.cncX & Format(CSng(sngToX - sngAxisTranslationOffset), "#0.0000") & " " & .cncY & Format(sngToY, "#0.0000") & " " & .cncI & Format(sngI, "#0.0000") & " " & .cncJ & Format(sngJ, "#0.0000") & .strNCEOB)
                             '*** BRING MILL CUTTER UP TO PATH POSITION ***
                             stmWriter.WriteLine(.strNCCommentStart & "RAISE THE CUTTER TO MOVE TO THE LOWER SURFACE" & .strNCCommentEnd & .strNCEOB)
-                            'Make G00 Code to Raise Mill Cutter up to Z0 - Position
-                            stmWriter.WriteLine("G00 " & .cncZ & "0.0" & .strNCEOB)
+                            'Make G00 Code to Raise Mill Cutter up to Z0 - Position, or above the blank from the rotary axis
+                            stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockRoughing, "#0.0000"), "0.0") & .strNCEOB)
                             'Rapid the MIll Cutter to the center of the arc on the Backside of track
                             If myClimb = enmMillDirection.Climb_Mill Then
                                 ' The lower surface starts at the same path end as the upper
@@ -291,11 +291,11 @@ Partial Module FormulasFabrication
                             sngToY = CSng(myPath.dblTranslatingOffset)
                             sngI = -(sngToX - sngFromX) / 2
                             sngJ = (sngToY - sngFromY) / 2
-                            stmWriter.WriteLine(myFab.cncX & Format(sngToX, "#0.0000") & " " & myFab.cncY & Format(sngToY, "#0.0000") & " " & myFab.cncI & Format(sngI, "#0.0000") & " " & myFab.cncJ & Format(sngJ, "#0.0000") & .strNCEOB)
+                            stmWriter.WriteLine(myFab.cncX & Format(sngFromX, "#0.0000") & " " & myFab.cncY & Format(sngToY, "#0.0000") & " " & myFab.cncI & Format(sngI, "#0.0000") & " " & myFab.cncJ & Format(sngJ, "#0.0000") & .strNCEOB)
                             '*** BRING MILL CUTTER UP TO PATH POSITION ***
                             stmWriter.WriteLine(.strNCCommentStart & "RAISE THE CUTTER" & .strNCCommentEnd & .strNCEOB)
-                            'Make G00 Code to Raise Mill Cutter up to Z0 - Position
-                            stmWriter.WriteLine("G00 " & .cncZ & "0.0" & .strNCEOB)
+                            'Make G00 Code to Raise Mill Cutter up to Z0 - Position, or above the blank from the rotary axis
+                            stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockRoughing, "#0.0000"), "0.0") & .strNCEOB)
                         ' Repeats the lower half of the combined case: rapid to the shifted lower
                         ' start, rapid down, plunge, arc in, contour, arc out, then retract to Z0.
                         Case enmCutSurface.Lower_or_Inner_Surface_Only  'Lower Only Contour
@@ -372,11 +372,11 @@ Partial Module FormulasFabrication
                             sngToY = CSng(myPath.dblTranslatingOffset)
                             sngI = -(sngToX - sngFromX) / 2
                             sngJ = (sngToY - sngFromY) / 2
-                            stmWriter.WriteLine(myFab.cncX & Format(sngToX, "#0.0000") & " " & myFab.cncY & Format(sngToY, "#0.0000") & " " & myFab.cncI & Format(sngI, "#0.0000") & " " & myFab.cncJ & Format(sngJ, "#0.0000") & .strNCEOB)
+                            stmWriter.WriteLine(myFab.cncX & Format(sngFromX, "#0.0000") & " " & myFab.cncY & Format(sngToY, "#0.0000") & " " & myFab.cncI & Format(sngI, "#0.0000") & " " & myFab.cncJ & Format(sngJ, "#0.0000") & .strNCEOB)
                             '*** BRING MILL CUTTER UP TO PATH POSITION ***
                             stmWriter.WriteLine(.strNCCommentStart & "RAISE THE CUTTER" & .strNCCommentEnd & .strNCEOB)
-                            'Make G00 Code to Raise Mill Cutter up to Z0 - Position
-                            stmWriter.WriteLine("G00 " & .cncZ & "0.0" & .strNCEOB)
+                            'Make G00 Code to Raise Mill Cutter up to Z0 - Position, or above the blank from the rotary axis
+                            stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockRoughing, "#0.0000"), "0.0") & .strNCEOB)
                         ' Mirrors the lower-only case on the upper side, with the approach X
                         ' shifted by minus half the separation.
                         Case enmCutSurface.Upper_or_Outer_Surface_Only
@@ -490,8 +490,8 @@ Partial Module FormulasFabrication
                                 Format(sngToY, "#0.0000") & " " & .cncI & Format(sngI, "#0.0000") & " " & .cncJ & Format(sngJ, "#0.0000") & .strNCEOB)
                             '*** BRING MILL CUTTER UP TO PATH POSITION ***
                             stmWriter.WriteLine(.strNCCommentStart & "RAISE THE CUTTER" & .strNCCommentEnd & .strNCEOB)
-                            'Make G00 Code to Raise Mill Cutter up to Z0 - Position
-                            stmWriter.WriteLine("G00 " & .cncZ & "0.0" & .strNCEOB)
+                            'Make G00 Code to Raise Mill Cutter up to Z0 - Position, or above the blank from the rotary axis
+                            stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockRoughing, "#0.0000"), "0.0") & .strNCEOB)
                     End Select
                 Next lngCount1
             Else 'Normal Barrel Cam code is here

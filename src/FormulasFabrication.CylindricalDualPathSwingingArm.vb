@@ -422,12 +422,12 @@ Partial Module FormulasFabrication
                             'Move the cutter out.
                             If myBlank.Direction_Rotation = DirectionRotational.CounterClockWise Then
                                 stmWriter.WriteLine(.strLinePreString & myFab(" " & myFab.cncA & "+") & Format(cntSeg.dblStartAngle, "#0.0000") & .strNCEOB)
-                                stmWriter.WriteLine(.strLinePreString & myFab(" " & myFab.cncX) & Format(cntSeg.dblStartOffset - sngClearance, "#0.0000") & .strNCEOB)
+                                stmWriter.WriteLine(.strLinePreString & myFab(" " & myFab.cncX) & Format(cntSeg.dblStartOffset + sngClearance, "#0.0000") & .strNCEOB)
                                 stmWriter.WriteLine(.strLinePreString & myFab(" " & myFab.cncY) & Format(y, "#0.0000"))
                                 dblDistRemainingFromCenter = cntSeg.dblStartOffset
                             Else
                                 stmWriter.WriteLine(.strLinePreString & myFab(" " & myFab.cncA & "+") & Format(cntSegLast.dblEndAngle, "#0.0000") & .strNCEOB)
-                                stmWriter.WriteLine(.strLinePreString & myFab(" " & myFab.cncX) & Format(cntSegLast.dblEndOffset - sngClearance, "#0.0000") & .strNCEOB)
+                                stmWriter.WriteLine(.strLinePreString & myFab(" " & myFab.cncX) & Format(cntSegLast.dblEndOffset + sngClearance, "#0.0000") & .strNCEOB)
                                 stmWriter.WriteLine(.strLinePreString & myFab(" " & myFab.cncY) & Format(y, "#0.0000"))
                                 dblDistRemainingFromCenter = cntSegLast.dblEndOffset
                             End If

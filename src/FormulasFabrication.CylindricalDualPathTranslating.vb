@@ -78,10 +78,9 @@ GetCutterFit:
         End If
 
         ' a_Surfaces_to_Cut is read as a Boolean here, so the fit check is skipped when its enum
-        ' value is zero. Only the rough-only and finish-only choices are tested against the
-        ' roughing diameter.
+        ' value is zero. Only the choices that rough are tested against the roughing diameter.
         If myFab.a_Surfaces_to_Cut Then
-            If myFab.b_Cuts = enmCuts.Finish_Cut_Only Or myFab.b_Cuts = enmCuts.Rough_Cut_Only Then
+            If myFab.b_Cuts = enmCuts.Finish_and_Rough_Cuts Or myFab.b_Cuts = enmCuts.Rough_Cut_Only Then
                 If myFab.dblToolDiameterRoughing > dblMaxToolDiameterRoughing Then
                     MsgBox("The cutter specified For roughing Is larger than the rough cut path width. RCPW=: " & dblMaxToolDiameterRoughing, MsgBoxStyle.Information)
                     ' Aborting here happens before the header, so nothing of this program reaches

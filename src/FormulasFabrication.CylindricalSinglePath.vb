@@ -607,8 +607,8 @@ Partial Module FormulasFabrication
                 dblCenterCutOffset = myPath.dblTranslatingOffset
             End If
 
-            ' The finishing positioning follows the same table as roughing except for Center_only
-            ' climb milling, which here always starts at the first segment.
+            ' The finishing positioning follows the same table as roughing, so the finisher starts
+            ' at the same end as the rougher.
             If myFab.d_Mill_Direction = enmMillDirection.Climb_Mill Then
                 Select Case myFab.a_Surfaces_to_Cut
                     Case enmCutSurface.Center_only
@@ -618,10 +618,10 @@ Partial Module FormulasFabrication
                             stmWriter.WriteLine(myFab.strLinePreString & myFab(" " & myFab.cncY) & Format(dblCenterCutOffset, "#0.0000"))
                             dblOffsetsUpOrDown = objPathSegment.dblStartOffset
                         Else
-                            stmWriter.WriteLine(myFab.strLinePreString & myFab(" " & myFab.cncA & "-") & Format(objPathSegment.dblStartAngle, "#0.0000") & myFab.strNCEOB)
-                            stmWriter.WriteLine(myFab.strLinePreString & myFab(" " & myFab.cncX) & Format(objPathSegment.dblStartOffset, "#0.0000") & myFab.strNCEOB)
+                            stmWriter.WriteLine(myFab.strLinePreString & myFab(" " & myFab.cncA & "-") & Format(objLastPathSegment.dblEndAngle, "#0.0000") & myFab.strNCEOB)
+                            stmWriter.WriteLine(myFab.strLinePreString & myFab(" " & myFab.cncX) & Format(objLastPathSegment.dblEndOffset, "#0.0000") & myFab.strNCEOB)
                             stmWriter.WriteLine(myFab.strLinePreString & myFab(" " & myFab.cncY) & Format(dblCenterCutOffset, "#0.0000"))
-                            dblOffsetsUpOrDown = objPathSegment.dblStartOffset
+                            dblOffsetsUpOrDown = objLastPathSegment.dblEndOffset
                         End If
                     Case enmCutSurface.Center_Upper_and_Lower_Surfaces
                         If myBlank.Direction_Rotation = DirectionRotational.CounterClockWise Then
@@ -674,8 +674,6 @@ Partial Module FormulasFabrication
                             stmWriter.WriteLine(myFab.strLinePreString & myFab(" " & myFab.cncY) & Format(dblCenterCutOffset, "#0.0000"))
                             dblOffsetsUpOrDown = objPathSegment.dblStartOffset
                         End If
-                    ' In the clockwise branch below, dblOffsetsUpOrDown is not assigned. It keeps
-                    ' the value from the roughing block, or zero in a finish-only program.
                     Case enmCutSurface.Center_Upper_and_Lower_Surfaces
                         If myBlank.Direction_Rotation = DirectionRotational.CounterClockWise Then
                             stmWriter.WriteLine(myFab.strLinePreString & myFab(" " & myFab.cncA & "-") & Format(objLastPathSegment.dblEndAngle, "#0.0000") & myFab.strNCEOB)
@@ -686,6 +684,7 @@ Partial Module FormulasFabrication
                             stmWriter.WriteLine(myFab.strLinePreString & myFab(" " & myFab.cncA & "-") & Format(objPathSegment.dblStartAngle, "#0.0000") & myFab.strNCEOB)
                             stmWriter.WriteLine(myFab.strLinePreString & myFab(" " & myFab.cncX) & Format(objPathSegment.dblStartOffset, "#0.0000") & myFab.strNCEOB)
                             stmWriter.WriteLine(myFab.strLinePreString & myFab(" " & myFab.cncY) & Format(dblCenterCutOffset, "#0.0000"))
+                            dblOffsetsUpOrDown = objPathSegment.dblStartOffset
                         End If
                     Case enmCutSurface.Lower_or_Inner_Surface_Only
                         If myBlank.Direction_Rotation = DirectionRotational.CounterClockWise Then

@@ -34,7 +34,7 @@ Partial Module FormulasFabrication
 
       ' colSegments is indexed from 1 here.
       oSegment = myPath.colSegments(1)
-      dblBlankDiameter = myBlank.dblBlankHeight
+      dblBlankDiameter = myBlank.dblBlankDiameter
       dblBlankHeight = myBlank.dblBlankHeight
       ' Spaces are stripped because this name is appended directly to the Heidenhain
       ' end-of-program block.

@@ -236,9 +236,9 @@ Partial Module FormulasFabrication
                 'Now write out the roughing cut at the end of the file:
 
                 Select Case .b_Cuts
-                    ' Finish_and_Rough_Cuts writes no rough sections here. Rough_Cut_Only and
-                    ' Finish_Cut_Only both take the Else branch.
-                    Case enmCuts.Finish_and_Rough_Cuts
+                    ' Finish_Cut_Only writes no rough sections here. Rough_Cut_Only and
+                    ' Finish_and_Rough_Cuts both take the Else branch.
+                    Case enmCuts.Finish_Cut_Only
                         'do nothing
                         'Let Finction cuts for roughing also
                     Case Else
@@ -578,7 +578,7 @@ Partial Module FormulasFabrication
         End Try
     End Sub
 
-    Public Sub ExtractFromGCode(strInput As String, ByRef X As Single, ByRef Y As Single, ByRef Z As Single, A As Single, ByRef I As Single, ByRef J As Single, mirrorX As Integer, mirrorY As Integer, mirrorA As Integer, ByRef blnMoveX As Boolean, ByRef blnMoveY As Boolean, ByRef blnMoveZ As Boolean, ByRef blnMoveA As Boolean)
+    Public Sub ExtractFromGCode(strInput As String, ByRef X As Single, ByRef Y As Single, ByRef Z As Single, ByRef A As Single, ByRef I As Single, ByRef J As Single, mirrorX As Integer, mirrorY As Integer, mirrorA As Integer, ByRef blnMoveX As Boolean, ByRef blnMoveY As Boolean, ByRef blnMoveZ As Boolean, ByRef blnMoveA As Boolean)
 
         Dim intPos As Integer
         Dim intStartPos As Integer
@@ -629,8 +629,7 @@ Partial Module FormulasFabrication
                     intEndPos = intPos
                 End If
             Next
-            ' A is not mirrored. It is passed ByVal, so the value read here does not reach the
-            ' caller.
+            ' A is not mirrored.
             A = CSng(Val(Mid(strInput, intStartPos + 1, (intPos - intStartPos - 1))))
             blnMoveA = True
         End If

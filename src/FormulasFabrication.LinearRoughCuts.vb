@@ -39,9 +39,9 @@ Partial Module FormulasFabrication
         dblCurrentCutDepth = (myPath.objFabrication.dblToolZeroAboveStockRoughing - myPath.objFabrication.dblRapidToAboveStockRoughing)
 
         With myFab
-            ' Nothing is written when the cut mode is Finish_and_Rough_Cuts. The loop writes
+            ' Nothing is written when the cut mode is Finish_Cut_Only. The loop writes
             ' nothing when intDepthCutsRoughing is zero or less.
-            If .b_Cuts <> enmCuts.Finish_and_Rough_Cuts Then
+            If .b_Cuts <> enmCuts.Finish_Cut_Only Then
 
                 'Move the cutter to the center of the path
                 For longCount = 1 To .intDepthCutsRoughing

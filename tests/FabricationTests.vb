@@ -277,6 +277,99 @@ Public Class FabricationTests
         Next
     End Sub
 
+    ''' <summary>A linear path roughs and finishes as the cut choice says: rough and finish cuts write the roughing subprograms and
+    ''' the finishing ones, finish cuts only the finishing ones.</summary>
+    <Fact>
+    Public Sub LinearPathRoughsAndFinishesAsTheCutChoiceSays()
+        Dim frm = NewPath(PathSurface.Upper)
+        Dim fab = objActivePath.objFabrication
+        Dim Labels = Function(cuts As enmCuts)
+                         fab.b_Cuts = cuts
+                         Return CallsAndLabels(ProcessNCFile(frm, "cuts" & cuts), fab)(1).OrderBy(Function(l) l).ToArray
+                     End Function
+        Dim rough = Labels(enmCuts.Rough_Cut_Only), finish = Labels(enmCuts.Finish_Cut_Only)
+        Assert.NotEmpty(rough)
+        Assert.Empty(rough.Intersect(finish))
+        Assert.Equal(rough.Concat(finish).OrderBy(Function(l) l), Labels(enmCuts.Finish_and_Rough_Cuts))
+    End Sub
+
+    ''' <summary>A dual cylinder path with Z measured from the rotary axis: every rapid in Z stays above the blank, and the cutter
+    ''' arcs out of the lower wall back to the point it arced in from.</summary>
+    <Fact>
+    Public Sub DualCylinderPathFromTheRotaryAxisRetractsAboveTheBlankAndArcsOutOfTheLowerWall()
+        Dim frm = NewPath(PathSurface.Cylinder, 1.5)
+        Dim fab = objActivePath.objFabrication
+        fab.a_Surfaces_to_Cut = enmCutSurface.Center_Upper_and_Lower_Surfaces
+        fab.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves = True
+        Dim nc = ProcessNCFile(frm, "rotaryzero")
+        Dim W = Function(l As String, c As String) Val(Regex.Match(l, c & "(-?[\d.]+)").Groups(1).Value)
+        Assert.All(nc.Where(Function(l) l.StartsWith("G00 " & fab.cncZ)), Sub(l) Assert.True(W(l, fab.cncZ) > CType(objActiveComponent, CamBlankCylinder).dblBlankDiameter / 2, l))
+        Dim outs = nc.Select(Function(l, i) i).Where(Function(i) nc(i).Contains("ARC THE CUTTER OUT OF THE LOWER SURFACE")).ToArray
+        Assert.NotEmpty(outs)
+        For Each i In outs
+            Dim iIn = Array.FindLastIndex(nc, i, Function(l) Regex.IsMatch(l, "^G0[23] "))
+            Assert.Equal(W(nc.Take(iIn).Last(Function(l) l.StartsWith("G00 " & fab.cncX)), fab.cncX), W(nc(i + 1), fab.cncX))
+        Next
+    End Sub
+
+    ''' <summary>An oscillating cylinder path's finisher starts at the end of the path where the rougher starts, and finishes the same
+    ''' way whether or not the program roughs first.</summary>
+    <Theory>
+    <InlineData(enmMillDirection.Climb_Mill, enmCutSurface.Center_only)>
+    <InlineData(enmMillDirection.Conventional_Mill, enmCutSurface.Center_Upper_and_Lower_Surfaces)>
+    Public Sub OscillatingFinisherStartsWhereTheRougherStarts(climb As enmMillDirection, surfaces As enmCutSurface)
+        Dim frm = NewPath(PathSurface.Cylinder)
+        objActivePath.Follower_Type = FollowerType.Oscillating
+        CType(objActiveComponent, CamBlankCylinder).Direction_Rotation = DirectionRotational.ClockWise
+        Dim fab = objActivePath.objFabrication
+        fab.d_Mill_Direction = climb : fab.a_Surfaces_to_Cut = surfaces
+        Dim Program = Function(cuts As enmCuts)
+                          fab.b_Cuts = cuts
+                          Return ProcessNCFile(frm, "start" & climb & surfaces & cuts)
+                      End Function
+        Dim both = Program(enmCuts.Finish_and_Rough_Cuts), finish = Program(enmCuts.Finish_Cut_Only)
+        Dim starts = both.Select(Function(l, i) i).Where(Function(i) both(i).EndsWith("MOVE THE CUTTER TO THE CENTER OF THE START OF PATH")) _
+            .Select(Function(i) String.Join(" ", both.Skip(i + 1).Take(3))).ToArray
+        Assert.Equal(2, starts.Length)
+        Assert.Equal(starts(0), starts(1))
+        Dim Finishing = Function(nc As String()) nc.SkipWhile(Function(l) Not l.Contains("TOOL CHANGE, FINISH CUTTER")).TakeWhile(Function(l) Not l.StartsWith("M30"))
+        Assert.Equal(Finishing(both), Finishing(finish))
+    End Sub
+
+    ''' <summary>A dual oscillating cylinder path's lower wall: the rougher starts where the finisher does, on the lower follower's side.</summary>
+    <Fact>
+    Public Sub DualOscillatingLowerWallRoughingStartsWhereFinishingStarts()
+        Dim frm = NewPath(PathSurface.Cylinder, 1.5)
+        objActivePath.Follower_Type = FollowerType.Oscillating
+        Dim fab = objActivePath.objFabrication
+        fab.d_Mill_Direction = enmMillDirection.Conventional_Mill : fab.a_Surfaces_to_Cut = enmCutSurface.Lower_or_Inner_Surface_Only
+        Dim nc = ProcessNCFile(frm, "dualoscillatinglower")
+        Dim FirstX = Function(strTool As String) nc.SkipWhile(Function(l) Not l.Contains(strTool)).First(Function(l) l.StartsWith("G00 " & fab.cncX))
+        Assert.Equal(FirstX("TOOL CHANGE, FINISH CUTTER"), FirstX("TOOL CHANGE, ROUGH CUTTER"))
+    End Sub
+
+    ''' <summary>A dual cylinder path refuses a rougher too wide for the rough cut only when the program roughs.</summary>
+    <Fact>
+    Public Sub DualCylinderPathRefusesATooWideRougherOnlyWhenItRoughs()
+        Dim frm = NewPath(PathSurface.Cylinder, 1.5)
+        Dim fab = objActivePath.objFabrication
+        fab.dblToolDiameterRoughing = objActivePath.dblPathWidth
+        AnswerMessage(DialogResult.OK)
+        fab.b_Cuts = enmCuts.Finish_Cut_Only
+        Assert.NotEmpty(ProcessNCFile(frm, "widefinish"))
+        fab.b_Cuts = enmCuts.Finish_and_Rough_Cuts
+        Assert.Empty(ProcessNCFile(frm, "wideboth"))
+    End Sub
+
+    ''' <summary>A line of G-code gives each axis word it holds, the rotary one too, and marks that axis as moved.</summary>
+    <Fact>
+    Public Sub ExtractFromGCodeReadsEveryAxisWordOfALine()
+        Dim x, y, z, a, i, j As Single, blnX, blnY, blnZ, blnA As Boolean
+        FormulasFabrication.ExtractFromGCode("G01 X1.25 A30.5", x, y, z, a, i, j, -1, 1, 1, blnX, blnY, blnZ, blnA)
+        Assert.Equal({-1.25F, 30.5F}, {x, a})
+        Assert.Equal({True, False, True}, {blnX, blnY, blnA})
+    End Sub
+
     ''' <summary>Each controller's program start, main program end, last line, comments, subprogram label, call and return.</summary>
     <Theory>
     <InlineData(enmMachineController.Generic_G_Code, "%", "M30 (End of Program)", "M99", "* MACHINE CONTROLLER: Generic_G_Code", "O1100", "M98 P1100")>
