@@ -56,9 +56,8 @@ Partial Module CadRoutines
                 Y = myArray(i * 2 + 1)
                 ' A point closer than 0.0001 (after scaling) to the last kept point is skipped.
                 ' Example: with mUnits 0.0254, (1, 1) then (1, 1.002) are 0.0000508 apart, so the
-                ' second is dropped. kLast and jLast start at 0, so a first point that close to
-                ' the origin is skipped as well.
-                If Length(kLast, jLast, X, Y) * mUnits < 0.0001 Then
+                ' second is dropped. The first point is always kept.
+                If NMaxKey >= 0 And Length(kLast, jLast, X, Y) * mUnits < 0.0001 Then
                     ' Leaves the count unchanged, so the skipped point takes no slot in maxKey.
                     NMaxKey = NMaxKey + 1 - 1
                 Else

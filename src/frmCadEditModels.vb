@@ -1085,7 +1085,11 @@ Public Class frmCadEditModels
                                     StatusStrip1.Refresh()
                                     ProcessCustomInfoComponent(objActiveComponent, CADDoc, "", "", "UPDATE")
                                 End If
+                            Else
+                                Return False
                             End If
+                        Else
+                            Return False
                         End If
                     Else
                         Return False

@@ -192,6 +192,22 @@ Public Class CadTests
     End Sub
 
     <Fact>
+    Public Sub EditReloadOfAPartThatNamesNoCamAddsNoCam()
+        NewCylinderCam()
+        Dim frm = TestStart.MainWindow()
+        Answering(Sub() Create.CreatCADPart(3))
+        CAD().ActiveDocument.Properties("Custom")("ProductType").Value = ""
+        colComponents.Clear()
+        frm.mnuFileNew.PerformClick()
+        frm.mnuCADEditModels.PerformClick()
+        Dim edit = BraleNex.My.MyProject.Forms.frmCadEditModels
+        Answering(Sub() edit.btnReload.PerformClick())
+        Assert.False(edit.btnUpdateCAD.Enabled)
+        edit.Close()
+        Assert.Equal(0, colComponents.Count)
+    End Sub
+
+    <Fact>
     Public Sub InsertSegmentListWritesOneRowPerSegmentIntoTheDrawing()
         NewCylinderCam()
         CAD().Documents.Add("SolidEdge.DraftDocument")
