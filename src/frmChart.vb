@@ -594,7 +594,7 @@ Public Class frmChart
     ''' Starts a corner drag in pic1 (Displacement or LAYOUT only), or grabs the slider.
     ''' </summary>
     Private Sub pic1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pic1.MouseDown
-        If cboPic1.SelectedIndex = 9 Or cboPic1.SelectedIndex = 0 Then
+        If (cboPic1.SelectedIndex = 9 Or cboPic1.SelectedIndex = 0) AndAlso m_sngMarkers IsNot Nothing Then
             'indicate which marker point is selected
             Dim intI As Short
             ' The loop does not stop at the first hit. Every marker under the cursor adds to a

@@ -226,6 +226,14 @@ Public Class DrawTests
         Next
         drag(3, 3)
         chart.Close()
+        ' Opened with no path, chart 1 has no corners: a press there drags nothing.
+        Default1.colComponents.Clear()
+        frm.mnuFileNew.PerformClick()
+        Assert.Equal({"EvroRixSE"}, Answering(Sub() frm.tlsStandardOpenChartWindow.PerformClick()))
+        Application.DoEvents()
+        chart = BraleNex.My.MyProject.Forms.frmChart
+        drag(567, 40)
+        chart.Close()
     End Sub
 
     <Fact>
