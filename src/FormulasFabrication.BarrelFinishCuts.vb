@@ -61,6 +61,9 @@ Partial Module FormulasFabrication
         ' CType throws unless the blank is a CamBlankCylinder, so this routine only serves
         ' cylindrical blanks.
         Dim myBlank As CamBlankCylinder = CType(myPath.objBlank, CamBlankCylinder)
+        ' The raise between passes goes to the tool zero, or above the blank when Z is measured from
+        ' the rotary axis.
+        Dim strRaiseZ As String = If(myFab.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + myFab.dblToolZeroAboveStockFinishing, "#0.0000"), "0.0")
 
         'Take a value of half the dual follower separation for use when dual followers
         'are being used.
@@ -269,7 +272,7 @@ Partial Module FormulasFabrication
                                 ' measured from the rotary axis, before the rapid X move below,
                                 ' so the cutter leaves the groove before traversing. This Z word
                                 ' is written without signZ.
-                                stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockFinishing, "#0.0000"), "0.0") & .strNCEOB)
+                                stmWriter.WriteLine("G00 " & .cncZ & strRaiseZ & .strNCEOB)
 
                                 '****************************************************************
                                 'Start at the innermost radius on a "BOTTOM" path face
@@ -385,7 +388,7 @@ Partial Module FormulasFabrication
                                 ' Only this case raises the cutter at the end of each offset pass,
                                 ' so the next pass's G01 at the top of the loop feeds down from
                                 ' there. The other cases stay at depth between passes.
-                                stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockFinishing, "#0.0000"), "0.0") & .strNCEOB)
+                                stmWriter.WriteLine("G00 " & .cncZ & strRaiseZ & .strNCEOB)
 
                             Case enmCutSurface.Upper_or_Outer_Surface_Only
 

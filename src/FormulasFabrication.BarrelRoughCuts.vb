@@ -61,6 +61,9 @@ Partial Module FormulasFabrication
         Dim lngConjunctExit As Integer = CInt(dblBuffer2Array.Length / 16 - 1)
         ' Throws an InvalidCastException if the path's blank is not a CamBlankCylinder.
         Dim myBlank As CamBlankCylinder = CType(myPath.objBlank, CamBlankCylinder)
+        ' The raise between passes goes to the tool zero, or above the blank when Z is measured from
+        ' the rotary axis.
+        Dim strRaiseZ As String = If(myFab.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + myFab.dblToolZeroAboveStockRoughing, "#0.0000"), "0.0")
         ' Half the follower separation. The dual follower code subtracts it from the upper-surface
         ' X and adds it to the lower-surface X. A separation of 1.0 gives 0.5, so a column value
         ' of 2.0 becomes 1.5 for the upper surface and 2.5 for the lower.
@@ -106,7 +109,7 @@ Partial Module FormulasFabrication
                             stmWriter.WriteLine(.strNCJump & .strRoughCutCenter() & .strNCEOB)
                             ' For centre-only cuts in the dual follower branch, each pass ends
                             ' with a rapid retract to Z0, or above the blank from the rotary axis.
-                            stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockRoughing, "#0.0000"), "0.0") & .strNCEOB)
+                            stmWriter.WriteLine("G00 " & .cncZ & strRaiseZ & .strNCEOB)
                         Case enmCutSurface.Center_Upper_and_Lower_Surfaces 'Center, Upper and Lower Contour
                             'Lower the Z axis to the new depth
                             stmWriter.WriteLine(.strNCCommentStart & "Lower the " & .cncZ & " axis" & .strNCCommentEnd & .strNCEOB)
@@ -208,7 +211,7 @@ Partial Module FormulasFabrication
                             '*** BRING MILL CUTTER UP TO PATH POSITION ***
                             stmWriter.WriteLine(.strNCCommentStart & "RAISE THE CUTTER TO MOVE TO THE LOWER SURFACE" & .strNCCommentEnd & .strNCEOB)
                             'Make G00 Code to Raise Mill Cutter up to Z0 - Position, or above the blank from the rotary axis
-                            stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockRoughing, "#0.0000"), "0.0") & .strNCEOB)
+                            stmWriter.WriteLine("G00 " & .cncZ & strRaiseZ & .strNCEOB)
                             'Rapid the MIll Cutter to the center of the arc on the Backside of track
                             If myClimb = enmMillDirection.Climb_Mill Then
                                 ' The lower surface starts at the same path end as the upper
@@ -295,7 +298,7 @@ Partial Module FormulasFabrication
                             '*** BRING MILL CUTTER UP TO PATH POSITION ***
                             stmWriter.WriteLine(.strNCCommentStart & "RAISE THE CUTTER" & .strNCCommentEnd & .strNCEOB)
                             'Make G00 Code to Raise Mill Cutter up to Z0 - Position, or above the blank from the rotary axis
-                            stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockRoughing, "#0.0000"), "0.0") & .strNCEOB)
+                            stmWriter.WriteLine("G00 " & .cncZ & strRaiseZ & .strNCEOB)
                         ' Repeats the lower half of the combined case: rapid to the shifted lower
                         ' start, rapid down, plunge, arc in, contour, arc out, then retract to Z0.
                         Case enmCutSurface.Lower_or_Inner_Surface_Only  'Lower Only Contour
@@ -376,7 +379,7 @@ Partial Module FormulasFabrication
                             '*** BRING MILL CUTTER UP TO PATH POSITION ***
                             stmWriter.WriteLine(.strNCCommentStart & "RAISE THE CUTTER" & .strNCCommentEnd & .strNCEOB)
                             'Make G00 Code to Raise Mill Cutter up to Z0 - Position, or above the blank from the rotary axis
-                            stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockRoughing, "#0.0000"), "0.0") & .strNCEOB)
+                            stmWriter.WriteLine("G00 " & .cncZ & strRaiseZ & .strNCEOB)
                         ' Mirrors the lower-only case on the upper side, with the approach X
                         ' shifted by minus half the separation.
                         Case enmCutSurface.Upper_or_Outer_Surface_Only
@@ -491,7 +494,7 @@ Partial Module FormulasFabrication
                             '*** BRING MILL CUTTER UP TO PATH POSITION ***
                             stmWriter.WriteLine(.strNCCommentStart & "RAISE THE CUTTER" & .strNCCommentEnd & .strNCEOB)
                             'Make G00 Code to Raise Mill Cutter up to Z0 - Position, or above the blank from the rotary axis
-                            stmWriter.WriteLine("G00 " & .cncZ & If(.i_Rotary_Axis_Is_Machine_Zero_for_Depth_Moves, Format(myBlank.dblBlankDiameter / 2 + .dblToolZeroAboveStockRoughing, "#0.0000"), "0.0") & .strNCEOB)
+                            stmWriter.WriteLine("G00 " & .cncZ & strRaiseZ & .strNCEOB)
                     End Select
                 Next lngCount1
             Else 'Normal Barrel Cam code is here
