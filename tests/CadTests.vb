@@ -139,6 +139,17 @@ Public Class CadTests
         Assert.Equal(offset, cam.colPaths(1).colSegments(1).dblEndOffset)
     End Sub
 
+    <Fact>
+    Public Sub ASketchSplineThatStartsAtTheOriginKeepsItsFirstPoint()
+        NewCylinderCam()
+        Dim col As New Collection
+        col.Add(New SplineCI With {.DB = New Double() {0, 0, 1, 0.5, 2, 0}})
+        Dim part = CAD().Documents.Add("SolidEdge.PartDocument")
+        Dim log As String = Path.Combine(Path.GetTempPath(), "SolidEdge-stand-in.log"), before As Integer = File.ReadAllLines(log).Length
+        DrawSketch(part, col, PartFeaturesALL.PlanesCI.Front, Nothing, Nothing, "Spline", Nothing, 1)
+        Assert.Contains(File.ReadAllLines(log).Skip(before), Function(l) l.Contains("BSplineCurves2d.AddByPoints(4, 3, {0, 0, 1, 0.5, 2, 0})"))
+    End Sub
+
     ''' <summary>A cylinder cam created in CAD, the Edit CAD Models window opened from the CAD menu and linked, segment 2's end offset changed in the segment grid.</summary>
     Private Shared Function EditedCylinderPath() As frmCadEditModels
         NewCylinderCam()
