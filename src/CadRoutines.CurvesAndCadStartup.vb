@@ -271,8 +271,13 @@ Partial Module CadRoutines
 
         Static objCAD As SolidEdgeFramework.Application = Nothing
         ' This Static local hides the module-level objCAD of the same name and keeps its value
-        ' between calls. Once a connection is cached, it is returned without checking that the
-        ' application is still running.
+        ' between calls. A cached connection that no longer answers, because the user closed the
+        ' application, is dropped so that the lines below connect again.
+        Try
+            If Not objCAD Is Nothing Then objCAD.Version.ToString()
+        Catch exp As Exception
+            objCAD = Nothing
+        End Try
         If objCAD Is Nothing Then
             Try
                 objCAD = Marshal.GetActiveObject("SolidEdge.Application")
@@ -287,11 +292,10 @@ Partial Module CadRoutines
         End If
 
         If Not objCAD Is Nothing Then
-            ' Both sides are strings, so this is a character-by-character text comparison, not a
-            ' numeric one. The first three characters of the Solid Edge Version string are
+            ' The number in the first three characters of the Solid Edge Version string is
             ' compared with this assembly's minor version number. Clearing objCAD here makes the
             ' Static cache empty, so the next call tries to connect again.
-            If Left$(objCAD.Version, 3) > My.Application.Info.Version.Minor.ToString Then
+            If Val(Left$(objCAD.Version, 3)) > My.Application.Info.Version.Minor Then
                 MsgBox("This version of BraleNexSE is not compatible with this version of Solid Edge.", MsgBoxStyle.Critical)
                 objCAD = Nothing
             End If

@@ -235,15 +235,16 @@ Partial Module CamFormulas
         sngTVStartArmAngle = mySegment.TV.dblTVStartArmAngle
         sngTVEndOffset = mySegment.TV.dblTVEndOffset
         sngTVEndArmAngle = mySegment.TV.dblTVEndArmAngle
-        ' From here the loop walks in 1-degree steps. The column count above was sized from the
-        ' segment's own step increment. The value below starts as half the path depth.
+        ' From here dblInc is 1 in the formulas, while the loop walks the segment's own step
+        ' increment, the one the column count above was sized from. The value below starts as
+        ' half the path depth.
         dblInc = 1
         dblRPMFirstDerivative = (dblPitchRadius / (1 + dblInc))
 
         ' The loop reuses dblDeltaAngle as the current cam angle, so the segment span is read from
         ' dblTotalSAAngle from here on. The bounds are evaluated once, and the epsilon keeps the
         ' end angle inside the loop.
-        For dblDeltaAngle = dblStartAngle To dblEndAngle + 0.00001 Step dblInc
+        For dblDeltaAngle = dblStartAngle To dblEndAngle + 0.00001 Step mySegment.GetStepInc
             ' This divides by the absolute current angle. At angle 0 the Double division gives
             ' infinity rather than an exception, and later divisions by sngTime then yield 0.
             sngTime = dblTotalSAAngle / dblDeltaAngle * (objBlank.dblRPM / 360 * Physics.dblConvtoRAD)
@@ -555,7 +556,7 @@ Partial Module CamFormulas
             Next
         Else
             ' Finer precision gives more points: 100, 80, 60, 40 or 20 steps across the rise, with
-            ' columns 0 to N.
+            ' columns 0 to N. Five and ten degrees take 20 steps as two degrees do.
             Select Case mySegment.enmPrecision
                 Case enmPrecision.Degree_0neTenth
                     dblOffsetIncrement = dblTotalRise / 100
@@ -573,9 +574,11 @@ Partial Module CamFormulas
                     dblOffsetIncrement = dblTotalRise / 20
                     ReDim SegmentArray(13, 20)
                 Case enmPrecision.Degree_Five
-
+                    dblOffsetIncrement = dblTotalRise / 20
+                    ReDim SegmentArray(13, 20)
                 Case enmPrecision.Degree_Ten
-
+                    dblOffsetIncrement = dblTotalRise / 20
+                    ReDim SegmentArray(13, 20)
             End Select
 
             ' A step of rise/N plus the epsilon gives N+1 points, matching the N+1 columns

@@ -440,7 +440,7 @@ Partial Module FormulasFabrication
                                 sngXOffset = CSng((sngX2 - sngX1) / 2)
                                 sngYOffset = CSng((sngY2 - sngY1) / 2)
 
-                                stmWriter.WriteLine(.cncX & Format(sngX2, "#0.0000") & " " & .cncY & Format(sngY2, "#0.0000") & " " & .cncI & Format(sngXOffset, "#0.0000") & " " & .cncJ & Format(sngYOffset, "#0.0000") & .strNCEOB)
+                                stmWriter.WriteLine(.cncX & Format(sngX2 - sngOneHalfDual, "#0.0000") & " " & .cncY & Format(sngY2, "#0.0000") & " " & .cncI & Format(sngXOffset, "#0.0000") & " " & .cncJ & Format(sngYOffset, "#0.0000") & .strNCEOB)
 
                                 'Now cut the upper surface back to 0,0
                                 stmWriter.WriteLine(.strNCCommentStart & "FINISH CUT THE UPPER SURFACE" & .strNCCommentEnd & .strNCEOB)
@@ -495,7 +495,7 @@ Partial Module FormulasFabrication
                                 sngXOffset = CSng((sngX2 - sngX1) / 2)
                                 sngYOffset = CSng((sngY2 - sngY1) / 2)
 
-                                stmWriter.WriteLine(.cncX & Format(sngX2, "#0.0000") & " " & .cncY & Format(sngY2, "#0.0000") & " " & .cncI & Format(sngXOffset, "#0.0000") & " " & .cncJ & Format(sngYOffset, "#0.0000") & .strNCEOB)
+                                stmWriter.WriteLine(.cncX & Format(sngX2 - sngOneHalfDual, "#0.0000") & " " & .cncY & Format(sngY2, "#0.0000") & " " & .cncI & Format(sngXOffset, "#0.0000") & " " & .cncJ & Format(sngYOffset, "#0.0000") & .strNCEOB)
 
                             Case enmCutSurface.Lower_or_Inner_Surface_Only
 
@@ -554,7 +554,7 @@ Partial Module FormulasFabrication
                                 sngXOffset = CSng((sngX2 - sngX1) / 2)
                                 sngYOffset = CSng((sngY2 - sngY1) / 2)
 
-                                stmWriter.WriteLine(.cncX & Format(sngX2, "#0.0000") & " " & .cncY & Format(sngY2, "#0.0000") & " " & .cncI & Format(sngXOffset, "#0.0000") & " " & .cncJ & Format(sngYOffset, "#0.0000") & .strNCEOB)
+                                stmWriter.WriteLine(.cncX & Format(sngX2 + sngOneHalfDual, "#0.0000") & " " & .cncY & Format(sngY2, "#0.0000") & " " & .cncI & Format(sngXOffset, "#0.0000") & " " & .cncJ & Format(sngYOffset, "#0.0000") & .strNCEOB)
                                 stmWriter.WriteLine(.strNCCommentStart & "FINISH CUT THE LOWER SURFACE" & .strNCCommentEnd & .strNCEOB)
                                 stmWriter.WriteLine(.strNCJump & .strFinishCutLowerSurface(intpass.ToString) & .strNCEOB)
                                 stmWriter.WriteLine(.strNCCommentStart & "ARC THE CUTTER OUT OF THE LOWER CUT BACK TO 0,0,0" & .strNCCommentEnd & .strNCEOB)
@@ -604,7 +604,7 @@ Partial Module FormulasFabrication
                                 sngXOffset = CSng((sngX2 - sngX1) / 2)
                                 sngYOffset = CSng((sngY2 - sngY1) / 2)
 
-                                stmWriter.WriteLine(.cncX & Format(sngX2, "#0.0000") & " " & .cncY & Format(sngY2, "#0.0000") & " " & .cncI & Format(sngXOffset, "#0.0000") & " " & .cncJ & Format(sngYOffset, "#0.0000") & .strNCEOB)
+                                stmWriter.WriteLine(.cncX & Format(sngX2 + sngOneHalfDual, "#0.0000") & " " & .cncY & Format(sngY2, "#0.0000") & " " & .cncI & Format(sngXOffset, "#0.0000") & " " & .cncJ & Format(sngYOffset, "#0.0000") & .strNCEOB)
 
                         End Select 'End select for Cut surfaces loop
 

@@ -70,10 +70,9 @@ Partial Module FormulasFabrication
         If myFab.dblToolDiameterRoughing > (sngRadiusOfPath / 2) Then
             blnDoFinishPass = True
         End If
-        ' The cutter-width check runs only for a single cut mode, so
-        ' Finish_and_Rough_Cuts is never checked. The Exit Sub happens before this method writes
-        ' anything, so the stream holds nothing from it.
-            If myFab.b_Cuts = enmCuts.Finish_Cut_Only Or myFab.b_Cuts = enmCuts.Rough_Cut_Only Then
+        ' The cutter-width check runs only for the cut modes that rough. The Exit Sub happens
+        ' before this method writes anything, so the stream holds nothing from it.
+            If myFab.b_Cuts = enmCuts.Finish_and_Rough_Cuts Or myFab.b_Cuts = enmCuts.Rough_Cut_Only Then
                 If myFab.dblToolDiameterRoughing > sngRadiusOfPath Then
                     MsgBox("The cutter specified for roughing is larger than the rough cut path width. RCPW=:" & sngRadiusOfPath, MsgBoxStyle.Information)
                     Exit Sub

@@ -143,7 +143,7 @@ Public Class Simulation
     ' number; the rest of the line less the comment end is returned, Nothing when no line has the comment.
     Private Function CutterComment(ByVal strName As String) As String
         Dim strIdentifier As String
-        Dim sint As Short
+        Dim sint As Integer
         myFab.a_Machine_Controller = MachineController
         strIdentifier = myFab.strNCCommentStart & strName
         For sint = 0 To m_strNCFile.Length - 1
@@ -183,7 +183,7 @@ Public Class Simulation
                 Dim strMachineGeneric As String = "MACHINE CONTROLLER: Generic_G_Code"
                 Dim strMachineMazak As String = "MACHINE CONTROLLER: MAZAK"
                 Dim strMachineHeidenhain As String = "MACHINE CONTROLLER: Heidenhain"
-                For sint As Short = 0 To m_strNCFile.Length - 1
+                For sint As Integer = 0 To m_strNCFile.Length - 1
                     ' InStr matches the marker anywhere in a line, and the first line holding any
                     ' of the markers decides.
                     If InStr(m_strNCFile(sint), strMachineCNC) <> 0 Then

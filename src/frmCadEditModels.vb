@@ -1149,9 +1149,9 @@ Public Class frmCadEditModels
                 ' 0-based and colPaths is 1-based, hence intPath + 1.
                 Dim intChangePaths(intPathSegsOld.Length - 1) As Integer
                 For intPath As Int16 = 0 To intPathSegsOld.Length - 1
-                    ' The count check guards the colPaths(intPath + 1) read when the component has
-                    ' no paths.
-                    If objActiveComponent.colPaths.count > 0 Then
+                    ' The count check guards the colPaths(intPath + 1) read when the component holds
+                    ' fewer paths than the part records.
+                    If objActiveComponent.colPaths.count > intPath Then
                         Dim objPathCI As CamPath = objActiveComponent.colPaths(intPath + 1)
                         intChangePaths(intPath) = objPathCI.colSegments.Count - intPathSegsOld(intPath)
                     End If
@@ -1220,6 +1220,8 @@ Public Class frmCadEditModels
                     Next objExtrude
                     intSegmentIndex = 0
                 Next objPathCI
+            ElseIf TypeOf objActiveComponent Is CamBlankCube Then
+                objPartCI = CType(objActiveComponent, CamBlankCube).PartCAD
             End If
 
             'Create paths
@@ -1415,9 +1417,9 @@ Public Class frmCadEditModels
         sOut.sngZ = sIn.sngZ
         Dim objCS As CamPathSegment
         Dim objPT As CamPath
-        ' sOut.colPaths is not cleared first, so its existing paths stay and the copies are added
-        ' after them. Only each path's name is carried over; other CamPath fields keep the
-        ' constructor's values.
+        ' sOut.colPaths is cleared first, so only the copies stay. Only each path's name is
+        ' carried over; other CamPath fields keep the constructor's values.
+        sOut.colPaths.Clear()
         For Each objPT In sIn.colPaths
             Dim objPath As New CamPath(objPT.strName)
             sOut.colPaths.Add(objPath, Nothing, Nothing, Nothing)

@@ -304,6 +304,7 @@ Public Class frmChart
                 g.DrawLine(objAPen, X1, Y1, X2, Y2)
             Else
                 CamFormulas.GetSegmentData(objActivePath, objSeg, sngCamDataCalculated, objSeg.enmPrecision, 0, True, False)
+                If sngCamDataCalculated Is Nothing Then Continue For
                 For intP = 0 To (sngCamDataCalculated.Length / 14) - 2
                     If intGraphDisplay = 0 Then
                         If objActivePath.Follower_Type = FollowerType.Oscillating Then
@@ -313,7 +314,7 @@ Public Class frmChart
                                     ' point is that value / 10 degrees after the segment start
                                     ' angle.
                                     X1 = (((objSeg.dblStartAngle + (intP * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
-                                    X2 = (((objSeg.dblStartAngle + (((intP) + objSeg.enmPrecision.GetHashCode / 10) * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
+                                    X2 = (((objSeg.dblStartAngle + ((intP + 1) * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
                                     Y1 = (-sngCamDataCalculated(intGraphDisplay, intP) * intYscale) + OffsetY
                                     Y2 = (-sngCamDataCalculated(intGraphDisplay, intP + 1) * intYscale) + OffsetY
                                 Case Options.OscillatingCamOutput.Arm_Angle_Degrees
@@ -337,7 +338,7 @@ Public Class frmChart
                                     If (intGraphDisplay = 6 Or intGraphDisplay = 7 Or intGraphDisplay = 9 Or intGraphDisplay = 10) Then X1 = X2
                                     'X axis
                                     X1 = (((objSeg.dblStartAngle + (intP * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
-                                    X2 = (((objSeg.dblStartAngle + (((intP) + objSeg.enmPrecision.GetHashCode / 10) * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
+                                    X2 = (((objSeg.dblStartAngle + ((intP + 1) * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
 
                                 Case Options.OscillatingCamOutput.Arm_Angle_Radians
                                     Dim dblY1 As Double = sngCamDataCalculated(0, intP)
@@ -356,7 +357,7 @@ Public Class frmChart
                                     If (intGraphDisplay = 6 Or intGraphDisplay = 7 Or intGraphDisplay = 9 Or intGraphDisplay = 10) Then X1 = X2
                                     'X axis
                                     X1 = (((objSeg.dblStartAngle + (intP * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
-                                    X2 = (((objSeg.dblStartAngle + (((intP) + objSeg.enmPrecision.GetHashCode / 10) * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
+                                    X2 = (((objSeg.dblStartAngle + ((intP + 1) * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
 
                                 Case Options.OscillatingCamOutput.Reaction_Arm
                                     Dim dblY1 As Double = sngCamDataCalculated(0, intP)
@@ -377,7 +378,7 @@ Public Class frmChart
                                     If (intGraphDisplay = 6 Or intGraphDisplay = 7 Or intGraphDisplay = 9 Or intGraphDisplay = 10) Then X1 = X2
                                     'X axis
                                     X1 = (((objSeg.dblStartAngle + (intP * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
-                                    X2 = (((objSeg.dblStartAngle + (((intP) + objSeg.enmPrecision.GetHashCode / 10) * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
+                                    X2 = (((objSeg.dblStartAngle + ((intP + 1) * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
                                     ' Only the reaction-arm case resets NaN or infinite Y values
                                     ' to 0, which puts those points at the zero line.
                                     If Double.IsNaN(Y1) Then
@@ -395,7 +396,7 @@ Public Class frmChart
                             End Select
                         Else
                             X1 = (((objSeg.dblStartAngle + (intP * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
-                            X2 = (((objSeg.dblStartAngle + (((intP) + objSeg.enmPrecision.GetHashCode / 10) * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
+                            X2 = (((objSeg.dblStartAngle + ((intP + 1) * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
                             ' Translating followers, and oscillating ones with Follower output,
                             ' plot the data row directly, with the same dblCF used in the range
                             ' pass.
@@ -404,7 +405,7 @@ Public Class frmChart
                         End If
                     Else
                         X1 = (((objSeg.dblStartAngle + (intP * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
-                        X2 = (((objSeg.dblStartAngle + (((intP) + objSeg.enmPrecision.GetHashCode / 10) * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
+                        X2 = (((objSeg.dblStartAngle + ((intP + 1) * objSeg.enmPrecision.GetHashCode / 10)) - sngCamPathStartAngle) * intXscale) + OffsetX
                         Y1 = ((-sngCamDataCalculated(intGraphDisplay, intP) / dblCF) * intYscale) + OffsetY
                         Y2 = ((-sngCamDataCalculated(intGraphDisplay, intP + 1) / dblCF) * intYscale) + OffsetY
                     End If
@@ -709,10 +710,10 @@ Public Class frmChart
             If intY > 64 Then intY = 64
 
             'convert the graph position to angle and offset
-            Dim dblOffset As Double = Math.Round(((intX - OffsetX) / 480) * 360, 0)
-            ' dblOffset comes from X and is written to angles, always on a 0-360 scale regardless
-            ' of the path span. dblAngle comes from Y and is written to offsets. For example, X
-            ' 207 gives round(120/480 x 360) = 90, and Y 31 with a 22 px scale gives 1.5.
+            Dim dblOffset As Double = Math.Round((intX - OffsetX) / m_sngDragXscale, 0) + objActivePath.colSegments.Item(1).dblStartAngle
+            ' dblOffset comes from X and is written to angles, on the path's own span from its
+            ' first start angle. dblAngle comes from Y and is written to offsets. For example, X
+            ' 207 on a 0-360 path gives round(120/1.333) = 90, and Y 31 with a 22 px scale gives 1.5.
             Dim dblAngle As Double = ((OffsetY - intY) / m_sngDragYscale)
             If Formulas.IsEven(m_intMarkerActive) Then
                 If m_intMouseMarkerDownL = 1 Or m_intMouseMarkerDownM = 1 Then objSeg.dblStartAngle = dblOffset 'this is the start angle

@@ -174,6 +174,42 @@ Public Class CadTests
         Assert.Contains(File.ReadAllLines(log).Skip(before), Function(l) l.Contains("KeyPointCurves.AddEx") And l.Contains(endPoint))
     End Sub
 
+    ''' <summary>A cube cam with two paths created in CAD; then one path is removed and a segment added to the other.</summary>
+    <Fact>
+    Public Sub EditUpdateOfACubeThatLostAPathAndGainedASegment()
+        NewCylinderCam()
+        Dim frm As frmBraleNex = TestStart.MainWindow()
+        colComponents.Clear()
+        frm.AddBlank(False)
+        frm.InsertPath(PathSurface.Upper)
+        frm.InsertPath(PathSurface.Lower)
+        Answering(Sub() Create.CreatCADPart(3))
+        frm.mnuCADEditModels.PerformClick()
+        Dim edit = BraleNex.My.MyProject.Forms.frmCadEditModels
+        Answering(Sub() edit.btnReload.PerformClick())
+        Dim cube As CamBlankCube = objActiveComponent
+        cube.colPaths.Remove(2)
+        cube.colPaths(1).colSegments.Add(New CamPathSegment With {.dblStartAngle = 90, .dblEndAngle = 180, .enmMotionType = SegmentType.Dwell})
+        Answering(Sub() edit.btnUpdateCAD.PerformClick())
+        edit.Close()
+        Assert.Equal("Dwell", CustomValue(CAD().ActiveDocument, "1.2.Motion Type"))
+        colComponents.Clear()
+    End Sub
+
+    <Fact>
+    Public Sub CancelledCubeHoldsOnlyTheSavedPaths()
+        Dim frm As frmBraleNex = TestStart.MainWindow()
+        colComponents.Clear()
+        frm.AddBlank(False)
+        frm.InsertPath(PathSurface.Upper)
+        Dim cube As CamBlankCube = objActiveComponent, saved As New CamBlankCube("Saved")
+        saved.colPaths.Add(New CamPath("Saved path"))
+        Dim edit As New frmCadEditModels
+        edit.DuplicateCube(saved, cube)
+        Assert.Equal({"Saved path"}, cube.colPaths.Cast(Of CamPath).Select(Function(p) p.strName))
+        colComponents.Clear()
+    End Sub
+
     <Fact>
     Public Sub EditCancelMakesTheRestoredPathActive()
         Dim edit = EditedCylinderPath(), frm = TestStart.MainWindow()

@@ -225,6 +225,29 @@ Public Class DrawTests
             Assert.NotEqual(dblBefore, seg.dblEndOffset)
         Next
         drag(3, 3)
+        ' Right-dragging the corner between two segments moves it along the path's own span.
+        frm.mnuInsertSegment.PerformClick()
+        chart.pic1.Refresh()
+        Dim markers(,) As Single = GetType(frmChart).GetField("m_sngMarkers", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(chart)
+        Dim first As CamPathSegment = Default1.objActivePath.colSegments(1), second As CamPathSegment = Default1.objActivePath.colSegments(2)
+        Dim dblCorner As Double = first.dblStartAngle + Math.Round(120 / 480 * (second.dblEndAngle - first.dblStartAngle))
+        For Each ev In {"MouseDown", "MouseMove", "MouseUp"}
+            GetType(Control).GetMethod("On" & ev, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(chart.pic1, {New MouseEventArgs(MouseButtons.Right, 1, If(ev = "MouseDown", CInt(markers(1, 0)) + 3, 207), CInt(markers(1, 1)) + 3, 0)})
+        Next
+        Assert.Equal({dblCorner, dblCorner}, {first.dblEndAngle, second.dblStartAngle})
+        ' At two-degree steps the curve ends at the path's end, x 567; a falling twist-trax segment has no table and is not drawn.
+        Dim Painted = Function()
+                          Using b As New Bitmap(chart.pic1.Width, chart.pic1.Height)
+                              chart.pic1.DrawToBitmap(b, New Rectangle(Point.Empty, b.Size))
+                              Return (From x In Enumerable.Range(572, 10) From y In Enumerable.Range(0, b.Height) Where b.GetPixel(x, y) <> b.GetPixel(x, 0)).Count
+                          End Using
+                      End Function
+        first.enmPrecision = enmPrecision.Degree_Two
+        second.enmPrecision = enmPrecision.Degree_Two
+        Assert.Equal(0, Painted())
+        Default1.objActivePath.Path_Type = PathType.Twist_Trax.ToString
+        first.dblEndOffset = first.dblStartOffset - 1
+        Painted()
         chart.Close()
         ' Opened with no path, chart 1 has no corners: a press there drags nothing.
         Default1.colComponents.Clear()

@@ -312,6 +312,25 @@ Public Class FabricationTests
         Next
     End Sub
 
+    ''' <summary>A dual cylinder path arcs into each wall at an end of that wall's subprogram, whichever walls it cuts.</summary>
+    <Fact>
+    Public Sub DualCylinderPathArcsIntoEachWallAtAnEndOfItsSubprogram()
+        Dim frm = NewPath(PathSurface.Cylinder, 1.5)
+        Dim fab = objActivePath.objFabrication
+        Dim W = Function(l As String, c As String) Val(Regex.Match(l, c & "(-?[\d.]+)").Groups(1).Value)
+        For Each surfaces In {enmCutSurface.Upper_or_Outer_Surface_Only, enmCutSurface.Lower_or_Inner_Surface_Only, enmCutSurface.Center_Upper_and_Lower_Surfaces}
+            fab.a_Surfaces_to_Cut = surfaces
+            Dim nc = ProcessNCFile(frm, "wallends" & surfaces)
+            For Each i In nc.Select(Function(l, n) n).Where(Function(n) nc(n).StartsWith(fab.strNCJump))
+                Dim strArc = nc.Take(i).Last(Function(l) Not l.StartsWith(fab.strNCCommentStart))
+                If Not Regex.IsMatch(strArc, "^G0[23] ") Then Continue For
+                Dim strLabel = fab.strNCSubHead & nc(i).Substring(fab.strNCJump.Length) & fab.strNCSubTail
+                Dim xs = nc.SkipWhile(Function(l) l <> strLabel).TakeWhile(Function(l) Not l.StartsWith("M99")).Where(Function(l) l.StartsWith(fab.cncX)).Select(Function(l) W(l, fab.cncX)).ToArray
+                Assert.Contains(W(strArc, fab.cncX), {xs.First, xs.Last})
+            Next
+        Next
+    End Sub
+
     ''' <summary>An oscillating cylinder path's finisher starts at the end of the path where the rougher starts, and finishes the same
     ''' way whether or not the program roughs first.</summary>
     <Theory>
@@ -348,17 +367,19 @@ Public Class FabricationTests
         Assert.Equal(FirstX("TOOL CHANGE, FINISH CUTTER"), FirstX("TOOL CHANGE, ROUGH CUTTER"))
     End Sub
 
-    ''' <summary>A dual cylinder path refuses a rougher too wide for the rough cut only when the program roughs.</summary>
-    <Fact>
-    Public Sub DualCylinderPathRefusesATooWideRougherOnlyWhenItRoughs()
-        Dim frm = NewPath(PathSurface.Cylinder, 1.5)
+    ''' <summary>A single or dual cylinder path refuses a rougher too wide for the rough cut only when the program roughs.</summary>
+    <Theory>
+    <InlineData(0.0)>
+    <InlineData(1.5)>
+    Public Sub CylinderPathRefusesATooWideRougherOnlyWhenItRoughs(dblDualSeparation As Double)
+        Dim frm = NewPath(PathSurface.Cylinder, dblDualSeparation)
         Dim fab = objActivePath.objFabrication
         fab.dblToolDiameterRoughing = objActivePath.dblPathWidth
         AnswerMessage(DialogResult.OK)
         fab.b_Cuts = enmCuts.Finish_Cut_Only
-        Assert.NotEmpty(ProcessNCFile(frm, "widefinish"))
+        Assert.NotEmpty(ProcessNCFile(frm, "widefinish" & dblDualSeparation))
         fab.b_Cuts = enmCuts.Finish_and_Rough_Cuts
-        Assert.Empty(ProcessNCFile(frm, "wideboth"))
+        Assert.Empty(ProcessNCFile(frm, "wideboth" & dblDualSeparation))
     End Sub
 
     ''' <summary>A line of G-code gives each axis word it holds, the rotary one too, and marks that axis as moved.</summary>

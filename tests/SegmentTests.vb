@@ -324,6 +324,30 @@ Public Class SegmentRuleTests
     End Sub
 
     <Fact>
+    Public Sub OscillatingTerminalVelocityTableStepsAtTheSegmentPrecisionToItsEnd()
+        Dim frm As frmBraleNex = NewSegment(SegmentType.Terminal_Velocity)
+        objActivePath.Follower_Type = FollowerType.Oscillating
+        Edit(frm, Sub(d) Grid(Of ConfigureTV)(d).d_Velocity_of_TV = "10")
+        ' Row 3 is the cam angle of each point.
+        For Each strStep In {"0.5 Degree", "2.0 Degrees"}
+            frm.SegmentGrid(8, 0).Value = strStep
+            Dim a(,) As Double = Table()
+            Assert.Equal(90, a(3, a.GetUpperBound(1)), 6)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TwistTraxSegmentAtFiveOrTenDegreesIsTabledAcrossItsRise()
+        NewSegment(SegmentType.Cycloidal)
+        objActivePath.Path_Type = PathType.Twist_Trax.ToString
+        For Each precision In {enmPrecision.Degree_Five, enmPrecision.Degree_Ten}
+            objActivePath.colSegments(1).enmPrecision = precision
+            Dim a(,) As Double = Table()
+            Assert.Equal(5, a(0, a.GetUpperBound(1)), 6)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub TruncatedSegmentAtTwoDegreeStepsKeepsThePointsBetweenItsCuts()
         Dim frm As frmBraleNex = NewSegment(SegmentType.Cycloidal)
         objActivePath.Path_Segments_Continuous = False

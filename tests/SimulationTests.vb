@@ -97,5 +97,7 @@ Public Class SimulationTests
         Assert.Equal(0.25, RunToEnd(sim).dblCurrentToolDiameter)
         Assert.Equal(-1.0, New Simulation With {.strNCFile = {"(ROUGH CUTTER DIA= 0.1)"}}.GetCutterRoughDiameter())
         Assert.Throws(Of InvalidCastException)(Function() New Simulation With {.strNCFile = {"* ROUGH CUTTER DIA= abc"}}.GetCutterRoughDiameter())
+        ' A program longer than a Short can count is read as well.
+        Assert.Equal(0.5, New Simulation With {.strNCFile = {"* ROUGH CUTTER DIA= 0.5"}.Concat(Enumerable.Repeat("G01 X1.0", 40000)).ToArray}.GetCutterRoughDiameter())
     End Sub
 End Class
