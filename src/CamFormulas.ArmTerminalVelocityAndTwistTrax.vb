@@ -570,13 +570,7 @@ Partial Module CamFormulas
                 Case enmPrecision.Degree_One
                     dblOffsetIncrement = dblTotalRise / 40
                     ReDim SegmentArray(13, 40)
-                Case enmPrecision.Degree_Two
-                    dblOffsetIncrement = dblTotalRise / 20
-                    ReDim SegmentArray(13, 20)
-                Case enmPrecision.Degree_Five
-                    dblOffsetIncrement = dblTotalRise / 20
-                    ReDim SegmentArray(13, 20)
-                Case enmPrecision.Degree_Ten
+                Case enmPrecision.Degree_Two, enmPrecision.Degree_Five, enmPrecision.Degree_Ten
                     dblOffsetIncrement = dblTotalRise / 20
                     ReDim SegmentArray(13, 20)
             End Select
